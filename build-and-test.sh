@@ -1,8 +1,12 @@
 #!/usr/bin/env bash
-# Builds every part in the solution and runs all tests under Mono, on a virtual display.
+# Builds the native stand-ins and every part in the solution, starts the stand-ins (stubs/standins.sh),
+# and runs all tests under Mono, on a virtual display.
 set -eo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+make -s -C stubs/native
 dotnet build EnterpriseApplications.slnx -nologo -v q -clp:ErrorsOnly
+trap 'stubs/standins.sh stop' EXIT
+stubs/standins.sh start
 xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test EnterpriseApplications.slnx --no-build -nologo 2>&1 | tee .test-output.log
 awk '/Failed: +[0-9]+, Passed: +[0-9]+/ { gsub(",", ""); f += $4; p += $6 } END { print p " passed, " f " failed" }' .test-output.log

@@ -134,7 +134,7 @@ Public Class clsData
     Public Function readIniValue(ByVal iniPath As String, ByVal section As String, ByVal key As String) As String
 
         Dim len As Object
-        Dim dataBuffer As New System.Text.StringBuilder
+        Dim dataBuffer As New System.Text.StringBuilder(255)
         ' The buffer holds at least 255 characters; the value is cut to that size, and a missing
         ' key gives "".
         dataBuffer.Append(Space(255))

@@ -135,7 +135,7 @@ Module common_connection
 
 
     Public Function readIniValue(ByVal iniPath As String, ByVal section As String, ByVal key As String) As String
-        Dim sb = New StringBuilder()
+        Dim sb = New StringBuilder(255)
         sb.Append(Space$(255))
         Dim value = sb.Capacity
         If key.ToUpper = "PASSWORD" Then

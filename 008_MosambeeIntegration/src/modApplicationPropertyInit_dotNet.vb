@@ -55,7 +55,7 @@ Module modApplicationPropertyInit_dotNet
     End Function
 
     Private Function readIniValue(ByVal iniPath As String, ByVal section As String, ByVal key As String) As String
-        Dim retVal As New System.Text.StringBuilder()
+        Dim retVal As New System.Text.StringBuilder(255)
         ' The buffer is padded to at least 255 characters and its whole capacity is passed as
         ' nSize, so longer values are cut to that length.
         retVal.Append(Space(255))

@@ -3,7 +3,7 @@ Public Class TochKeyboard
 
     Public Sub callTouchKeyboard(ByVal x As Double, ByVal y As Double)
         Try
-            System.Diagnostics.Process.Start(getLocalData("RPOSPATH") & "\Binn\payConnect\TouchKeyboard.exe", x.ToString & " " & y.ToString)
+            System.Diagnostics.Process.Start(System.IO.Path.Combine(getLocalData("RPOSPATH"), "Binn", "payConnect", "TouchKeyboard.exe"), x.ToString & " " & y.ToString)
         Catch ex As Exception
             WriteErrorLog(ex.ToString)
         End Try

@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-Module ModEncrypt
+Public Module ModEncrypt
     Public hKey As Long
     Public Const MSGERR_ERROR As Integer = 1
 
@@ -53,7 +53,7 @@ Module ModEncrypt
 End Module
 
 
-Module errorHandler_classLib
+Public Module errorHandler_classLib
 
     Public Sub WriteErrorLog(ByVal Msg As String, Optional ByVal isError As Boolean = False, Optional ByVal Formname As String = "", Optional ByVal methodname As String = "", Optional ByVal stoprun As Boolean = False)
         Dim appname As String

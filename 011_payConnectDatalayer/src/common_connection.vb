@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Module common_connection
+Public Module common_connection
     Private iniPath As String
     Private sql_username As String
     Private sql_password As String
@@ -122,7 +122,7 @@ Module common_connection
         End Try
     End Function
     Public Function readIniValue(ByVal iniPath As String, ByVal section As String, ByVal key As String) As String
-        Dim sb As New System.Text.StringBuilder
+        Dim sb As New System.Text.StringBuilder(255)
         sb.Append(Space(255))
         Dim capacity As Integer = sb.Capacity
         If key.ToUpper = "PASSWORD" Then : key = "pwassword" : End If

@@ -1,4 +1,4 @@
-Module modApplicationPropertyInit_dotNet
+Public Module modApplicationPropertyInit_dotNet
 
 
     Public objAP As Object
@@ -43,7 +43,7 @@ Module modApplicationPropertyInit_dotNet
     End Function
 
     Private Function readIniValue(ByVal iniPath As String, ByVal section As String, ByVal key As String) As String
-        Dim sb As New System.Text.StringBuilder
+        Dim sb As New System.Text.StringBuilder(255)
         sb.Append(Space(255))
         Dim capacity As Integer = sb.Capacity
         If key.ToUpper = "PASSWORD" Then : key = "pwassword" : End If

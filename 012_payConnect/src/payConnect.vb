@@ -116,7 +116,7 @@ Module readConfiguration
     ''' </summary>
     Function readIniValue(ByVal iniPath As String, ByVal section As String,
           ByVal key As String) As String
-        Dim sb As New StringBuilder()
+        Dim sb As New StringBuilder(255)
         sb.Append(Space(255))
         Dim NoOfChars As Integer = sb.Capacity
         GetPrivateProfileString(section, key, "", sb,

@@ -1,0 +1,46 @@
+' Stand-in for the POS installer (not part of the suite): lays out a product folder for tries and
+' tests, as the installer would, with the suite's own encryption (fnencrypt):
+'   <folder>\localdata.ini        [LOCAL] DBNAME, the encrypted SQL login and data source, RPOSPATH
+'   <folder>\Binn\payConnect\     TouchKeyboard.exe; Binn\logs for the parts' logs
+'   HKCU\Software\Evvevo          RPOS7PATH, RPOSPATH, DEPATH, NTPATH pointing at the folder
+' Usage: Install.exe FOLDER [DATA_SOURCE [DBNAME]]   (data source default 127.0.0.1,14330)
+Imports payConnectDatalayer
+
+Public Module Install
+    Public Function Main(ByVal args As String()) As Integer
+        If args.Length < 1 Then
+            Console.WriteLine("usage: Install.exe FOLDER [DATA_SOURCE [DBNAME]]")
+            Return 2
+        End If
+        LayOut(args(0), If(args.Length > 1, args(1), "127.0.0.1,14330"), If(args.Length > 2, args(2), "RPOS7"))
+        Console.WriteLine("Product folder laid out: " & IO.Path.GetFullPath(args(0)))
+        Return 0
+    End Function
+
+    Public Sub LayOut(ByVal folder As String, ByVal dataSource As String, ByVal dbName As String)
+        folder = IO.Path.GetFullPath(folder)
+        Dim payConnectFolder As String = IO.Path.Combine(folder, "Binn", "payConnect")
+        IO.Directory.CreateDirectory(payConnectFolder)
+        IO.Directory.CreateDirectory(IO.Path.Combine(folder, "Binn", "logs"))
+        Dim here As String = AppDomain.CurrentDomain.BaseDirectory
+        IO.File.Copy(IO.Path.Combine(here, "TouchKeyboard.exe"), IO.Path.Combine(payConnectFolder, "TouchKeyboard.exe"), True)
+
+        ' Windows-1252 text, as the installer writes it. (Mono cannot pass the encrypted values,
+        ' characters 128-255, through a VB Declare's ByVal String, so the file is written here.)
+        Dim encrypted As New Dictionary(Of String, String) From {
+            {"username", "sa"}, {"pwassword", "sa"}, {"datasourcename", dataSource}, {"sqltype", "sqlserver"},
+            {"instype", "server"}, {"clientdatasourcename", dataSource}}
+        Dim lines As New List(Of String) From {"[LOCAL]", "DBNAME=" & dbName}
+        For Each entry In encrypted
+            lines.Add(entry.Key & "=" & fnencrypt(entry.Value, "lambent"))
+        Next
+        lines.Add("RPOSPATH=" & folder)
+        IO.File.WriteAllLines(IO.Path.Combine(folder, "localdata.ini"), lines, Text.Encoding.GetEncoding(1252))
+
+        Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Evvevo")
+            For Each name In {"RPOS7PATH", "RPOSPATH", "DEPATH", "NTPATH"}
+                key.SetValue(name, folder)
+            Next
+        End Using
+    End Sub
+End Module
