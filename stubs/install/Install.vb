@@ -1,16 +1,22 @@
 ' Stand-in for the POS installer (not part of the suite): lays out a product folder for tries and
 ' tests, as the installer would, with the suite's own encryption (fnencrypt):
-'   <folder>\localdata.ini        [LOCAL] DBNAME, the encrypted SQL login and data source, RPOSPATH
+'   <folder>\localdata.ini        [LOCAL] DBNAME, the encrypted SQL login and data source, RPOSPATH,
+'                                 GFTSERVER (the update server's address)
 '   <folder>\Binn\payConnect\     TouchKeyboard.exe; Binn\logs for the parts' logs
 '   HKCU\Software\Evvevo          RPOS7PATH, RPOSPATH, DEPATH, NTPATH pointing at the folder
 ' Usage: Install.exe FOLDER [DATA_SOURCE [DBNAME]]   (data source default 127.0.0.1,14330)
+'        Install.exe --sql CATALOG FILE [DATA_SOURCE]  (see Sql.vb)
 Imports payConnectDatalayer
 
 Public Module Install
     Public Function Main(ByVal args As String()) As Integer
-        If args.Length < 1 Then
-            Console.WriteLine("usage: Install.exe FOLDER [DATA_SOURCE [DBNAME]]")
+        If args.Length < 1 OrElse (args(0) = "--sql" And args.Length < 3) Then
+            Console.WriteLine("usage: Install.exe FOLDER [DATA_SOURCE [DBNAME]] | --sql CATALOG FILE [DATA_SOURCE]")
             Return 2
+        End If
+        If args(0) = "--sql" Then
+            RunFile(args(1), args(2), If(args.Length > 3, args(3), "127.0.0.1,14330"))
+            Return 0
         End If
         LayOut(args(0), If(args.Length > 1, args(1), "127.0.0.1,14330"), If(args.Length > 2, args(2), "RPOS7"))
         Console.WriteLine("Product folder laid out: " & IO.Path.GetFullPath(args(0)))
@@ -35,6 +41,7 @@ Public Module Install
             lines.Add(entry.Key & "=" & fnencrypt(entry.Value, "lambent"))
         Next
         lines.Add("RPOSPATH=" & folder)
+        lines.Add("GFTSERVER=http://127.0.0.1/sam/")
         IO.File.WriteAllLines(IO.Path.Combine(folder, "localdata.ini"), lines, Text.Encoding.GetEncoding(1252))
 
         Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Evvevo")

@@ -498,6 +498,7 @@ class Session:
         tran = re.match(r'\s*(begin|commit|rollback)\s*(tran|transaction|work)?\s*$', stmt, re.I)
         self.attach(stmt)
         sql = 'begin' if tran and tran.group(1).lower() == 'begin' else translate(stmt)
+        sql = re.sub(r'"%s"\.' % re.escape(self.catalog), 'main.', sql, flags=re.I)
         if re.match(r'\s*create\s+table', sql, re.I):
             sql = translate_create(sql)
         names = re.findall(r'@(\w+)', sql)

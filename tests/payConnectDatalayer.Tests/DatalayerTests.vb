@@ -1,27 +1,13 @@
-Imports System.Data.SqlClient
 Imports System.IO
 Imports payConnectDatalayer
 
 ' Runs against the SQL Server stand-in and the product folder that stubs/standins.sh lays out.
 Public Class DatalayerTests
 
-    Private Shared ReadOnly DataSource As String = If(Environment.GetEnvironmentVariable("SQL_STANDIN"), "127.0.0.1,14330")
-
-    Private Shared Sub Execute(ByVal catalog As String, ByVal sql As String, ParamArray values As Object())
-        Using con As New SqlConnection("Data Source=" & DataSource & ";User Id=sa;Password=sa;Initial Catalog=" & catalog)
-            con.Open()
-            Dim cmd As New SqlCommand(sql, con)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub ReadsAValueThroughTheProductsConnection()
         Dim licence As String = Guid.NewGuid().ToString()
-        Execute("RPOS7", "insert into med_shop_mast (MSM_DEFAULT, MSM_RAD_LIC_NO, MSM_RCVER) values (0, @p0, '7.2.5')", licence)
+        Sql("RPOS7", "insert into med_shop_mast (MSM_DEFAULT, MSM_RAD_LIC_NO, MSM_RCVER) values (0, @p0, '7.2.5')", licence)
         Dim pd As New payConnectDatalayer("RPOS7")
         Assert.Equal("7.2.5", pd.getValueFromTbl("select MSM_RCVER from med_shop_mast where MSM_RAD_LIC_NO = '" & licence.ToUpper() & "'", pd.baseDbName))
         Assert.Equal("", pd.getValueFromTbl("select MSM_RCVER from med_shop_mast where MSM_RAD_LIC_NO = 'none'", pd.baseDbName))
