@@ -2,7 +2,7 @@
 ' tests, as the installer would, with the suite's own encryption (fnencrypt):
 '   <folder>\localdata.ini        [LOCAL] DBNAME, the encrypted SQL login and data source, RPOSPATH,
 '                                 GFTSERVER (the update server's address)
-'   <folder>\Binn\payConnect\     TouchKeyboard.exe; Binn\logs for the parts' logs
+'   <folder>\Binn\payConnect\     TouchKeyboard.exe, 012's dllConfig.ini; Binn\logs for the parts' logs
 '   HKCU\Software\Evvevo          RPOS7PATH, RPOSPATH, DEPATH, NTPATH pointing at the folder
 ' Usage: Install.exe FOLDER [DATA_SOURCE [DBNAME]]   (data source default 127.0.0.1,14330)
 '        Install.exe --sql CATALOG FILE [DATA_SOURCE]  (see Sql.vb)
@@ -29,7 +29,9 @@ Public Module Install
         IO.Directory.CreateDirectory(payConnectFolder)
         IO.Directory.CreateDirectory(IO.Path.Combine(folder, "Binn", "logs"))
         Dim here As String = AppDomain.CurrentDomain.BaseDirectory
-        IO.File.Copy(IO.Path.Combine(here, "TouchKeyboard.exe"), IO.Path.Combine(payConnectFolder, "TouchKeyboard.exe"), True)
+        For Each file In {"TouchKeyboard.exe", "dllConfig.ini"}
+            IO.File.Copy(IO.Path.Combine(here, file), IO.Path.Combine(payConnectFolder, file), True)
+        Next
 
         ' Windows-1252 text, as the installer writes it. (Mono cannot pass the encrypted values,
         ' characters 128-255, through a VB Declare's ByVal String, so the file is written here.)

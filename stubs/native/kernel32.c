@@ -4,15 +4,18 @@
  * the strings of a VB `Declare` (ByVal String, and a StringBuilder under Auto) as UTF-8 whatever
  * the declared character set, so every entry point here reads and writes UTF-8. The Windows rules
  * the callers rely on: a missing file, section or key gives the default; names compare without
- * regard to case; a write creates the file and the section; backslashes in paths are folders.
+ * regard to case; a write creates the file and the section; backslashes in paths are folders,
+ * and paths, as on Windows, match without regard to case.
  * The files are Windows-1252 text, as on Windows. Built as libkernel32.so beside the assemblies.
  */
 #include <ctype.h>
+#include <dirent.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
+#include <unistd.h>
 
 /* Unicode code points of Windows-1252 bytes 0x80-0x9F; the other bytes are Latin-1. */
 static const uint16_t cp1252_high[32] = {
@@ -46,11 +49,29 @@ static char *from_utf8(const char *u) {
     return s;
 }
 
+/* A Windows path as this machine names it: backslashes are folders, and a name that is not found
+ * as written is looked up without regard to case, folder by folder. */
 static char *path_of(const char *p) {
-    char *s = strdup(p);
+    char *s = strdup(p), *out = calloc(strlen(p) + 2, 1);
     for (char *c = s; *c; c++)
         if (*c == '\\') *c = '/';
-    return s;
+    if (*s == '/') strcpy(out, "/");
+    for (char *name = strtok(s, "/"); name; name = strtok(NULL, "/")) {
+        size_t len = strlen(out);
+        if (len && out[len - 1] != '/') strcat(out, "/");
+        len = strlen(out);
+        strcat(out, name);
+        if (access(out, F_OK) != 0) {
+            out[len] = 0;
+            DIR *dir = opendir(len ? out : ".");
+            struct dirent *e = NULL;
+            while (dir && (e = readdir(dir)) && strcasecmp(e->d_name, name) != 0) {}
+            strcat(out, e ? e->d_name : name);
+            if (dir) closedir(dir);
+        }
+    }
+    free(s);
+    return out;
 }
 
 static char *read_file(const char *path) {
