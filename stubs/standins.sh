@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts (or stops) the stand-ins that tries and tests run against, and lays out the product folder:
 #   the SQL Server stand-in on 127.0.0.1:$SQL_PORT (fresh databases in .run/sqldata),
+#   the loyalty service stand-in on 127.0.0.1:14340 (014's XVLoyalty.config),
 #   the product folder .run/product (stubs/install), registered under HKCU\Software\Evvevo.
 # Usage: stubs/standins.sh start|stop      (after the build; SQL_PORT defaults to 14330)
 set -e
@@ -8,14 +9,24 @@ cd "$(dirname "$0")/.."
 run=.run
 port=${SQL_PORT:-14330}
 mkdir -p $run
+
+listening() { (exec 3<>/dev/tcp/127.0.0.1/$1) 2>/dev/null; }
+
+# serve NAME PORT COMMAND...: starts COMMAND unless PORT is taken, and waits for it to listen.
+serve() {
+    local name=$1 p=$2
+    shift 2
+    listening $p && return
+    "$@" > $run/$name.log 2>&1 &
+    echo $! > $run/$name.pid
+    for i in $(seq 50); do listening $p && break; sleep 0.1; done
+}
+
 case "$1" in
 start)
-    if ! (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null; then
-        rm -rf $run/sqldata
-        python3 stubs/sqlserver/tds_server.py $port $run/sqldata > $run/sqlserver.log 2>&1 &
-        echo $! > $run/sqlserver.pid
-        for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null && break; sleep 0.1; done
-    fi
+    listening $port || rm -rf $run/sqldata
+    serve sqlserver $port python3 stubs/sqlserver/tds_server.py $port $run/sqldata
+    serve loyalty 14340 python3 stubs/loyalty/loyalty_server.py 14340
     MONO_IOMAP=all mono stubs/install/bin/Debug/Install.exe $run/product 127.0.0.1,$port
     ;;
 stop)
