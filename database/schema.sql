@@ -41,3 +41,27 @@ create table med_notify_trans (
     mnt_value varchar(100),
     mnt_status varchar(1)
 );
+
+-- 003 Jio Money (columns read by position), 003/004/008 payment history
+create table JIO_INTG_DTL (
+    mid varchar(50), tid varchar(50), counter_name varchar(50), mac_id varchar(50), token varchar(50),
+    merchant_name varchar(50), super_merchant_id varchar(50), mcc_code varchar(50), business_name varchar(50),
+    tip_permission varchar(50), tip_percent varchar(50), notification_number varchar(50), issue_refund varchar(50)
+);
+
+create table MED_DIGITAL_TRAN_HISTORY (
+    MDTH_TSID int identity(1,1),
+    MDTH_VENDOR_CODE int,
+    MDTH_CTR_CODE varchar(50),
+    MDTH_TRAN_DATETIME datetime,
+    MDTH_PAY_TYPE varchar(50),
+    MDTH_TXNID varchar(100),
+    MDTH_REF_NO varchar(50),
+    MDTH_TRAN_AMOUNT decimal(18,2),
+    MDTH_TRAN_STATUS int,
+    MDTH_TRAN_RESPONSE varchar(max),
+    MDTH_POS_TRAN_STATUS varchar(1),
+    MDTH_RESPONSE_ID int,
+    MDTH_REFUND_USER varchar(50),
+    MDTH_REFUND_DTTIME datetime
+);

@@ -132,7 +132,7 @@ Public Class refundFrm
                         End If
 
                         conn1.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID,MDTH_REFUND_USER,MDTH_REFUND_DTTIME) " &
-                           "values(1001,'" & SqlText(cntrName) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Refund','" & SqlText(txnId) & "','" & SqlText(rrn) & "','" & SqlText(paymentAmount) & "',1,'" & SqlText(result) & "','P'," & txnTypeCode & ",'" & SqlText(RefundUser) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
+                           "values(1001,'" & SqlText(cntrName) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Refund','" & SqlText(txnId) & "','" & SqlText(rrn) & "','" & SqlText(refund) & "',1,'" & SqlText(result) & "','P'," & txnTypeCode & ",'" & SqlText(RefundUser) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
 
                         Dim requestId As String = "req_" & txnId
                         ' Placeholder rows whose MDTH_TXNID is 'request' for this counter get
@@ -148,7 +148,7 @@ Public Class refundFrm
                         ' On this path the provider message goes into MDTH_TXNID and the reference
                         ' number is stored empty.
                         conn1.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID,MDTH_REFUND_USER,MDTH_REFUND_DTTIME) " &
-                                   "values(1001,'" & SqlText(cntrName) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Refund','" & SqlText(responseMsg) & "','','" & SqlText(paymentAmount) & "'," & "0,'" & SqlText(result) & "','P'," & txnTypeCode & ",'" & SqlText(RefundUser) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
+                                   "values(1001,'" & SqlText(cntrName) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Refund','" & SqlText(responseMsg) & "','','" & SqlText(refund) & "'," & "0,'" & SqlText(result) & "','P'," & txnTypeCode & ",'" & SqlText(RefundUser) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
                         conn1.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'transaction failed' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
                     End If
 
@@ -182,7 +182,7 @@ Public Class refundFrm
     End Sub
 
     Private Sub refundCancel_Click(sender As System.Object, e As System.EventArgs) Handles refundCancel.Click
-        Res = "{""status"":""" & "failed" & """,""message"":""" & "action cancelled by user" & """,""PaymentType"":""" & "refund" & """,""TxnId"":""" & "" & """,""RefNo"":""" & refundAmount & """,""BillNo"":""" & billNo & """,""ContactInfo"":[{""PhNo"":""" & phno & """,""Mail"":""" & mail & """}],""Amount"":""" & refundAmount & """}"
+        Res = "{""status"":""" & "failed" & """,""message"":""" & "action cancelled by user" & """,""PaymentType"":""" & "refund" & """,""TxnId"":""" & "" & """,""RefNo"":""" & Trim(rrnText.Text) & """,""BillNo"":""" & billNo & """,""ContactInfo"":[{""PhNo"":""" & phno & """,""Mail"":""" & mail & """}],""Amount"":""" & refundAmount & """}"
         Dim dateValue As String
         Dim timeValue As String
 
@@ -198,7 +198,7 @@ Public Class refundFrm
         dateValue = DateTime.Now.ToString("yyyy/MM/dd")
         timeValue = DateTime.Now.ToString("HH:mm:ss")
         ' With no column list, the 13 values must match the table's column order exactly.
-        conn.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY values(1001,'" & SqlText(cntrName) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Refund','user cancelled payment','','" & SqlText(paymentAmount) & "',0,'user cancelled payment','P'," & txnTypeCode & ",'" & SqlText(RefundUser) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
+        conn.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY values(1001,'" & SqlText(cntrName) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Refund','user cancelled payment','','" & SqlText(refundAmount) & "',0,'user cancelled payment','P'," & txnTypeCode & ",'" & SqlText(RefundUser) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
         conn.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'transaction cancelled' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
         Me.Close()
 

@@ -27,7 +27,6 @@ Public Class sendReceiptFrm
                 Dim jsonArray As JArray
                 Dim firstResult As JToken
                 Dim result_code As String
-                Dim paymentFrmobj As paymentFrm
                 Dim dt As DataTable
                 Dim dtbal As DataTable
                 Dim PNP As PlugNPlay
@@ -72,7 +71,6 @@ Public Class sendReceiptFrm
                     JIO = New jioIntegrationClass
                     token = JIO.GetToken
 
-                    paymentFrmobj = New paymentFrm
 
                     emiToken = "requestType=1007" & "&destination=" & desti & "&imei=111111111111111" & "&rrn=" & CStr(commonFn.sendNotf) & "&mid=" + mMID + "&tid=" + mTID + ""
 
@@ -82,7 +80,7 @@ Public Class sendReceiptFrm
                     PNP = New PlugNPlay
 
                     ' The request type 1007 here must match requestType in the plain message.
-                    Me.resText = PNP.doTransaction(Trim(encMsg), dt.Rows(0).Item(0), dt.Rows(0).Item(1), paymentFrmobj.amountText.Text, 1007, "PROD", Nothing)
+                    Me.resText = PNP.doTransaction(Trim(encMsg), dt.Rows(0).Item(0), dt.Rows(0).Item(1), commonFn.paymentAmount, 1007, "PROD", Nothing)
 
                     obj = Newtonsoft.Json.Linq.JObject.Parse(Me.resText)
                     tmpStr = obj.SelectToken("result").ToString()

@@ -98,7 +98,8 @@ def translate_create(sql):
     """CREATE TABLE columns: identity, case-insensitive text, getdate() defaults."""
     sql = re.sub(r'\b(int|bigint)\s+identity\s*(\(\s*\d+\s*,\s*\d+\s*\))?(\s+primary\s+key)?',
                  'INTEGER PRIMARY KEY AUTOINCREMENT', sql, flags=re.I)
-    sql = re.sub(r'\b(n?varchar|n?char|n?text)\s*(\(\s*(\d+|max)\s*\))?', r'\1\2 COLLATE NOCASE', sql, flags=re.I)
+    sql = re.sub(r'\(\s*max\s*\)', '', sql, flags=re.I)
+    sql = re.sub(r'\b(n?varchar|n?char|n?text)\s*(\(\s*\d+\s*\))?', r'\1\2 COLLATE NOCASE', sql, flags=re.I)
     return re.sub(r'\bgetdate\s*\(\s*\)', "(datetime('now','localtime'))", sql, flags=re.I)
 
 
@@ -167,13 +168,16 @@ class Catalogs:
         path = os.path.join(self.folder, name.lower() + '.sqlite')
         with self.lock:
             if not os.path.exists(path):
-                db = sqlite3.connect(path)
+                if os.path.exists(path + '.new'):
+                    os.remove(path + '.new')
+                db = sqlite3.connect(path + '.new')
                 with open(SCHEMA, encoding='utf-8') as f:
                     for stmt in split_statements(re.sub(r'--[^\n]*', '', f.read())):
                         db.execute(translate_create(stmt))
                 db.execute("create view sys_tables as select name collate nocase as name from sqlite_master where type = 'table'")
                 db.commit()
                 db.close()
+                os.replace(path + '.new', path)
         return path
 
     def open(self, name):
@@ -497,6 +501,7 @@ class Session:
             return token_done(more, 0, done)
         tran = re.match(r'\s*(begin|commit|rollback)\s*(tran|transaction|work)?\s*$', stmt, re.I)
         self.attach(stmt)
+        stmt = self.name_insert_columns(stmt)
         sql = 'begin' if tran and tran.group(1).lower() == 'begin' else translate(stmt)
         sql = re.sub(r'"%s"\.' % re.escape(self.catalog), 'main.', sql, flags=re.I)
         if re.match(r'\s*create\s+table', sql, re.I):
@@ -509,6 +514,19 @@ class Session:
             return result_set(cur.description, rows) + token_done(0x10 | more, len(rows), done)
         count = cur.rowcount if cur.rowcount >= 0 else 0
         return token_done(0x10 | more, count, done, 0xC3)
+
+    def name_insert_columns(self, stmt):
+        """INSERT INTO t VALUES (...) skips an identity column in T-SQL: name the other columns."""
+        m = re.match(r'\s*insert\s+into\s+(\w+)\s+values\s*\(', stmt, re.I)
+        if not m:
+            return stmt
+        columns = self.db.execute('pragma table_info("%s")' % m.group(1)).fetchall()
+        identity = self.db.execute("select 1 from sqlite_master where name = ? collate nocase and sql like '%autoincrement%'",
+                                   (m.group(1),)).fetchone()
+        if not identity:
+            return stmt
+        names = ', '.join(c[1] for c in columns if not c[5])
+        return stmt[:m.end(1)] + ' (' + names + ')' + stmt[m.end(1):]
 
     def batch(self, data):
         r = Reader(data)
