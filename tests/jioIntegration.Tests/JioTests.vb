@@ -162,6 +162,7 @@ Public Class JioTests
     <Fact>
     Public Sub DeviceIsReadFromTheDongleAndMapped()
         Configured()
+        Send("init") ' as the POS does at start: the device mapping reads the product from it
         Dim reply = Send("mapmydevice")
         Assert.Equal({"success", "JioPay Device Configured Successfully!"}, {CStr(reply("status")), CStr(reply("message"))})
     End Sub
