@@ -3,6 +3,7 @@
 
 create table med_shop_mast (
     MSM_DEFAULT int,
+    MSM_CUSTOMERID varchar(50),
     MSM_RAD_LIC_NO varchar(50),
     MSM_RCVER varchar(20),
     EDITION int
@@ -64,4 +65,29 @@ create table MED_DIGITAL_TRAN_HISTORY (
     MDTH_RESPONSE_ID int,
     MDTH_REFUND_USER varchar(50),
     MDTH_REFUND_DTTIME datetime
+);
+
+-- payConnect add-ons' settings per vendor and counter (003, 004, 008)
+create table MED_ADDON_PAYMENT_INFO (
+    MAPI_VENDOR_CODE int,
+    MAPI_COUNTER_CODE varchar(50),
+    MAPI_CONFIG_NAME varchar(50),
+    MAPI_CONFIG_VALUE varchar(500)
+);
+
+-- add-on licences per user (product 712: Finja) and the users mapped to add-ons
+create table med_addon_lic_user_dtl (
+    user_name varchar(50),
+    prod_code int,
+    active int
+);
+
+create view VU_ADDON_USERMAP as select user_name as Name, prod_code as addonproductcode from med_addon_lic_user_dtl;
+
+-- 004 Finja transactions, confirmed (FTD_STATUS '0') from outside the POS
+create table FINJA_TXN_DTL (
+    FTD_TID varchar(50),
+    FTD_TXNCODE varchar(50),
+    FTD_STATUS varchar(20),
+    FTD_TXN_DESC varchar(200)
 );

@@ -37,6 +37,17 @@ Public Class TerminalConfig
         End If
 
     End Sub
+    Private Sub TerminalConfig_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown, txtMid.KeyDown, dgvTillDtls.KeyDown
+        If e.KeyCode = Keys.F6 Then cmdConfig_Click(Nothing, Nothing)
+        If e.KeyCode = Keys.F7 Then cmdCancel_Click(Nothing, Nothing)
+    End Sub
+
+    Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
+        Res = "{""status"":""failed"",""message"":""action cancelled by user""}"
+        deleteConfigValue(1004, cntrName)
+        Me.Close()
+    End Sub
+
     Private Sub cmdConfig_Click(sender As Object, e As EventArgs) Handles cmdConfig.Click
         Dim merchantId, custId, rJson, authtoke As String
         Dim jsonWithoutRes As New JObject
@@ -78,7 +89,7 @@ Public Class TerminalConfig
 
                 rJson = rJson & "]}"
 
-                jsonWithRes = JObject.Parse(WRequest("https://pos-payment-qa.example/payments/finja/register", rJson.ToString, ""))
+                jsonWithRes = JObject.Parse(WRequest(FinjaServer("FINJASERVER", "https://pos-payment-qa.example") & "/payments/finja/register", rJson.ToString, ""))
 
                 authtoke = ""
                 Dim fintId As String = ""

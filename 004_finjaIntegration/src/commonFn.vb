@@ -272,6 +272,11 @@ Module commonFn
             isCounterConfigured = True
         End If
     End Function
+    ''' <summary>A Finja server's address: its [LOCAL] setting in localdata.ini, else the given one.</summary>
+    Public Function FinjaServer(ByVal key As String, ByVal address As String) As String
+        Dim setting As String = getLocalData(key)
+        Return If(String.IsNullOrEmpty(setting), address, setting)
+    End Function
     Public Function AcceptAllCertifications(ByVal sender As Object, ByVal certification As X509Certificate, ByVal chain As X509Chain, ByVal sslPolicyErrors As SslPolicyErrors) As Boolean
         Return sslPolicyErrors = SslPolicyErrors.None
     End Function

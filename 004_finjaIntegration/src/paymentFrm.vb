@@ -20,7 +20,7 @@ Public Class paymentFrm
         Try
             If isLoaded Then
                 If (commonFn.IsInternetOn()) Then
-                    Dim Url As String = "https://pos-payment-qa.posgateway.example/payments/finja/requestTransaction"
+                    Dim Url As String = FinjaServer("FINJAGATEWAY", "https://pos-payment-qa.posgateway.example") & "/payments/finja/requestTransaction"
 
                     Dim jsonObj As New JObject
                     Dim Response As String
@@ -82,7 +82,7 @@ Public Class paymentFrm
             If MessageBox.Show("Are you sure you want to cancel this transaction?", "Cancel Transaction", MessageBoxButtons.YesNo) = DialogResult.No Then
                 e.Cancel = True
             Else
-                Dim Url As String = "https://pos-payment-qa.posgateway.example/payments/finja/checkTransaction"
+                Dim Url As String = FinjaServer("FINJAGATEWAY", "https://pos-payment-qa.posgateway.example") & "/payments/finja/checkTransaction"
                 Dim jsonObj As New JObject
                 Dim jsonResp As New JObject
                 Dim Response As String
@@ -175,7 +175,7 @@ Public Class paymentFrm
                 isClosed = False
                 Me.Close()
             ElseIf timeout > 20 Then
-                Dim Url As String = "https://pos-payment-qa.posgateway.example/payments/finja/checkTransaction"
+                Dim Url As String = FinjaServer("FINJAGATEWAY", "https://pos-payment-qa.posgateway.example") & "/payments/finja/checkTransaction"
                 Dim jsonObj As New JObject
                 Dim jsonResp As New JObject
                 Dim Response As String

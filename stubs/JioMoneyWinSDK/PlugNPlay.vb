@@ -189,17 +189,15 @@ End Namespace
 
 Namespace JioMoneyWinSDK.JioMoneySdk
     Public Module TextBoxExtensions
-        ''' <summary>Shows the hint in grey while the box is empty and not being typed in.</summary>
+        ''' <summary>Shows the hint in grey in the empty box until the box is first entered.</summary>
         <Runtime.CompilerServices.Extension>
         Public Sub SetWaterMark(ByVal box As Windows.Forms.TextBox, ByVal hint As String)
-            Dim show = Sub()
-                           If box.Text = "" And Not box.Focused Then box.Text = hint : box.ForeColor = Drawing.Color.Gray
-                       End Sub
-            AddHandler box.GotFocus, Sub()
-                                         If box.ForeColor = Drawing.Color.Gray Then box.Text = "" : box.ForeColor = Drawing.SystemColors.WindowText
-                                     End Sub
-            AddHandler box.LostFocus, Sub() show()
-            show()
+            If box.Text <> "" Then Return
+            box.Text = hint
+            box.ForeColor = Drawing.Color.Gray
+            AddHandler box.Enter, Sub()
+                                      If box.ForeColor = Drawing.Color.Gray Then box.Text = "" : box.ForeColor = Drawing.SystemColors.WindowText
+                                  End Sub
         End Sub
     End Module
 End Namespace

@@ -134,6 +134,7 @@ Public Class JioTests
             driver.On("refundWoItem", Sub(form)
                                           grid = Dialogs.Control(Of DataGridView)(form, "dgvPendingList")
                                           Dim search = Dialogs.Control(Of TextBox)(form, "searchBox")
+                                          search.Focus()
                                           search.Text = rrn
                                           Press(search, Keys.Enter)
                                           Dim cell = grid.CurrentCell
