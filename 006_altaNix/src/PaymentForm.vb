@@ -122,6 +122,12 @@ Public Class PaymentForm
     End Sub
 
 
+    ''' <summary>A payment whose request XML the host gives (payConnect's "syrira" route).</summary>
+    Public Sub New(ByVal txnMode As Integer, ByVal txnType As Integer, ByVal requestXml As String)
+        Me.New(txnMode, txnType, "", "", "", "", "")
+        req = requestXml
+    End Sub
+
     ''' <summary>
     ''' The button carries DialogResult.OK, while F6 and Enter close through Close. The dialog
     ''' result therefore depends on how submit was triggered, so callers should read Status.
@@ -150,7 +156,7 @@ Public Class PaymentForm
             End If
             ' The amount is sent in minor units, for example "125.5" becomes 12550. CDbl follows
             ' the current culture, and text that is not a number throws into the Catch below.
-            req = "<?xml version=""1.0""?><purchase-request><TransactionInput ID=""" + txnId + """><Card><IsManualEntry>true</IsManualEntry><CardNumber>1111111111111111</CardNumber><ExpirationDate><MM>00</MM><YY>00</YY></ExpirationDate></Card><Amount><BaseAmount>00</BaseAmount><discount>00</discount><CurrencyCode>INR</CurrencyCode>" + "<Amnt>" + CStr(CDbl(amount) * 100) + "</Amnt>" + "</Amount><POS><POSReferenceNumber>" + pos_ref_no + "</POSReferenceNumber><TransactionTime>" + trans_time + "</TransactionTime><User><ID>0</ID><Name>******</Name></User><TrackingNumber>000</TrackingNumber></POS></TransactionInput></purchase-request>"
+            If req = "" Then req = "<?xml version=""1.0""?><purchase-request><TransactionInput ID=""" + txnId + """><Card><IsManualEntry>true</IsManualEntry><CardNumber>1111111111111111</CardNumber><ExpirationDate><MM>00</MM><YY>00</YY></ExpirationDate></Card><Amount><BaseAmount>00</BaseAmount><discount>00</discount><CurrencyCode>INR</CurrencyCode>" + "<Amnt>" + CStr(CDbl(amount) * 100) + "</Amnt>" + "</Amount><POS><POSReferenceNumber>" + pos_ref_no + "</POSReferenceNumber><TransactionTime>" + trans_time + "</TransactionTime><User><ID>0</ID><Name>******</Name></User><TrackingNumber>000</TrackingNumber></POS></TransactionInput></purchase-request>"
             WriteSetupLog("I", "XML Request : " & req, "DoProcess")
             WriteSetupLog("I", "Dll invoke started")
             ' The form does not respond until this call returns.

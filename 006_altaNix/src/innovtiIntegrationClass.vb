@@ -26,7 +26,6 @@ Public Class innovtiIntegrationClass
     ''' <returns>return string in json with transaction op.</returns>
     Public Function PerformTransaction(ByVal jsonIp As String) As String
         Try
-            Dim jsonOp As String
 
             'Get values to be sent from jsonIp
             Dim request As Newtonsoft.Json.Linq.JObject = JObject.Parse(jsonIp)
@@ -46,41 +45,7 @@ Public Class innovtiIntegrationClass
             Dim productName As String = request.SelectToken("ProductName") 'Concatenated if more than 1 Item otherwise single Item.
 
             'Open Response Form
-            Dim objPayForm As New PaymentForm(TxnMode, TxnTypeNo, Amount, TxnId, Pos_ref_no, StrTransDateTime, productName) 'Creates a new Payment Form Object for the Payment Processing Form
-            Dim formResult As String = ""
-            Dim formResultStatus As String = ""
-            Dim formResultMessage As String = ""
-            Dim formResultMessage2 As String = ""
-            formResult = objPayForm.ShowDialog
-
-            ' The status sent back comes from objPayForm.Status, not from the dialog result
-            ' assigned just above.
-            formResult = objPayForm.Status
-            formResultMessage = objPayForm.Response
-            ' A response code is put before the message, e.g. code "05" with message "Declined"
-            ' gives "[05]. Declined".
-            If objPayForm.ResponseCodeSyrira = "" Or objPayForm.ResponseCodeSyrira = Nothing Then
-                objPayForm.ResponseCodeSyrira = ""
-                formResultMessage2 = formResultMessage
-            Else
-                formResultMessage2 = "[" & objPayForm.ResponseCodeSyrira & "]. " & formResultMessage
-            End If
-
-            ' An empty response always reports "Failure"; with code "05" the message becomes
-            ' "[05]. Configuration Failure.", otherwise "Configuration Failure.".
-            If formResultMessage = "" Then
-                formResult = "Failure"
-                formResultMessage = "Configuration Failure."
-                formResultMessage2 = formResultMessage2 & formResultMessage
-            End If
-
-            Dim jsonOpstring As String
-            ' Status and message are inserted verbatim between quotes, so the result parses as
-            ' JSON only when neither holds a double quote or backslash.
-            jsonOpstring = "{" & Chr(34) & "status" & Chr(34) & ":""" & formResult & """, " & Chr(34) & "message" & Chr(34) & ": """ & formResultMessage2 & """}"
-
-            jsonOp = jsonOpstring
-            Return jsonOp
+            Return Respond(New PaymentForm(TxnMode, TxnTypeNo, Amount, TxnId, Pos_ref_no, StrTransDateTime, productName)) 'Creates a new Payment Form Object for the Payment Processing Form
 
         Catch ex As Exception
             ' Any exception, including unparsable jsonIp, is logged here and the function then
@@ -88,5 +53,54 @@ Public Class innovtiIntegrationClass
             PaymentForm.WriteSetupLog("I", "Error " & ex.Message, "PerformTransaction", "")
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' Shows the payment form and answers its outcome as {"status","message"}.
+    ''' </summary>
+    Private Function Respond(ByVal objPayForm As PaymentForm) As String
+        Dim jsonOp As String
+        Dim formResult As String = ""
+        Dim formResultStatus As String = ""
+        Dim formResultMessage As String = ""
+        Dim formResultMessage2 As String = ""
+        formResult = objPayForm.ShowDialog
+
+        ' The status sent back comes from objPayForm.Status, not from the dialog result
+        ' assigned just above.
+        formResult = objPayForm.Status
+        formResultMessage = objPayForm.Response
+        ' A response code is put before the message, e.g. code "05" with message "Declined"
+        ' gives "[05]. Declined".
+        If objPayForm.ResponseCodeSyrira = "" Or objPayForm.ResponseCodeSyrira = Nothing Then
+            objPayForm.ResponseCodeSyrira = ""
+            formResultMessage2 = formResultMessage
+        Else
+            formResultMessage2 = "[" & objPayForm.ResponseCodeSyrira & "]. " & formResultMessage
+        End If
+
+        ' An empty response always reports "Failure"; with code "05" the message becomes
+        ' "[05]. Configuration Failure.", otherwise "Configuration Failure.".
+        If formResultMessage = "" Then
+            formResult = "Failure"
+            formResultMessage = "Configuration Failure."
+            formResultMessage2 = formResultMessage2 & formResultMessage
+        End If
+
+        Dim jsonOpstring As String
+        ' Status and message are inserted verbatim between quotes, so the result parses as
+        ' JSON only when neither holds a double quote or backslash.
+        jsonOpstring = "{" & Chr(34) & "status" & Chr(34) & ":""" & formResult & """, " & Chr(34) & "message" & Chr(34) & ": """ & formResultMessage2 & """}"
+
+        jsonOp = jsonOpstring
+        Return jsonOp
+
+    End Function
+
+    ''' <summary>
+    ''' Payment by the request XML the host gives (payConnect's "syrira" route), on the same form.
+    ''' </summary>
+    Public Function PerformSale(ByVal TxnMode As Integer, ByVal TxnTypeNo As Integer, ByVal xml As String) As String
+        Return Respond(New PaymentForm(TxnMode, TxnTypeNo, xml))
     End Function
 End Class
