@@ -91,3 +91,9 @@ create table FINJA_TXN_DTL (
     FTD_STATUS varchar(20),
     FTD_TXN_DESC varchar(200)
 );
+
+-- 008 Mosambee terminals (read by the status window)
+create table mosambee_terminal (
+    terminal_id varchar(50),
+    counter_name varchar(50)
+);

@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Starts (or stops) the stand-ins that tries and tests run against, and lays out the product folder:
 #   the SQL Server stand-in on 127.0.0.1:$SQL_PORT (fresh databases in .run/sqldata),
-#   the loyalty (014) and Finja (004) service stand-ins on 127.0.0.1:14340 and :14350,
+#   the loyalty (014), Finja (004) and Mosambee (008) service stand-ins on 127.0.0.1:14340, :14350, :14360,
 #   the product folder .run/product (stubs/install), registered under HKCU\Software\Evvevo.
 # Usage: stubs/standins.sh start|stop      (after the build; SQL_PORT defaults to 14330)
 set -e
@@ -28,6 +28,7 @@ start)
     serve sqlserver $port python3 stubs/sqlserver/tds_server.py $port $run/sqldata
     serve loyalty 14340 python3 stubs/loyalty/loyalty_server.py 14340
     serve finja 14350 python3 stubs/finja/finja_server.py 14350
+    serve mosambee 14360 python3 stubs/mosambee/mosambee_server.py 14360
     MONO_IOMAP=all mono stubs/install/bin/Debug/Install.exe $run/product 127.0.0.1,$port
     ;;
 stop)

@@ -171,6 +171,18 @@ Module commonFn
         End If
     End Sub
 
+    ''' <summary>The Mosambee server's address: [LOCAL] MOSAMBEESERVER in localdata.ini, else the live one.</summary>
+    Function MosambeeServer() As String
+        Dim setting As String = getLocalData("MOSAMBEESERVER")
+        Return If(String.IsNullOrEmpty(setting), "https://mosambee.cash", setting)
+    End Function
+
+    ''' <summary>Opens the on-screen number pad, the POS's touch keyboard, under the box.</summary>
+    Sub LoadOnScreenNumpad(ByVal box As Control, ByVal args As Object)
+        Dim at As Point = box.PointToScreen(New Point(0, box.Height))
+        Call New TochKeyboard().callTouchKeyboard(at.X, at.Y)
+    End Sub
+
     Function checktrans(ByVal sourceRefId As String) As String
 
     End Function

@@ -91,9 +91,9 @@ Public Class paymentFrm
             picMob.Visible = True
         End If
 
-        getwalleturl = "https://mosambee.cash/PayProWebService/live/wallet/getWallets"
-        walletotpurl = "https://mosambee.cash/PayProWebService/live/debit/debitWalletOTP"
-        walleturl = "https://mosambee.cash/PayProWebService/live/debit/debitwallet"
+        getwalleturl = MosambeeServer() & "/PayProWebService/live/wallet/getWallets"
+        walletotpurl = MosambeeServer() & "/PayProWebService/live/debit/debitWalletOTP"
+        walleturl = MosambeeServer() & "/PayProWebService/live/debit/debitwallet"
 
         ' The form opens in the first stage, with the OTP controls hidden until an OTP is sent.
         Label3.Visible = False
@@ -104,7 +104,7 @@ Public Class paymentFrm
         submit.Visible = False
 
         Try
-            If (commonFn.IsOffline() = "true") And (commonFn.IsServer() = "false") Then
+            If (commonFn.IsOffline = "true") And (commonFn.IsServer = "false") Then
                 conn = New classConnection(commonFn.mainDBname, True)
             Else
                 conn = New classConnection(commonFn.mainDBname)

@@ -29,7 +29,7 @@ Public Class transstatus
 
         Dim data As String = "partnerId=" + partnerId
 
-        Dim Url As String = "https://mosambee.cash/PayProWebService/live/status/walletstatus"
+        Dim Url As String = MosambeeServer() & "/PayProWebService/live/status/walletstatus"
 
         Dim o As New JObject()
         o("apiPassword") = apiPassword
@@ -45,6 +45,7 @@ Public Class transstatus
         result.Replace("""", "")
 
         Dim jo As JObject = JObject.Parse(result)
+        commonFn.Res = jo.ToString()
 
         ' Any status other than SUCCESS leaves the record and both labels unchanged.
         If String.Compare(jo.GetValue("status"), "SUCCESS") = 0 Then

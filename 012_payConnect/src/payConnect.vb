@@ -70,7 +70,7 @@ Public Class payConnectClass
 
             ' TxnType is compared in lower case, so its case does not matter; a missing TxnType
             ' throws and yields the failure reply.
-            If (txnType.ToLower() = "card" Or txnType.ToLower() = "wallet" Or txnType.ToLower() = "refund" Or txnType.ToLower() = "refundwoi") Then
+            If (txnType.ToLower() = "card" Or txnType.ToLower() = "wallet" Or txnType.ToLower() = "refund" Or txnType.ToLower() = "refundwoi" Or txnType.ToLower() = "status") Then
                 response = integrationObj.PerformTransaction(jsonIp)
 
             ElseIf txnType.ToLower() = "mapmydevice" Then

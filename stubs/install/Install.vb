@@ -2,7 +2,8 @@
 ' tests, as the installer would, with the suite's own encryption (fnencrypt):
 '   <folder>\localdata.ini        [LOCAL] DBNAME, the encrypted SQL login and data source, RPOSPATH,
 '                                 GFTSERVER (the update server's address), FINJASERVER and
-'                                 FINJAGATEWAY (004's Finja servers: the stand-in on this machine)
+'                                 FINJAGATEWAY (004's Finja servers), MOSAMBEESERVER (008's), all
+'                                 pointing at the stand-ins on this machine
 '   <folder>\Binn\payConnect\     TouchKeyboard.exe, 012's dllConfig.ini; Binn\logs for the parts' logs
 '   HKCU\Software\Evvevo          RPOS7PATH, RPOSPATH, DEPATH, NTPATH pointing at the folder
 ' Usage: Install.exe FOLDER [DATA_SOURCE [DBNAME]]   (data source default 127.0.0.1,14330)
@@ -47,6 +48,7 @@ Public Module Install
         lines.Add("GFTSERVER=http://127.0.0.1/sam/")
         lines.Add("FINJASERVER=http://127.0.0.1:14350")
         lines.Add("FINJAGATEWAY=http://127.0.0.1:14350")
+        lines.Add("MOSAMBEESERVER=http://127.0.0.1:14360")
         IO.File.WriteAllLines(IO.Path.Combine(folder, "localdata.ini"), lines, Text.Encoding.GetEncoding(1252))
 
         Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Evvevo")

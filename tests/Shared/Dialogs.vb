@@ -9,6 +9,7 @@ Public Class Dialogs
 
     Private ReadOnly steps As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
     Private ReadOnly answers As New Queue(Of DialogResult)
+    Private ReadOnly seen As New Dictionary(Of Form, Date)
     Public ReadOnly Messages As New List(Of String)
     Private WithEvents ticker As New Timer With {.Interval = 100}
 
@@ -32,6 +33,11 @@ Public Class Dialogs
         Return CType(form.Controls.Find(name, True).Single(), T)
     End Function
 
+    ''' <summary>A key pressed in the control, as its KeyDown handlers see it.</summary>
+    Public Shared Sub Press(ByVal control As Control, ByVal key As Keys)
+        control.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {New KeyEventArgs(key)})
+    End Sub
+
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs) Handles ticker.Tick
         For Each form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
             If form.GetType().Name = "MessageBoxForm" Then
@@ -43,6 +49,13 @@ Public Class Dialogs
             If steps.Count > 0 AndAlso form.GetType().Name = steps.Peek().Key Then
                 Dim act = steps.Dequeue().Value
                 form.BeginInvoke(Sub() act(form)) ' after this tick, so that dialogs it opens run their own loops
+                Return
+            End If
+            ' A form no step expects is closed after a while, so that a test fails instead of hanging.
+            If Not seen.ContainsKey(form) Then seen(form) = Date.Now
+            If Date.Now - seen(form) > TimeSpan.FromSeconds(30) Then
+                Messages.Add("unexpected " & form.GetType().Name)
+                form.Close()
                 Return
             End If
         Next

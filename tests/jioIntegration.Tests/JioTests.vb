@@ -34,10 +34,6 @@ Public Class JioTests
                End Sub
     End Function
 
-    Private Shared Sub Press(ByVal control As Control, ByVal key As Keys)
-        control.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {New KeyEventArgs(key)})
-    End Sub
-
     <Fact>
     Public Sub SetupConfiguresTheTerminalAndFetchesTheProfile()
         Dim code As String = JioService.Activate(mid, Tid, "Test Store")
@@ -136,7 +132,7 @@ Public Class JioTests
                                           Dim search = Dialogs.Control(Of TextBox)(form, "searchBox")
                                           search.Focus()
                                           search.Text = rrn
-                                          Press(search, Keys.Enter)
+                                          Dialogs.Press(search, Keys.Enter)
                                           Dim cell = grid.CurrentCell
                                           grid.GetType().GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex)})
                                           form.Close()
