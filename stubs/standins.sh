@@ -2,6 +2,7 @@
 # Starts (or stops) the stand-ins that tries and tests run against, and lays out the product folder:
 #   the SQL Server stand-in on 127.0.0.1:$SQL_PORT (fresh databases in .run/sqldata),
 #   the loyalty (014), Finja (004) and Mosambee (008) service stand-ins on 127.0.0.1:14340, :14350, :14360,
+#   CUPS (cupsd, allowed to print to files), for the printer parts,
 #   the product folder .run/product (stubs/install), registered under HKCU\Software\Evvevo.
 # Usage: stubs/standins.sh start|stop      (after the build; SQL_PORT defaults to 14330)
 set -e
@@ -24,6 +25,12 @@ serve() {
 
 case "$1" in
 start)
+    # CUPS, with queues that may print to files (stubs/bin holds the wmic stand-in for 001).
+    if ! pgrep -x cupsd > /dev/null; then
+        grep -q '^FileDevice Yes' /etc/cups/cups-files.conf || echo 'FileDevice Yes' >> /etc/cups/cups-files.conf
+        cupsd
+        for i in $(seq 50); do lpstat -r > /dev/null 2>&1 && break; sleep 0.1; done
+    fi
     listening $port || rm -rf $run/sqldata
     serve sqlserver $port python3 stubs/sqlserver/tds_server.py $port $run/sqldata
     serve loyalty 14340 python3 stubs/loyalty/loyalty_server.py 14340

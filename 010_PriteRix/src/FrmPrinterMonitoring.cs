@@ -449,6 +449,8 @@ namespace PriteRix {
         }
 
         private void CreateStartUpRegistry() {
+            using (var run = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@"Software\Microsoft\Windows\CurrentVersion\Run"))
+                run.SetValue("PriteRix", Application.ExecutablePath);
         }
     }
 }
