@@ -4,7 +4,7 @@
 set -eo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-export PATH="$PWD/stubs/bin:$PATH"    # the wmic stand-in
+export PATH="$PWD/stubs/wmic:$PATH"    # the wmic stand-in
 make -s -C stubs/native
 dotnet build EnterpriseApplications.slnx -nologo -v q -clp:ErrorsOnly
 trap 'stubs/standins.sh stop' EXIT

@@ -25,7 +25,7 @@ serve() {
 
 case "$1" in
 start)
-    # CUPS, with queues that may print to files (stubs/bin holds the wmic stand-in for 001).
+    # CUPS, with queues that may print to files (stubs/wmic holds the wmic stand-in for 001).
     if ! pgrep -x cupsd > /dev/null; then
         grep -q '^FileDevice Yes' /etc/cups/cups-files.conf || echo 'FileDevice Yes' >> /etc/cups/cups-files.conf
         cupsd

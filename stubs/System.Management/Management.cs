@@ -2,7 +2,7 @@
 // Only what 001 uses: a Win32_Printer query by name, answered from this machine's print system
 // (CUPS, through lpstat and lpoptions), the name matched without regard to case as WMI does.
 // "Print directly to the printer" has no CUPS switch: it is kept per printer in
-// ~/.local/share/wmi-standin/direct, where the wmic stand-in (stubs/bin/wmic) writes it.
+// ~/.local/share/wmi-standin/direct, where the wmic stand-in (stubs/wmic/wmic) writes it.
 using System;
 using System.Collections;
 using System.Collections.Generic;

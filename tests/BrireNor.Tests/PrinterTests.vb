@@ -1,7 +1,7 @@
 Imports BrireNor
 
 ' Against this machine's print system (CUPS), with queues that print to files; WMI, wmic and
-' WScript.Network are the stand-ins under stubs/ (stubs/bin on the PATH).
+' WScript.Network are the stand-ins under stubs/ (stubs/wmic on the PATH).
 Public Class PrinterTests
     Implements IDisposable
 
