@@ -2,7 +2,8 @@
 # Starts (or stops) the stand-ins that tries and tests run against, and lays out the product folder:
 #   the SQL Server stand-in on 127.0.0.1:$SQL_PORT (fresh databases in .run/sqldata),
 #   the loyalty (014), Finja (004) and Mosambee (008) service stand-ins on 127.0.0.1:14340, :14350, :14360,
-#   CUPS (cupsd, allowed to print to files), for the printer parts,
+#   CUPS (cupsd, allowed to print to files), for the printer parts, with the backend stubs/cups/tofile
+#   (device URI tofile:/PATH) for queues whose output is read back,
 #   the product folder .run/product (stubs/install), registered under HKCU\Software\Evvevo.
 # Usage: stubs/standins.sh start|stop      (after the build; SQL_PORT defaults to 14330)
 set -e
@@ -26,6 +27,7 @@ serve() {
 case "$1" in
 start)
     # CUPS, with queues that may print to files (stubs/wmic holds the wmic stand-in for 001).
+    install -m 755 stubs/cups/tofile /usr/lib/cups/backend/tofile
     if ! pgrep -x cupsd > /dev/null; then
         grep -q '^FileDevice Yes' /etc/cups/cups-files.conf || echo 'FileDevice Yes' >> /etc/cups/cups-files.conf
         cupsd

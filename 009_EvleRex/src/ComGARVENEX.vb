@@ -190,7 +190,7 @@ Public Class ComGARVENEX
                 End If
             End If
             If selectPrinter = True Then
-                For prntCntr = 0 To Printers.Count
+                For prntCntr = 0 To Printers.Count - 1
                     If Printers.Item(prntCntr).DeviceName = garvenexPrinter Then
                         vbPrinter = Printers.Item(prntCntr)
                         Exit For
@@ -631,7 +631,7 @@ Public Class ComGARVENEX
                 textCols.fontStrikethru = fontStrikethru
                 textCols.fontUnderLine = fontUnderLine
                 textCols.foreColor = foreColor
-                printIdxs.index = idxInc
+                textCols.Idx = idxInc
                 textCollectionList.Add(textCols)
                 idxInc = idxInc + 1
             ElseIf TempDocType = DocType.Print Then
@@ -666,10 +666,10 @@ Public Class ComGARVENEX
                         vbPrinter.NewPage()
                         runningPageCnt = runningPageCnt + 1
                         ' When the last page of a multi-page job is reached, the printer height is
-                        ' cut to that page's entry in pageList. pageList is zero-based while
-                        ' runningPageCnt counts from 1, hence the -1.
-                        If noofpage = runningPageCnt And noofpage <> 1 Then
-                            vbPrinter.Height = pageList.Item(runningPageCnt - 1).height
+                        ' cut to that page's entry in pageList. runningPageCnt, the pages already
+                        ' fed, is the zero-based index of the current page, as in pageList.
+                        If noofpage = runningPageCnt + 1 And noofpage <> 1 Then
+                            vbPrinter.Height = pageList.Item(runningPageCnt).height
                         End If
                         tmpY = 0
                     End If

@@ -314,4 +314,61 @@ Public Class FrmUniCodeEditer
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The rows of a query on whichever connection the form opened, each as the values of the named columns.
+    ''' </summary>
+    Private Function readRows(ByVal sql As String, ByVal ParamArray names() As String) As List(Of Object())
+        Dim rows As New List(Of Object())
+        If Not cnSqliteRegLong Is Nothing Then
+            Dim rst As New dhSQLite.cRecordset
+            rst.OpenRecordset(sql, cnSqliteRegLong)
+            Do While Not rst.EOF
+                rows.Add(names.Select(Function(n) rst.Fields(n).Value).ToArray())
+                rst.MoveNext()
+            Loop
+        Else
+            Dim rst As New ADODB.Recordset
+            rst.Open(sql, cnRegLong)
+            Do While Not rst.EOF
+                rows.Add(names.Select(Function(n) rst.Fields(n).Value).ToArray())
+                rst.MoveNext()
+            Loop
+        End If
+        Return rows
+    End Function
+
+    ''' <summary>
+    ''' The name of profile RegLongProfileId in ppt_profile_mast.
+    ''' </summary>
+    Private Function setProfileName() As String
+        For Each row In readRows("select profileid, profile_name from ppt_profile_mast", "profileid", "profile_name")
+            If Val(row(0).ToString) = RegLongProfileId Then Return row(1).ToString
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' One row per field of the profile (ppt_profile_fields): column 0 the field's caption, column 1 its
+    ''' regional caption, column 2 fieldautoid and column 3 the caption's language, from ppt_unicode_caption.
+    ''' </summary>
+    Private Sub loadCaption()
+        Dim sql As String = "select f.profileid, f.fieldautoid, f.field_caption, coalesce(u.unicode_col_name, '') as unicode_col_name, "
+        sql = sql & "coalesce(u.unicode_lang_name, '') as unicode_lang_name from ppt_profile_fields f left join ppt_unicode_caption u "
+        sql = sql & "on u.profileid = f.profileid and u.fieldautoid = f.fieldautoid order by f.fieldautoid"
+        With DataGridView1
+            .AllowUserToAddRows = False
+            .Columns.Clear()
+            .Columns.Add("field_caption", "Caption")
+            .Columns.Add("unicode_col_name", "Regional caption")
+            .Columns.Add("fieldautoid", "Field")
+            .Columns.Add("unicode_lang_name", "Language")
+            .Columns(0).ReadOnly = True
+            .Columns(2).ReadOnly = True
+            .Columns(3).ReadOnly = True
+            For Each row In readRows(sql, "profileid", "field_caption", "unicode_col_name", "fieldautoid", "unicode_lang_name")
+                If Val(row(0).ToString) = RegLongProfileId Then .Rows.Add(row(1), row(2), row(3), row(4))
+            Next
+        End With
+    End Sub
+
 End Class

@@ -207,6 +207,11 @@ Public Class FrmViewPrint
         End Try
     End Sub
 
+    Private Sub PicPage_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' A drag pans from here.
+        m_PanStartPoint = New Point(e.X, e.Y)
+    End Sub
+
     Private Sub PicPage_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicPage.MouseMove
         Try
             If e.Button = Windows.Forms.MouseButtons.Left Then
@@ -276,7 +281,7 @@ Public Class FrmViewPrint
             ' It is not waited on, and the preview then closes.
             If garvenexOffLineSystem = 0 Then
                 If System.IO.File.Exists(garvenexDesignPath & "\NewPrePrinting.exe") = True Then
-                    Shell(garvenexDesignPath & "\NewPrePrinting.exe " & garvenexCnString & "," & garvenexProfileId, AppWinStyle.NormalFocus, False)
+                    Shell(IO.Path.Combine(garvenexDesignPath, "NewPrePrinting.exe") & " " & garvenexCnString & "," & garvenexProfileId, AppWinStyle.NormalFocus, False)
                     Me.Close()
                 Else
                     MessageBox.Show("Design file not found.")

@@ -66,7 +66,7 @@ Module ModCommon
     Public Function CreateBitMapImage() As Boolean
         Call timeAnalysisFunction("CreateBitMapImage", "S")
         Try
-            bmap = New Bitmap(PageWidth, PageHeight, System.Drawing.Imaging.PixelFormat.Format64bppArgb)
+            bmap = New Bitmap(PageWidth, PageHeight, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
             grp = Graphics.FromImage(bmap)
             grp.Clear(Color.White)
             grp.PageUnit = GraphicsUnit.Millimeter
@@ -191,11 +191,11 @@ Module ModCommon
                 Else
                     pdfDoc.Pages.Add(New PdfSharp.Pdf.PdfPage()).Orientation = PdfSharp.PageOrientation.Portrait
                 End If
-                pdfDoc.Pages(idx).Width = PdfSharp.Drawing.XUnit.FromMillimeter(PageWidth)
-                pdfDoc.Pages(idx).Height = PdfSharp.Drawing.XUnit.FromMillimeter(PageHeight)
+                pdfDoc.Pages(idx).Width = PdfSharp.Drawing.XUnit.FromMillimeter(PageWidth / pixelSize)
+                pdfDoc.Pages(idx).Height = PdfSharp.Drawing.XUnit.FromMillimeter(PageHeight / pixelSize)
                 Dim xgr As PdfSharp.Drawing.XGraphics = PdfSharp.Drawing.XGraphics.FromPdfPage(pdfDoc.Pages(idx), PdfSharp.Drawing.XGraphicsUnit.Millimeter)
                 Dim tempBmp As Bitmap = New Bitmap(pic.PicBox(idx).Image)
-                tempBmp.Save(garvenexDesignPath & "\PDFDownload\" & garvenexProfileType & "\" & "temp_" & idx & ".Jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                tempBmp.Save(Path.Combine(garvenexDesignPath, "PDFDownload", garvenexProfileType, "temp_" & idx & ".Jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
                 tempBmp.Dispose()
                 Dim ximg As PdfSharp.Drawing.XImage
                 ximg = PdfSharp.Drawing.XImage.FromFile(garvenexDesignPath & "\PDFDownload\" & garvenexProfileType & "\" & "temp_" & idx & ".Jpg")

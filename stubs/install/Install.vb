@@ -4,6 +4,7 @@
 '                                 GFTSERVER (the update server's address), FINJASERVER and
 '                                 FINJAGATEWAY (004's Finja servers), MOSAMBEESERVER (008's), all
 '                                 pointing at the stand-ins on this machine
+'   <folder>\NewPrePrinting.exe  the EasyPrint designer stand-in, which 009's preview starts
 '   <folder>\Binn\payConnect\     TouchKeyboard.exe, 012's dllConfig.ini; Binn\logs for the parts' logs
 '   HKCU\Software\Evvevo          RPOS7PATH, RPOSPATH, DEPATH, NTPATH pointing at the folder
 ' Usage: Install.exe FOLDER [DATA_SOURCE [DBNAME]]   (data source default 127.0.0.1,14330)
@@ -34,6 +35,7 @@ Public Module Install
         For Each file In {"TouchKeyboard.exe", "dllConfig.ini"}
             IO.File.Copy(IO.Path.Combine(here, file), IO.Path.Combine(payConnectFolder, file), True)
         Next
+        IO.File.Copy(IO.Path.Combine(here, "NewPrePrinting.exe"), IO.Path.Combine(folder, "NewPrePrinting.exe"), True)
 
         ' Windows-1252 text, as the installer writes it. (Mono cannot pass the encrypted values,
         ' characters 128-255, through a VB Declare's ByVal String, so the file is written here.)
