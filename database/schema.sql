@@ -97,3 +97,175 @@ create table mosambee_terminal (
     terminal_id varchar(50),
     counter_name varchar(50)
 );
+
+-- 009 regional-language editors (timestamp columns are SQL Server row versions)
+create table med_lang_locid (
+    mll_locale_id nvarchar(20),
+    mll_lang_name nvarchar(100),
+    mll_installed int default 0,
+    mll_default_menu int default 0,
+    mll_default_printing int default 0,
+    mll_font nvarchar(100),
+    mll_keyboard_path nvarchar(260)
+);
+
+create table med_unicode_numbers (
+    mun_reg_language nvarchar(20),
+    mun_number nvarchar(1),
+    mun_unicode_number nvarchar(10)
+);
+
+create table med_item_hdr (
+    mih_item_code int,
+    mih_item_name nvarchar(200),
+    mih_edit_date datetime,
+    ts datetime default getdate(),
+    timestamp timestamp
+);
+
+create table promas (
+    pcode int,
+    name nvarchar(200),
+    CREATEDT datetime default getdate(),
+    timestamp timestamp
+);
+
+create table med_unicode_item_hdr (
+    muih_item_code int,
+    muih_med_item_name nvarchar(200),
+    muih_unicode_item_name nvarchar(400),
+    muih_item_hexa_code nvarchar(max),
+    muih_unicode_language nvarchar(100)
+);
+
+create table rsm_menu_master (
+    rsm_menu_id int,
+    rsm_menu_name nvarchar(100),
+    rsm_menu_sep int default 0
+);
+
+create table rsm_unicode_menu_master (
+    rumm_unicode_identity int identity(1,1) primary key,
+    rumm_unicode_id int,
+    rumm_rsm_menu nvarchar(100),
+    rumm_unicode_menu nvarchar(200),
+    rumm_unicode_8format nvarchar(max),
+    rumm_hexa_code nvarchar(max),
+    rumm_unicode_language nvarchar(100)
+);
+
+create table med_company (
+    mc_id int,
+    mc_name nvarchar(200),
+    timestamp timestamp
+);
+
+create table COMPANYMAST (
+    CMPCODE int,
+    CNAME nvarchar(200),
+    timestamp timestamp
+);
+
+create table med_unicode_company_mast (
+    mucm_company_code int,
+    mucm_company_name nvarchar(200),
+    mucm_reg_company_name nvarchar(400),
+    mucm_hex_value nvarchar(max),
+    mucm_unicode_language nvarchar(100)
+);
+
+create table med_seq_mast (
+    msqm_tran_slno int,
+    msqm_tran_date datetime,
+    msqm_tran_year int,
+    msqm_tran_tag nvarchar(20),
+    msqm_tran_type nvarchar(20),
+    msqm_compid int,
+    msqm_diviid int
+);
+
+create table rsm_employee_master (
+    rem_emp_code int,
+    rem_nativ_lang nvarchar(100)
+);
+
+-- 009 customer master
+create table med_config (
+    mc_screencode int,
+    mc_KeyValue int,
+    mc_Value int
+);
+
+create table Custom_Master_Attributes (
+    Mst_Fk int,
+    col_index int,
+    col_name nvarchar(100),
+    col_caption nvarchar(100),
+    col_listcol nvarchar(100)
+);
+
+create table med_area_code (
+    mac_code int,
+    mac_name nvarchar(100)
+);
+
+create table med_customer_mast (
+    mcm_cust_code int,
+    mcm_cust_name nvarchar(200),
+    mcm_cust_addr1 nvarchar(200),
+    mcm_cust_addr2 nvarchar(200),
+    mcm_cust_addr3 nvarchar(200),
+    mcm_addr3 nvarchar(200),
+    mcm_place nvarchar(100),
+    mcm_area_code int,
+    mcm_created_dt_time datetime default getdate(),
+    mcm_updated_dt_time datetime default getdate(),
+    mcm_add_date datetime default getdate(),
+    mcm_edit_date datetime default getdate()
+);
+
+create table AREA (
+    ACODE int,
+    NAME nvarchar(100),
+    AreaType nvarchar(1)
+);
+
+create table ACMAS (
+    CODE int,
+    NAME nvarchar(200),
+    STREET nvarchar(200),
+    ADS nvarchar(200),
+    PLACE nvarchar(100),
+    AREA int
+);
+
+create table med_unicode_cust_master (
+    mucm_cust_code int,
+    mucm_cust_name nvarchar(400),
+    mucm_cust_addr1 nvarchar(400),
+    mucm_cust_addr2 nvarchar(400),
+    mucm_cust_addr3 nvarchar(400),
+    mucm_cust_area nvarchar(200),
+    mucm_cust_place nvarchar(200)
+);
+
+-- 009 EasyPrint profiles and their regional captions
+create table ppt_profile_mast (
+    profileid int,
+    profile_name nvarchar(100)
+);
+
+create table ppt_profile_fields (
+    profileid int,
+    fieldautoid int,
+    field_caption nvarchar(200)
+);
+
+create table ppt_unicode_caption (
+    profileid int,
+    fieldautoid int,
+    unicode_col_name nvarchar(400),
+    unicode_8format nvarchar(max),
+    hexa_code nvarchar(max),
+    unicode_lang_name nvarchar(100)
+);

@@ -107,21 +107,23 @@ Public Class FrmCustomerMaster
                 .Columns(1).Visible = True
                 DirectCast(Me.dgv_customermaster.Columns(1), DataGridViewTextBoxColumn).MaxInputLength = 300
                 .Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+                ' The hidden columns are made as narrow as a column may be: .NET takes a width of 0 as
+                ' the minimum, Mono refuses it.
                 .Columns(2).Name = "MasterFieldName"
                 .Columns(2).Visible = False
-                .Columns(2).Width = 0
+                .Columns(2).Width = .Columns(2).MinimumWidth
                 .Columns(2).ReadOnly = True
                 .Columns(3).Name = "UnicodeFieldName"
                 .Columns(3).Visible = False
-                .Columns(3).Width = 0
+                .Columns(3).Width = .Columns(3).MinimumWidth
                 .Columns(3).ReadOnly = True
                 .Columns(4).Name = "UnicodeOldValue"
                 .Columns(4).Visible = False
-                .Columns(4).Width = 0
+                .Columns(4).Width = .Columns(4).MinimumWidth
                 .Columns(4).ReadOnly = True
                 .Columns(5).Name = "Mandatory"
                 .Columns(5).Visible = False
-                .Columns(5).Width = 0
+                .Columns(5).Width = .Columns(5).MinimumWidth
                 .Columns(5).ReadOnly = True
             End With
             Dim caption As String
@@ -637,7 +639,7 @@ Public Class FrmCustomerMaster
             For Each il As InputLanguage In InputLanguage.InstalledInputLanguages
                 ' The first item was created before the loop and is reused while its Text is still
                 ' empty. Every later language adds a slot.
-                If Not temp_Obj_FontNameToolStripMenuItem(intI).Text.Equals("") Then
+                If temp_Obj_FontNameToolStripMenuItem(intI).Text <> "" Then
                     ReDim Preserve temp_Obj_FontNameToolStripMenuItem(temp_Obj_FontNameToolStripMenuItem.Length)
                     intI += 1
                     temp_Obj_FontNameToolStripMenuItem(intI) = New System.Windows.Forms.ToolStripMenuItem()
@@ -828,15 +830,15 @@ Public Class FrmCustomerMaster
     End Sub
 
     'Focus the change for all the button from save to clear
-    Private Sub butSave_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub butSave_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles butSave.KeyDown
         If e.KeyCode = Keys.Tab Then butClear.Focus()
     End Sub
 
-    Private Sub butClear_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub butClear_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles butClear.KeyDown
         If e.KeyCode = Keys.Tab Then butClose.Focus()
     End Sub
 
-    Private Sub butClose_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub butClose_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles butClose.KeyDown
         If e.KeyCode = Keys.Tab Then txtSearch.Focus()
     End Sub
 

@@ -96,7 +96,7 @@ Friend Class FrmEditor
             For Each lang As InputLanguage In InputLanguage.InstalledInputLanguages
                 ' Slot 0 is created before the loop with empty text, so the first language fills
                 ' it. The array grows by one only for each later language.
-                If Not temp_Obj_FontNameToolStripMenuItem(intFontCount).Text.Equals("") Then
+                If temp_Obj_FontNameToolStripMenuItem(intFontCount).Text <> "" Then
                     ReDim Preserve temp_Obj_FontNameToolStripMenuItem(temp_Obj_FontNameToolStripMenuItem.Length)
                     intFontCount += 1
                     temp_Obj_FontNameToolStripMenuItem(intFontCount) = New ToolStripMenuItem
@@ -409,7 +409,7 @@ Friend Class FrmEditor
 
             chkRemoveUnicodeConfiguration = New CheckBox
             With chkRemoveUnicodeConfiguration
-                Dock = DockStyle.Right
+                .Dock = DockStyle.Right
                 .Font = New Font("Microsoft Sans Serif", 11, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
                 .Location = New System.Drawing.Point(700, 0)
                 .Name = "chkRemoveUnicodeConfiguration"

@@ -1,5 +1,6 @@
 ' Stand-in for the dhSQLite COM wrapper (not part of the suite, no COM here): only what 009 calls,
-' over Microsoft.Data.Sqlite and this machine's SQLite library.
+' over Microsoft.Data.Sqlite and this machine's SQLite library. Unicode literals N'...' are taken as
+' '...', as 009 sends them.
 
 Public Class cConnection
     Friend db As SqliteConnection
@@ -14,9 +15,22 @@ Public Class cConnection
         Return True
     End Function
 
+    ''' <summary>The statement with N'...' literals as SQLite's '...'.</summary>
+    Friend Shared Function Plain(ByVal sql As String) As String
+        Dim text As New Text.StringBuilder
+        Dim quoted = False
+        For i = 0 To sql.Length - 1
+            If sql(i) = "'"c Then quoted = Not quoted
+            If Not quoted AndAlso (sql(i) = "N"c Or sql(i) = "n"c) AndAlso i + 1 < sql.Length AndAlso sql(i + 1) = "'"c AndAlso
+               (i = 0 OrElse Not Char.IsLetterOrDigit(sql(i - 1))) Then Continue For
+            text.Append(sql(i))
+        Next
+        Return text.ToString()
+    End Function
+
     Public Sub Execute(ByVal sql As String)
         Using cmd = db.CreateCommand()
-            cmd.CommandText = sql
+            cmd.CommandText = Plain(sql)
             cmd.ExecuteNonQuery()
         End Using
     End Sub
@@ -36,7 +50,7 @@ Public Class cRecordset
         rows.Clear()
         position = 0
         Using cmd = connection.db.CreateCommand()
-            cmd.CommandText = sql
+            cmd.CommandText = cConnection.Plain(sql)
             Using reader = cmd.ExecuteReader()
                 While reader.Read()
                     Dim row As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)

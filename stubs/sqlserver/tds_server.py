@@ -26,16 +26,22 @@ SCHEMA = os.path.join(HERE, '..', '..', 'database', 'schema.sql')
 # ---------------------------------------------------------------- T-SQL to SQLite
 
 def split_statements(sql):
-    """Splits a batch on semicolons outside quotes and brackets."""
+    """Splits a batch on semicolons outside quotes, brackets and -- comments."""
     parts, cur, quote = [], [], None
-    for ch in sql:
-        if quote:
+    for i, ch in enumerate(sql):
+        if quote == '\n':
+            if ch == '\n':
+                quote = None
+                cur.append(ch)
+        elif quote:
             cur.append(ch)
             if ch == quote:
                 quote = None
         elif ch in "'\"[":
             quote = ']' if ch == '[' else ch
             cur.append(ch)
+        elif sql.startswith('--', i):
+            quote = '\n'
         elif ch == ';':
             parts.append(''.join(cur))
             cur = []
@@ -73,13 +79,17 @@ TYPE_WORDS = r'(?:n?varchar|n?char|int|bigint|smallint|tinyint|bit|float|real|da
 
 def translate(sql):
     """The T-SQL constructs the parts send, in SQLite's words. Text in quotes stays as it is."""
+    # + next to a string is T-SQL's concatenation, SQLite's ||.
+    def code(part, after_literal):
+        part = translate_code(part)
+        return re.sub(r'^\s*\+', ' ||', part) if after_literal else part
     out, pos = [], 0
     for m in re.finditer(r"N?'(?:[^']|'')*'", sql):
-        out.append(translate_code(sql[pos:m.start()]))
+        out.append(re.sub(r'\+\s*$', '|| ', code(sql[pos:m.start()], pos)))
         lit = m.group(0)
         out.append(lit[1:] if lit[0] in 'Nn' else lit)
         pos = m.end()
-    out.append(translate_code(sql[pos:]))
+    out.append(code(sql[pos:], pos))
     return move_top_to_limit(''.join(out))
 
 
@@ -99,8 +109,22 @@ def translate_create(sql):
     sql = re.sub(r'\b(int|bigint)\s+identity\s*(\(\s*\d+\s*,\s*\d+\s*\))?(\s+primary\s+key)?',
                  'INTEGER PRIMARY KEY AUTOINCREMENT', sql, flags=re.I)
     sql = re.sub(r'\(\s*max\s*\)', '', sql, flags=re.I)
+    sql = re.sub(r'([(,]\s*\w+\s+)(?:timestamp|rowversion)\b', r'\1bigint', sql, flags=re.I)
     sql = re.sub(r'\b(n?varchar|n?char|n?text)\s*(\(\s*\d+\s*\))?', r'\1\2 COLLATE NOCASE', sql, flags=re.I)
     return re.sub(r'\bgetdate\s*\(\s*\)', "(datetime('now','localtime'))", sql, flags=re.I)
+
+
+def row_version_triggers(sql):
+    """SQL Server gives a timestamp (rowversion) column a new, larger number on every insert and
+    update; here triggers do, and the column is a bigint."""
+    table = re.match(r'\s*create\s+table\s+(\w+)', sql, re.I)
+    out = []
+    for col in re.findall(r'[(,]\s*(\w+)\s+(?:timestamp|rowversion)\b', sql, re.I):
+        bump = ('begin update {t} set {c} = (select coalesce(max({c}), 0) + 1 from {t}) where rowid = new.rowid; end'
+                .format(t=table.group(1), c=col))
+        out.append('create trigger {t}_{c}_ins after insert on {t} {b}'.format(t=table.group(1), c=col, b=bump))
+        out.append('create trigger {t}_{c}_upd after update on {t} {b}'.format(t=table.group(1), c=col, b=bump))
+    return out
 
 
 def as_datetime(v):
@@ -123,7 +147,7 @@ def tsql_convert(typ, value, style=None):
         d = as_datetime(value) if style is not None else None
         if d is not None:
             fmt = {101: '%m/%d/%Y', 103: '%d/%m/%Y', 105: '%d-%m-%Y', 108: '%H:%M:%S', 112: '%Y%m%d',
-                   120: '%Y-%m-%d %H:%M:%S', 121: '%Y-%m-%d %H:%M:%S.%f'}.get(int(style), '%Y-%m-%d %H:%M:%S')
+                   114: '%H:%M:%S:%f', 120: '%Y-%m-%d %H:%M:%S', 121: '%Y-%m-%d %H:%M:%S.%f'}.get(int(style), '%Y-%m-%d %H:%M:%S')
             text = d.strftime(fmt)
         else:
             text = str(value)
@@ -174,6 +198,8 @@ class Catalogs:
                 with open(SCHEMA, encoding='utf-8') as f:
                     for stmt in split_statements(re.sub(r'--[^\n]*', '', f.read())):
                         db.execute(translate_create(stmt))
+                        for trigger in row_version_triggers(stmt):
+                            db.execute(trigger)
                 db.execute("create view sys_tables as select name collate nocase as name from sqlite_master where type = 'table'")
                 db.commit()
                 db.close()
