@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts (or stops) the stand-ins that tries and tests run against, and lays out the product folder:
-#   the SQL Server stand-in on 127.0.0.1:$SQL_PORT (fresh databases in .run/sqldata),
+#   the SQL Server stand-in on 127.0.0.1:$SQL_PORT and, as this machine's default instance, :1433
+#   (fresh databases in .run/sqldata),
 #   the loyalty (014), Finja (004) and Mosambee (008) service stand-ins on 127.0.0.1:14340, :14350, :14360,
 #   CUPS (cupsd, allowed to print to files), for the printer parts, with the backend stubs/cups/tofile
 #   (device URI tofile:/PATH) for queues whose output is read back,
@@ -34,7 +35,7 @@ start)
         for i in $(seq 50); do lpstat -r > /dev/null 2>&1 && break; sleep 0.1; done
     fi
     listening $port || rm -rf $run/sqldata
-    serve sqlserver $port python3 stubs/sqlserver/tds_server.py $port $run/sqldata
+    serve sqlserver $port python3 stubs/sqlserver/tds_server.py $port,1433 $run/sqldata
     serve loyalty 14340 python3 stubs/loyalty/loyalty_server.py 14340
     serve finja 14350 python3 stubs/finja/finja_server.py 14350
     serve mosambee 14360 python3 stubs/mosambee/mosambee_server.py 14360

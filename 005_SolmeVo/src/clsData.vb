@@ -26,6 +26,7 @@ Public Class clsData
     Dim DB_LIB As RayADO = Nothing
 
     Dim ConString As String
+    Dim PrintConnection As String
 
     ''' <summary>
     ''' Must run before any other data call, since DB_LIB is Nothing until then.

@@ -1,6 +1,7 @@
 ' Stand-in for the POS installer (not part of the suite): lays out a product folder for tries and
 ' tests, as the installer would, with the suite's own encryption (fnencrypt):
-'   <folder>\localdata.ini        [LOCAL] DBNAME, the encrypted SQL login and data source, RPOSPATH,
+'   <folder>\localdata.ini        [LOCAL] DBNAME, the encrypted SQL login, data source and MainDB and
+'                                 AccountsDB (005's databases), RPOSPATH,
 '                                 GFTSERVER (the update server's address), FINJASERVER and
 '                                 FINJAGATEWAY (004's Finja servers), MOSAMBEESERVER (008's), all
 '                                 pointing at the stand-ins on this machine
@@ -41,7 +42,7 @@ Public Module Install
         ' characters 128-255, through a VB Declare's ByVal String, so the file is written here.)
         Dim encrypted As New Dictionary(Of String, String) From {
             {"username", "sa"}, {"pwassword", "sa"}, {"datasourcename", dataSource}, {"sqltype", "sqlserver"},
-            {"instype", "server"}, {"clientdatasourcename", dataSource}}
+            {"instype", "server"}, {"clientdatasourcename", dataSource}, {"MainDB", dbName}, {"AccountsDB", dbName}}
         Dim lines As New List(Of String) From {"[LOCAL]", "DBNAME=" & dbName}
         For Each entry In encrypted
             lines.Add(entry.Key & "=" & fnencrypt(entry.Value, "lambent"))

@@ -8,7 +8,7 @@ transaction requests, and the SQL Server Browser's UDP 1434 instance lookup, so 
 source such as .\\gft reaches it. Any SQL login is accepted. The T-SQL the parts send is
 translated only as far as they use it (see translate()).
 
-    python3 stubs/sqlserver/tds_server.py PORT [DATA_FOLDER]
+    python3 stubs/sqlserver/tds_server.py PORT[,PORT...] [DATA_FOLDER]
 """
 import datetime
 import os
@@ -616,22 +616,28 @@ def browser(port):
         udp.sendto(b'\x05' + struct.pack('<H', len(text)) + text, addr)
 
 
-def main():
-    port = int(sys.argv[1])
-    folder = sys.argv[2] if len(sys.argv) > 2 else os.path.join(HERE, 'data')
-    catalogs = Catalogs(folder)
-    try:
-        threading.Thread(target=browser, args=(port,), daemon=True).start()
-    except OSError:
-        pass
-    server = socket.socket()
-    server.setsockopt(socket.SOL_SOCKET, socket.SO_REUSEADDR, 1)
-    server.bind(('127.0.0.1', port))
-    server.listen(20)
-    print('SQL Server stand-in on 127.0.0.1:%d, data in %s' % (port, folder), flush=True)
+def serve(server, catalogs):
     while True:
         sock, _ = server.accept()
         threading.Thread(target=Session(sock, catalogs).run, daemon=True).start()
+
+
+def main():
+    ports = [int(p) for p in sys.argv[1].split(',')]
+    folder = sys.argv[2] if len(sys.argv) > 2 else os.path.join(HERE, 'data')
+    catalogs = Catalogs(folder)
+    try:
+        threading.Thread(target=browser, args=(ports[0],), daemon=True).start()
+    except OSError:
+        pass
+    for port in ports:
+        server = socket.socket()
+        server.setsockopt(socket.SOL_SOCKET, socket.SO_REUSEADDR, 1)
+        server.bind(('127.0.0.1', port))
+        server.listen(20)
+        threading.Thread(target=serve, args=(server, catalogs), daemon=True).start()
+    print('SQL Server stand-in on 127.0.0.1:%s, data in %s' % (sys.argv[1], folder), flush=True)
+    threading.Event().wait()
 
 
 if __name__ == '__main__':
