@@ -269,3 +269,10 @@ create table ppt_unicode_caption (
     hexa_code nvarchar(max),
     unicode_lang_name nvarchar(100)
 );
+
+-- 007 margin setting: one margin per item group
+create table med_margin_setting (
+    mms_group_code int,
+    mms_group_name nvarchar(100),
+    mms_margin decimal(9,2)
+);

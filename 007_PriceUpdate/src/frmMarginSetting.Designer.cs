@@ -242,5 +242,151 @@ namespace PriceUpdate
 			//This call is required by the Windows Form Designer.
 			InitializeComponent();
 		}
+
+		//Required by the Windows Form Designer
+		[System.Diagnostics.DebuggerStepThrough()]
+		private void InitializeComponent()
+		{
+			this.components = new System.ComponentModel.Container();
+			this.UltraPanel1 = new Infragistics.Win.Misc.UltraPanel();
+			this.lblenter = new Infragistics.Win.Misc.UltraLabel();
+			this.cmbenter = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
+			this.UltraLabel1 = new Infragistics.Win.Misc.UltraLabel();
+			this.Num_EditiorComp = new Infragistics.Win.UltraWinEditors.UltraNumericEditor();
+			this.lblfnd = new Infragistics.Win.Misc.UltraLabel();
+			this.lblrep = new Infragistics.Win.Misc.UltraLabel();
+			this.lblsplpaste = new Infragistics.Win.Misc.UltraLabel();
+			this.UltraPanel2 = new Infragistics.Win.Misc.UltraPanel();
+			this.grditems = new Infragistics.Win.UltraWinGrid.UltraGrid();
+			this.lblloadmsg = new System.Windows.Forms.Label();
+			this.ProgBar = new Infragistics.Win.UltraWinProgressBar.UltraProgressBar();
+			this.UltraPanel5 = new Infragistics.Win.Misc.UltraPanel();
+			this.UltraLabel2 = new Infragistics.Win.Misc.UltraLabel();
+			this.lblRowNo = new Infragistics.Win.Misc.UltraLabel();
+			this.UltraLabel3 = new Infragistics.Win.Misc.UltraLabel();
+			this.lblCellCnt = new Infragistics.Win.Misc.UltraLabel();
+			this.UltraLabel4 = new Infragistics.Win.Misc.UltraLabel();
+			this.lblcv = new Infragistics.Win.Misc.UltraLabel();
+			this.UltraPanel3 = new Infragistics.Win.Misc.UltraPanel();
+			this.UltraPanel4 = new Infragistics.Win.Misc.UltraPanel();
+			this.btnModifed = new Infragistics.Win.Misc.UltraButton();
+			this.btnClear = new Infragistics.Win.Misc.UltraButton();
+			this.btnUpdate = new Infragistics.Win.Misc.UltraButton();
+			this.btnexit = new Infragistics.Win.Misc.UltraButton();
+			this.SuspendLayout();
+			//
+			//UltraPanel1: how Enter moves, the value for find, replace and the numeric editor
+			//
+			this.UltraPanel1.Dock = System.Windows.Forms.DockStyle.Top;
+			this.UltraPanel1.Size = new System.Drawing.Size(800, 36);
+			this.UltraPanel1.ClientArea.Controls.AddRange(new System.Windows.Forms.Control[] { this.lblenter, this.cmbenter, this.UltraLabel1, this.Num_EditiorComp, this.lblfnd, this.lblrep, this.lblsplpaste });
+			this.lblenter.Location = new System.Drawing.Point(8, 9);
+			this.lblenter.Size = new System.Drawing.Size(90, 20);
+			this.lblenter.Text = "Enter moves to";
+			this.cmbenter.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			this.cmbenter.Items.AddRange(new object[] { "Next row", "Next column" });
+			this.cmbenter.Location = new System.Drawing.Point(100, 6);
+			this.cmbenter.Name = "cmbenter";
+			this.cmbenter.Size = new System.Drawing.Size(110, 22);
+			this.UltraLabel1.Location = new System.Drawing.Point(225, 9);
+			this.UltraLabel1.Size = new System.Drawing.Size(40, 20);
+			this.UltraLabel1.Text = "Value";
+			this.Num_EditiorComp.DecimalPlaces = 2;
+			this.Num_EditiorComp.Maximum = new decimal(new int[] { 99999, 0, 0, 131072 });
+			this.Num_EditiorComp.Location = new System.Drawing.Point(265, 6);
+			this.Num_EditiorComp.Name = "Num_EditiorComp";
+			this.Num_EditiorComp.Size = new System.Drawing.Size(80, 22);
+			this.lblfnd.Cursor = System.Windows.Forms.Cursors.Hand;
+			this.lblfnd.Location = new System.Drawing.Point(360, 9);
+			this.lblfnd.Name = "lblfnd";
+			this.lblfnd.Size = new System.Drawing.Size(130, 20);
+			this.lblfnd.Text = "Find [Ctrl+F]";
+			this.lblrep.Cursor = System.Windows.Forms.Cursors.Hand;
+			this.lblrep.Location = new System.Drawing.Point(495, 9);
+			this.lblrep.Name = "lblrep";
+			this.lblrep.Size = new System.Drawing.Size(140, 20);
+			this.lblrep.Text = "Replace [Ctrl+H]";
+			this.lblsplpaste.Location = new System.Drawing.Point(640, 9);
+			this.lblsplpaste.Name = "lblsplpaste";
+			this.lblsplpaste.Size = new System.Drawing.Size(150, 20);
+			this.lblsplpaste.Text = "Paste [Ctrl+V]";
+			//
+			//UltraPanel2: the grid of margins, with the load progress and the message line below it
+			//
+			this.UltraPanel2.Dock = System.Windows.Forms.DockStyle.Fill;
+			this.UltraPanel2.ClientArea.Controls.AddRange(new System.Windows.Forms.Control[] { this.lblloadmsg, this.ProgBar, this.grditems });
+			this.grditems.AllowUserToAddRows = false;
+			this.grditems.AllowUserToDeleteRows = false;
+			this.grditems.Dock = System.Windows.Forms.DockStyle.Fill;
+			this.grditems.Name = "grditems";
+			this.lblloadmsg.Dock = System.Windows.Forms.DockStyle.Bottom;
+			this.lblloadmsg.Name = "lblloadmsg";
+			this.lblloadmsg.Size = new System.Drawing.Size(800, 20);
+			this.ProgBar.Dock = System.Windows.Forms.DockStyle.Bottom;
+			this.ProgBar.Name = "ProgBar";
+			this.ProgBar.Size = new System.Drawing.Size(800, 16);
+			//
+			//UltraPanel5: row, selected cells and copied value
+			//
+			this.UltraPanel5.Dock = System.Windows.Forms.DockStyle.Bottom;
+			this.UltraPanel5.Size = new System.Drawing.Size(800, 26);
+			this.UltraPanel5.ClientArea.Controls.AddRange(new System.Windows.Forms.Control[] { this.UltraLabel2, this.lblRowNo, this.UltraLabel3, this.lblCellCnt, this.UltraLabel4, this.lblcv });
+			this.UltraLabel2.Location = new System.Drawing.Point(8, 5);
+			this.UltraLabel2.Size = new System.Drawing.Size(35, 18);
+			this.UltraLabel2.Text = "Row";
+			this.lblRowNo.Location = new System.Drawing.Point(45, 5);
+			this.lblRowNo.Name = "lblRowNo";
+			this.lblRowNo.Size = new System.Drawing.Size(90, 18);
+			this.UltraLabel3.Location = new System.Drawing.Point(150, 5);
+			this.UltraLabel3.Size = new System.Drawing.Size(40, 18);
+			this.UltraLabel3.Text = "Cells";
+			this.lblCellCnt.Location = new System.Drawing.Point(192, 5);
+			this.lblCellCnt.Name = "lblCellCnt";
+			this.lblCellCnt.Size = new System.Drawing.Size(60, 18);
+			this.UltraLabel4.Location = new System.Drawing.Point(265, 5);
+			this.UltraLabel4.Size = new System.Drawing.Size(50, 18);
+			this.UltraLabel4.Text = "Copied";
+			this.lblcv.Location = new System.Drawing.Point(318, 5);
+			this.lblcv.Name = "lblcv";
+			this.lblcv.Size = new System.Drawing.Size(80, 18);
+			//
+			//UltraPanel3 and UltraPanel4: the buttons
+			//
+			this.UltraPanel3.Dock = System.Windows.Forms.DockStyle.Bottom;
+			this.UltraPanel3.Size = new System.Drawing.Size(800, 40);
+			this.UltraPanel3.ClientArea.Controls.Add(this.UltraPanel4);
+			this.UltraPanel4.Dock = System.Windows.Forms.DockStyle.Right;
+			this.UltraPanel4.Size = new System.Drawing.Size(440, 40);
+			this.UltraPanel4.ClientArea.Controls.AddRange(new System.Windows.Forms.Control[] { this.btnModifed, this.btnClear, this.btnUpdate, this.btnexit });
+			this.btnModifed.Location = new System.Drawing.Point(5, 5);
+			this.btnModifed.Name = "btnModifed";
+			this.btnModifed.Size = new System.Drawing.Size(100, 30);
+			this.btnModifed.Text = "&Modified";
+			this.btnClear.Location = new System.Drawing.Point(113, 5);
+			this.btnClear.Name = "btnClear";
+			this.btnClear.Size = new System.Drawing.Size(100, 30);
+			this.btnClear.Text = "&Clear [F7]";
+			this.btnUpdate.Location = new System.Drawing.Point(221, 5);
+			this.btnUpdate.Name = "btnUpdate";
+			this.btnUpdate.Size = new System.Drawing.Size(100, 30);
+			this.btnUpdate.Text = "&Update [F6]";
+			this.btnexit.Location = new System.Drawing.Point(329, 5);
+			this.btnexit.Name = "btnexit";
+			this.btnexit.Size = new System.Drawing.Size(100, 30);
+			this.btnexit.Text = "E&xit [Esc]";
+			//
+			//frmMarginSetting
+			//
+			this.ClientSize = new System.Drawing.Size(800, 560);
+			this.Controls.Add(this.UltraPanel2);
+			this.Controls.Add(this.UltraPanel5);
+			this.Controls.Add(this.UltraPanel3);
+			this.Controls.Add(this.UltraPanel1);
+			this.KeyPreview = true;
+			this.Name = "frmMarginSetting";
+			this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+			this.Text = "Margin Setting";
+			this.ResumeLayout(false);
+		}
 	}
 }
