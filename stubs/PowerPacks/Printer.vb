@@ -48,8 +48,9 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
     End Class
 
     Public Class Printer
-        ''' <summary>Each page's height in twips and its drawing.</summary>
+        ''' <summary>Each page's height in twips (0: the printer's) and its drawing.</summary>
         Private ReadOnly pages As New List(Of KeyValuePair(Of Integer(), List(Of Action(Of Graphics))))
+        ''' <summary>0 until the height is read from the printer or set.</summary>
         Private paperHeight As Integer
 
         Public ReadOnly Property DeviceName As String
@@ -71,8 +72,6 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
 
         Friend Sub New(ByVal name As String)
             DeviceName = name
-            Dim settings As New PrinterSettings With {.PrinterName = name}
-            paperHeight = CInt(settings.DefaultPageSettings.PaperSize.Height * 14.4)
             KillDoc()
         End Sub
 
@@ -85,6 +84,7 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
         ''' <summary>Page height in twips; setting it sets the paper length from the current page on.</summary>
         Public Property Height As Integer
             Get
+                If paperHeight = 0 Then paperHeight = CInt(New PrinterSettings With {.PrinterName = DeviceName}.DefaultPageSettings.PaperSize.Height * 14.4)
                 Return paperHeight
             End Get
             Set(ByVal value As Integer)
@@ -193,7 +193,9 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
                 doc.DocumentName = DeviceName
                 Dim width = doc.DefaultPageSettings.PaperSize.Width
                 doc.PrintController = New StandardPrintController()
-                AddHandler doc.QueryPageSettings, Sub(sender, e) e.PageSettings.PaperSize = New PaperSize("Custom", width, CInt(done(index).Key(0) / 14.4))
+                AddHandler doc.QueryPageSettings, Sub(sender, e)
+                                                      If done(index).Key(0) <> 0 Then e.PageSettings.PaperSize = New PaperSize("Custom", width, CInt(done(index).Key(0) / 14.4))
+                                                  End Sub
                 AddHandler doc.PrintPage, Sub(sender, e)
                                               e.Graphics.PageUnit = GraphicsUnit.Point
                                               For Each op In done(index).Value
