@@ -167,13 +167,16 @@ namespace PriceUpdate
             Col2Focus = cmbenter.Text;
         }
 
+        private System.Collections.Generic.List<DataGridViewRow> RowsWithFindVal() =>
+            grditems.Rows.Cast<DataGridViewRow>().Where(row => Margin(row) == FindVal).ToList();
+
         /// <summary>Selects the margins equal to the editor's value.</summary>
         private void lblfnd_Click(object sender, EventArgs e)
         {
             FindVal = Num_EditiorComp.Value;
             FindStr = FindVal.ToString("0.00");
             grditems.ClearSelection();
-            var found = grditems.Rows.Cast<DataGridViewRow>().Where(row => Margin(row) == FindVal).ToList();
+            var found = RowsWithFindVal();
             found.ForEach(row => row.Cells[MarginColumn].Selected = true);
             lblfnd.Text = "Find " + FindStr + ": " + found.Count;
             ShowPosition();
@@ -184,7 +187,7 @@ namespace PriceUpdate
         {
             ReplaceVal = Num_EditiorComp.Value;
             Repstr = ReplaceVal.ToString("0.00");
-            var found = grditems.Rows.Cast<DataGridViewRow>().Where(row => Margin(row) == FindVal).ToList();
+            var found = RowsWithFindVal();
             found.ForEach(row => row.Cells[MarginColumn].Value = ReplaceVal);
             lblrep.Text = "Replace " + FindStr + " by " + Repstr + ": " + found.Count;
         }

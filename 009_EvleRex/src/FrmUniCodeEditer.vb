@@ -319,21 +319,18 @@ Public Class FrmUniCodeEditer
     ''' </summary>
     Private Function readRows(ByVal sql As String, ByVal ParamArray names() As String) As List(Of Object())
         Dim rows As New List(Of Object())
+        Dim rst As Object
         If Not cnSqliteRegLong Is Nothing Then
-            Dim rst As New dhSQLite.cRecordset
+            rst = New dhSQLite.cRecordset
             rst.OpenRecordset(sql, cnSqliteRegLong)
-            Do While Not rst.EOF
-                rows.Add(names.Select(Function(n) rst.Fields(n).Value).ToArray())
-                rst.MoveNext()
-            Loop
         Else
-            Dim rst As New ADODB.Recordset
+            rst = New ADODB.Recordset
             rst.Open(sql, cnRegLong)
-            Do While Not rst.EOF
-                rows.Add(names.Select(Function(n) rst.Fields(n).Value).ToArray())
-                rst.MoveNext()
-            Loop
         End If
+        Do While Not rst.EOF
+            rows.Add(names.Select(Function(n) rst.Fields(n).Value).ToArray())
+            rst.MoveNext()
+        Loop
         Return rows
     End Function
 
