@@ -8,10 +8,6 @@ Public Class PrinterTests
     Private ReadOnly queue As String = "Pos" & Guid.NewGuid().ToString("N").Substring(0, 6)
     Private ReadOnly status As New ClsPrinterStatus()
 
-    Private Shared Sub Cups(ByVal program As String, ByVal arguments As String)
-        Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False}).WaitForExit()
-    End Sub
-
     Public Sub New()
         Cups("lpadmin", "-p " & queue & " -E -v file:///tmp/" & queue & ".prn -D Receipts")
     End Sub

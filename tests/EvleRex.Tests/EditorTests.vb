@@ -96,33 +96,4 @@ Public Class EditorTests
         Assert.Equal({"Code=4408", "Name=Ravi Kumar", "Place=Madurai", "Area=Central"}, shown)
         Assert.Equal("ரவி", Sql(catalog, "select mucm_cust_name from med_unicode_cust_master where mucm_cust_code = 4408"))
     End Sub
-
-    <Fact>
-    Public Sub RegionalNumeralsReplaceTheDigitsOfAPrintedLine()
-        Dim queue = "Num" & Guid.NewGuid().ToString("N").Substring(0, 6)
-        Process.Start("lpadmin", "-p " & queue & " -E -v tofile:/tmp/" & queue & ".prn").WaitForExit()
-        Process.Start("lpoptions", "-d " & queue).WaitForExit()
-        Try
-            Sql(catalog, "update med_lang_locid set mll_default_menu = 1, mll_default_printing = 1; insert into med_unicode_numbers values ('ta-IN', '1', 'X'), ('ta-IN', '2', 'Y'), ('ta-IN', '5', 'Z')")
-            doc.connectionEstablish(StandIn.DataSource, catalog, "sa")
-            doc.connectCn("", IO.Path.GetTempPath())
-            doc.PDotmatrixEnabled = 0
-            Assert.True(doc.setPrintName(queue))
-            doc.setPaperSize("1", 7, "BILL", "Bill", ComGARVENEX.DocType.Print, 80, 100, 0, 1, 0, 0)
-            doc.WriteText_Regional_Language_Field("1525", "DejaVu Sans", 12, "0", 5, 5, 0, 0, 0, 0, "RPOS7")
-            doc.endDoc()
-            Dim job = ""
-            For i = 1 To 50
-                Threading.Thread.Sleep(200)
-                If IO.File.Exists("/tmp/" & queue & ".prn") Then job = IO.File.ReadAllText("/tmp/" & queue & ".prn")
-                If job.Contains("%%EOF") Then Exit For
-            Next
-            ' The text operator holds the glyphs between kerning numbers: [(XZ)-5(Y)-14(Z)]TJ.
-            Dim line = Text.RegularExpressions.Regex.Match(job, "\[(.*)\]TJ").Groups(1).Value
-            Dim shown = Text.RegularExpressions.Regex.Replace(line, "\)-?[\d.]*\(|^\(|\)$", "")
-            Assert.Equal("XZYZ", shown)
-        Finally
-            Process.Start("lpadmin", "-x " & queue).WaitForExit()
-        End Try
-    End Sub
 End Class

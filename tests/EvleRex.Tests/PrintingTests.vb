@@ -12,10 +12,6 @@ Public Class PrintingTests
     Private ReadOnly designPath As String = IO.Path.Combine(IO.Path.GetTempPath(), queue)
     Private ReadOnly doc As New ComGARVENEX()
 
-    Private Shared Sub Cups(ByVal program As String, ByVal arguments As String)
-        Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False}).WaitForExit()
-    End Sub
-
     Public Sub New()
         Cups("lpadmin", "-p " & queue & " -E -v tofile:" & output)
         Cups("lpoptions", "-d " & queue) ' Mono's printing needs a default printer that exists
@@ -123,5 +119,19 @@ Public Class PrintingTests
             Assert.Equal({"Printer not found: NoSuchPrinter"}, driver.Messages)
         End Using
         Assert.Equal("FrmDownloadWindow", shown)
+    End Sub
+
+    <Fact>
+    Public Sub RegionalNumeralsReplaceTheDigitsOfAPrintedLine()
+        Dim catalog = "num" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Sql(catalog, "insert into med_lang_locid (mll_locale_id, mll_lang_name, mll_default_menu, mll_default_printing) values ('ta-IN', 'Tamil', 1, 1); insert into med_unicode_numbers values ('ta-IN', '1', 'X'), ('ta-IN', '2', 'Y'), ('ta-IN', '5', 'Z')")
+        doc.connectionEstablish(StandIn.DataSource, catalog, "sa")
+        Assert.True(doc.setPrintName(queue))
+        doc.setPaperSize("1", 7, "BILL", "Bill", ComGARVENEX.DocType.Print, 80, 100, 0, 1, 0, 0)
+        doc.WriteText_Regional_Language_Field("1525", "DejaVu Sans", 12, "0", 5, 5, 0, 0, 0, 0, "RPOS7")
+        doc.endDoc()
+        ' The text operator holds the glyphs between kerning numbers: [(XZ)-5(Y)-14(Z)]TJ.
+        Dim line = Regex.Match(Printed(), "\[(.*)\]TJ").Groups(1).Value
+        Assert.Equal("XZYZ", Regex.Replace(line, "\)-?[\d.]*\(|^\(|\)$", ""))
     End Sub
 End Class

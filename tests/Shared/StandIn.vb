@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 
 ''' <summary>
 ''' Shared by the VB test projects: direct access to the SQL Server stand-in that
-''' stubs/standins.sh starts, and to the product folder it lays out.
+''' stubs/standins.sh starts, to the product folder it lays out, and to the print system (CUPS).
 ''' </summary>
 Public Module StandIn
     Public ReadOnly DataSource As String = If(Environment.GetEnvironmentVariable("SQL_STANDIN"), "127.0.0.1,14330")
@@ -24,4 +24,9 @@ Public Module StandIn
             Return cmd.ExecuteScalar()
         End Using
     End Function
+
+    ''' <summary>Runs a CUPS command (lpadmin, lpoptions, ...) to its end.</summary>
+    Public Sub Cups(ByVal program As String, ByVal arguments As String)
+        Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False}).WaitForExit()
+    End Sub
 End Module
