@@ -55,10 +55,12 @@ Public Class FrmCustomerMaster
                 .DataSource = obj_dataview
                 ' Column 1 is the customer name in every lovQuery. The other columns stay bound
                 ' but hidden, because displayMasterdata reads them by name from the current row.
-                .Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+                ' Fill is set once they are hidden: Mono does not widen a Fill column when the
+                ' columns beside it are hidden later, and the names stayed 5 pixels wide.
                 For index As Integer = 0 To .ColumnCount - 1
                     If Not index = 1 Then .Columns(index).Visible = False
                 Next
+                .Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             End With
         Catch ex As Exception
             MessageBox.Show("Form Name :- " + Me.Name + vbCrLf + "Function :- setLovList" + vbCrLf + ex.Message, "GARVENEX Regional Language Editor", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1)

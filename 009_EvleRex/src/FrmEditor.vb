@@ -1164,6 +1164,10 @@ Friend Class FrmEditor
                                 MessageBoxButtons.YesNo, _
                                 MessageBoxIcon.Question, _
                                 MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then Exit Sub
+            ' Mono's DataView filters a row still being edited by its old values, so the current
+            ' row's edit is ended first; else the Mapped filter below drops it unsaved (the only
+            ' row when one item is opened).
+            BindingContext(obj_dataview).EndCurrentEdit()
             ' Forcing the Mapped filter limits the loop to rows with a local caption or a unicode
             ' code above zero. The current search text still narrows them, and so does the date
             ' range for items. The grid follows the filtered view, so Rows.Count and the indexes

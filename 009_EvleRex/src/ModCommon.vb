@@ -199,7 +199,7 @@ Module ModCommon
                 tempBmp.Dispose()
                 Dim ximg As PdfSharp.Drawing.XImage
                 ximg = PdfSharp.Drawing.XImage.FromFile(garvenexDesignPath & "\PDFDownload\" & garvenexProfileType & "\" & "temp_" & idx & ".Jpg")
-                xgr.DrawImage(ximg, 0, 0)
+                xgr.DrawImage(ximg, 0, 0, PageWidth / pixelSize, PageHeight / pixelSize)
                 ximg.Dispose()
                 If File.Exists(garvenexDesignPath & "\PDFDownload\" & garvenexProfileType & "\" & "temp_" & idx & ".Jpg") = True Then
                     File.Delete(garvenexDesignPath & "\PDFDownload\" & garvenexProfileType & "\" & "temp_" & idx & ".Jpg")

@@ -1,19 +1,44 @@
 ' The POS's part in printing a document through 009's ComGARVENEX (ProgID EvleRex.ComGARVENEX):
-' a two-page sample (text, box, line, image, barcode) in one mode.
+' a two-page sample (text, box, line, image, barcode) in one mode; and its part in opening the
+' regional-language editors, one mode per entry point.
 ' Usage: EvleRexExample.exe print|dotmatrix|preview|pdf PRINTER [DESIGN_PATH]
 '        EvleRexExample.exe raw PRINTER TEXT
+'        EvleRexExample.exe editor SERVER PASSWORD DATABASE PRODUCT [ITEM]    (ShowRegLanguageEditor)
+'        EvleRexExample.exe customer SERVER PASSWORD DATABASE PRODUCT CODE    (ShowCustomerMaster; 0 lists)
+'        EvleRexExample.exe captions CONNECTION|SQLITE_FILE PROFILE           (showRegionalEditor)
+'        EvleRexExample.exe numerals SERVER PASSWORD DATABASE PRODUCT PRINTER TEXT
+'                                                         (WriteText_Regional_Language_Field, printed)
 Module Program
     <STAThread>
     Function Main(ByVal args As String()) As Integer
         If args.Length < 2 Then
-            Console.WriteLine("usage: EvleRexExample.exe print|dotmatrix|preview|pdf PRINTER [DESIGN_PATH] | raw PRINTER TEXT")
+            Console.WriteLine("usage: EvleRexExample.exe print|dotmatrix|preview|pdf PRINTER [DESIGN_PATH] | raw PRINTER TEXT | editor|customer|captions|numerals ...")
             Return 2
         End If
         Dim doc As Object = CreateObject("EvleRex.ComGARVENEX")
-        If args(0) = "raw" Then
-            doc.SendToPrinter("EvleRexExample", args(2) & vbLf, args(1))
-            Return 0
-        End If
+        Select Case args(0)
+            Case "raw"
+                doc.SendToPrinter("EvleRexExample", args(2) & vbLf, args(1))
+                Return 0
+            Case "editor", "customer"
+                doc.RLE_ServerName(args(1))
+                doc.RLE_ServerPassword(args(2))
+                doc.RLE_ServerDatabaseName(args(3))
+                doc.RLE_Product(args(4))
+                If args(0) = "editor" Then doc.ShowRegLanguageEditor(If(args.Length > 5, CLng(args(5)), 0)) Else doc.ShowCustomerMaster(CLng(args(5)))
+                Return 0
+            Case "captions"
+                doc.showRegionalEditor(args(1), CLng(args(2)))
+                Return 0
+            Case "numerals"
+                doc.connectionEstablish(args(1), args(3), args(2))
+                doc.connectCn("", IO.Path.GetTempPath())
+                Console.WriteLine("printer set: " & doc.setPrintName(args(5)))
+                doc.setPaperSize("1", 7, "BILL", "Bill", 0, 80, 100, 0, 1, 0, 0)
+                doc.WriteText_Regional_Language_Field(args(6), "DejaVu Sans", 12, "0", 5, 5, 0, 0, 0, 0, args(4))
+                doc.endDoc()
+                Return 0
+        End Select
         Dim designPath As String = IO.Path.GetFullPath(If(args.Length > 2, args(2), "."))
         Dim logo As String = IO.Path.Combine(designPath, "logo.png")
         Using bmp As New Bitmap(120, 40), g = Graphics.FromImage(bmp)

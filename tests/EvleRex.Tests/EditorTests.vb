@@ -47,6 +47,29 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub AnItemOpenedByItsCodeIsShownAloneAndItsCaptionIsSaved()
+        Sql(catalog, "insert into med_item_hdr (mih_item_code, mih_item_name) values (101, 'Paracetamol'), (102, 'Cough Syrup')")
+        Dim shown As New List(Of String)
+        Dim loaded As New Timer With {.Interval = 300} ' the editor's Load pumps messages: act once it has ended
+        Using driver = New Dialogs().On("FrmEditor", Sub(form)
+                                                         AddHandler loaded.Tick, Sub()
+                                                                                     loaded.Stop()
+                                                                                     Dim grid = Find(Of DataGridView)(form)
+                                                                                     shown.AddRange(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+                                                                                     grid.Rows(0).Cells(2).Value = "பாரா"
+                                                                                     Dialogs.Press(form, Keys.F6)
+                                                                                 End Sub
+                                                         loaded.Start()
+                                                     End Sub).Answer(DialogResult.Yes)
+            doc.ShowRegLanguageEditor(101)
+            Assert.Equal({"Do you wish to save records?", "Saved successfully."}, driver.Messages)
+        End Using
+        loaded.Dispose()
+        Assert.Equal({"Paracetamol"}, shown)
+        Assert.Equal("பாரா", Sql(catalog, "select muih_unicode_item_name from med_unicode_item_hdr where muih_item_code = 101"))
+    End Sub
+
+    <Fact>
     Public Sub ALanguageIsCreatedThenRenamedWithItsCaptions()
         Sql(catalog, "insert into med_lang_locid (mll_locale_id, mll_lang_name, mll_installed) values ('GFT1', 'Kannda', 0); insert into med_unicode_item_hdr (muih_item_code, muih_unicode_item_name, muih_unicode_language) values (7, 'x', 'Kannda')")
         Dim created As New List(Of String)
@@ -61,7 +84,7 @@ Public Class EditorTests
                                                               Dialogs.Control(Of TextBox)(form, "TxtLanguageName").Text = "Marathi"
                                                               Dialogs.Control(Of Button)(form, "ButSave").PerformClick()
                                                               Dialogs.Control(Of Button)(form, "ButEdit").PerformClick()
-                                                              Dim grid = Dialogs.Control(Of DataGridView)(form, "DGV")
+                                                              Dim grid = CType(form.GetType().GetProperty("DGV", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(form), DataGridView)
                                                               grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "Kannda").Cells(0)
                                                               Raise(grid, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, grid.CurrentCell.RowIndex))
                                                               Dialogs.Control(Of TextBox)(form, "TxtLanguageName").Text = "Kannada"
@@ -79,10 +102,14 @@ Public Class EditorTests
         Assert.Contains("Marathi", created)
     End Sub
 
+    Private Sub TwoCustomers()
+        Sql(catalog, "insert into med_area_code values (1, 'Central'); insert into med_customer_mast (mcm_cust_code, mcm_cust_name, mcm_cust_addr1, mcm_place, mcm_area_code) values (4408, 'Ravi Kumar', '12 Gandhi Road', 'Madurai', 1), (4409, 'Anita Das', '', 'Chennai', 1)")
+        Sql(catalog, "insert into Custom_Master_Attributes (Mst_Fk, col_index, col_name, col_caption, col_listcol) values (3, 1, 'mcm_cust_code', 'Code', ''), (3, 2, 'mcm_cust_name', 'Name', ''), (3, 3, 'mcm_place', 'Place', ''), (3, 4, 'mcm_area_code', 'Area', 'mac_name')")
+    End Sub
+
     <Fact>
     Public Sub ACustomersRegionalNameIsSaved()
-        Sql(catalog, "insert into med_area_code values (1, 'Central'); insert into med_customer_mast (mcm_cust_code, mcm_cust_name, mcm_cust_addr1, mcm_place, mcm_area_code) values (4408, 'Ravi Kumar', '12 Gandhi Road', 'Madurai', 1)")
-        Sql(catalog, "insert into Custom_Master_Attributes (Mst_Fk, col_index, col_name, col_caption, col_listcol) values (3, 1, 'mcm_cust_code', 'Code', ''), (3, 2, 'mcm_cust_name', 'Name', ''), (3, 3, 'mcm_place', 'Place', ''), (3, 4, 'mcm_area_code', 'Area', 'mac_name')")
+        TwoCustomers()
         Dim shown As New List(Of String)
         Using driver = New Dialogs().On("FrmCustomerMaster", Sub(form)
                                                                  Dim grid = Dialogs.Control(Of DataGridView)(form, "dgv_customermaster")
@@ -95,5 +122,28 @@ Public Class EditorTests
         End Using
         Assert.Equal({"Code=4408", "Name=Ravi Kumar", "Place=Madurai", "Area=Central"}, shown)
         Assert.Equal("ரவி", Sql(catalog, "select mucm_cust_name from med_unicode_cust_master where mucm_cust_code = 4408"))
+    End Sub
+
+    <Fact>
+    Public Sub ACustomerPickedFromTheListGetsItsRegionalName()
+        TwoCustomers()
+        Dim names As New List(Of String)
+        Dim nameWidth, listWidth As Integer
+        Using driver = New Dialogs().On("FrmCustomerMaster", Sub(form)
+                                                                 Dim list = Dialogs.Control(Of DataGridView)(form, "dgv_custLov")
+                                                                 names.AddRange(list.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+                                                                 nameWidth = list.Columns(1).Width
+                                                                 listWidth = list.ClientSize.Width
+                                                                 list.CurrentCell = list.Rows(1).Cells(1)
+                                                                 Raise(list, "OnClick", EventArgs.Empty)
+                                                                 Dialogs.Control(Of DataGridView)(form, "dgv_customermaster").Rows(1).Cells("UnicodeInputvalue").Value = "அனிதா"
+                                                                 Dialogs.Control(Of Button)(form, "butSave").PerformClick()
+                                                             End Sub)
+            doc.ShowCustomerMaster(0)
+            Assert.Empty(driver.Messages)
+        End Using
+        Assert.Equal({"Ravi Kumar", "Anita Das"}, names)
+        Assert.InRange(nameWidth, listWidth - 10, listWidth) ' the names fill the list
+        Assert.Equal("அனிதா", Sql(catalog, "select mucm_cust_name from med_unicode_cust_master where mucm_cust_code = 4409"))
     End Sub
 End Class

@@ -96,6 +96,13 @@ Public Class PrintingTests
         Assert.Equal(2, boxes.Count)
         Assert.InRange(CDbl(boxes(1).Groups(1).Value), 600.5, 601.5)
         Assert.InRange(CDbl(boxes(1).Groups(2).Value), 847, 848)
+        ' The drawing fills the page at its size: rendered at 5 pixels a millimetre, the box's right
+        ' edge (10 + 190 mm) is the last dark pixel of a row through the box.
+        Dim page As String = IO.Path.Combine(designPath, "page")
+        Process.Start(New ProcessStartInfo("pdftoppm", "-r 127 -singlefile -png " & doc.getPdfFileName().Replace("\", "/") & " " & page) With {.UseShellExecute = False}).WaitForExit()
+        Using image As New Bitmap(page & ".png")
+            Assert.InRange(Enumerable.Range(0, image.Width).Last(Function(x) image.GetPixel(x, 225).GetBrightness() < 0.5), 990, 1010)
+        End Using
     End Sub
 
     <Fact>
