@@ -55,6 +55,7 @@ namespace PriceUpdate
             ProgBar.Maximum = Math.Max(1, margins.Rows.Count);
             ProgBar.Value = 0;
             hshRowCol.Clear();
+            grditems.Columns.Clear(); // InitializeLayout adds the row buttons again, after the margins' columns
             grditems.DataSource = margins;
             ProgBar.Visible = false;
             lblloadmsg.Text = margins.Rows.Count + " groups loaded";
@@ -133,12 +134,12 @@ namespace PriceUpdate
         {
             if (e.Cell.OwningColumn.Name != MarginColumn)
                 return;
-            var row = margins.Rows[e.Cell.RowIndex];
+            var row = ((DataRowView)e.Cell.OwningRow.DataBoundItem).Row; // the grid's rows follow its sort, not the table
             var code = row["mms_group_code"];
             if (Equals(row[MarginColumn, DataRowVersion.Original], row[MarginColumn]))
                 hshRowCol.Remove(code);
             else
-                hshRowCol[code] = e.Cell.RowIndex;
+                hshRowCol[code] = margins.Rows.IndexOf(row);
             e.Cell.Style.BackColor = hshRowCol.ContainsKey(code) ? Color.LightYellow : Color.Empty;
             if (!IsPasting)
                 ShowPosition();
@@ -280,6 +281,7 @@ namespace PriceUpdate
         private void frmMarginSetting_KeyDown(object sender, KeyEventArgs e)
         {
             BeginInvoke((Action)ShowPosition); // once the grid has moved
+            SkipChar = false; // set again below for a key acted on: only that key's character is dropped
             if (e.KeyCode == Keys.F6) btnUpdate_Click(btnUpdate, e);
             else if (e.KeyCode == Keys.F7) btnClear_Click(btnClear, e);
             else if (e.KeyCode == Keys.Escape) btnexit_Click(btnexit, e);
@@ -301,7 +303,7 @@ namespace PriceUpdate
             else if (e.KeyCode == Keys.ControlKey || e.KeyCode == Keys.ShiftKey) { e.Handled = true; return; } // Mono's grid would start an edit on them
             else return;
             e.Handled = true;
-            e.SuppressKeyPress = SkipChar = e.KeyCode != Keys.F6 && e.KeyCode != Keys.F7;
+            SkipChar = e.KeyCode != Keys.F6 && e.KeyCode != Keys.F7;
         }
 
         /// <summary>The character of a key the window has acted on is not typed into the grid.</summary>

@@ -62,6 +62,19 @@ namespace PriceUpdate.Tests
         }
 
         [Fact]
+        public void AfterSortingEachEditIsListedAndSavedForItsOwnGroup()
+        {
+            form.grditems.Sort(form.grditems.Columns["mms_group_name"], System.ComponentModel.ListSortDirection.Ascending);
+            form.grditems["mms_margin", 0].Value = 21m; // Creams
+            form.grditems["mms_margin", 2].Value = 24m; // Tablets
+            form.btnModifed.PerformClick();
+            var list = (DataGridView)form.ModWndw.Controls[0];
+            Assert.Equal(new[] { "Tablets", "Creams" }, list.Rows.Cast<DataGridViewRow>().Select(r => (string)r.Cells[1].Value));
+            Press(Keys.F6);
+            Assert.Equal("24 12.5 21", Saved());
+        }
+
+        [Fact]
         public void FindSelectsAValueAndReplaceChangesEachOne()
         {
             form.Num_EditiorComp.Value = 10;
@@ -72,6 +85,8 @@ namespace PriceUpdate.Tests
             Press(Keys.Control | Keys.H);
             Assert.Equal("Replace 10.00 by 11.00: 2", form.lblrep.Text);
             Assert.Equal(new[] { 11m, 12.5m, 11m }, Margins());
+            // A margin typed next reaches the grid whole: only a shortcut's own character is dropped.
+            Assert.Equal("21", string.Concat("21".Where(c => { Press((Keys)c); var typed = new KeyPressEventArgs(c); Call(form, "OnKeyPress", typed); return !typed.Handled; })));
         }
 
         [Fact]
@@ -102,8 +117,10 @@ namespace PriceUpdate.Tests
             Assert.Contains("abc", form.lblloadmsg.Text);
             form.grditems.CancelEdit();
             form.grditems["mms_margin", 0].Value = 30m;
+            var buttonPlace = form.grditems.Columns["edit"].DisplayIndex;
             Press(Keys.F7);
             Assert.Equal(new[] { 10m, 12.5m, 10m }, Margins());
+            Assert.Equal(buttonPlace, form.grditems.Columns["edit"].DisplayIndex);
             Assert.Equal("10 12.5 10", Saved());
         }
 
