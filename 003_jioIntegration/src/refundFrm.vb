@@ -152,7 +152,9 @@ Public Class refundFrm
                         conn1.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'transaction failed' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
                     End If
 
-                    Me.Close()
+                    ' Not Close: hidden, this form is not the active one under Mono, which then ignores
+                    ' Close, and the form that opened it stays disabled. A dialog result ends ShowDialog.
+                    Me.DialogResult = DialogResult.Cancel
                 End If
             Catch ex As Exception
                 WriteErrorLog(ex.Message, False, "refundFrm", "", True)

@@ -8,12 +8,15 @@ Public Class JioTests
     Private ReadOnly mid As String = "M" & Guid.NewGuid().ToString("N").Substring(0, 8)
     Private Const Tid As String = "T0001"
 
-    Private Function Send(ByVal txnType As String, Optional ByVal amount As String = "150.00", Optional ByVal billNo As String = "B-1", Optional ByVal sms As String = "0") As JObject
-        Dim request As New JObject(New JProperty("ProductName", "RPOS7"), New JProperty("IntegrationType", "1001"), New JProperty("TxnType", txnType),
+    Private Function Request(ByVal txnType As String, Optional ByVal amount As String = "150.00", Optional ByVal billNo As String = "B-1", Optional ByVal sms As String = "0") As String
+        Return New JObject(New JProperty("ProductName", "RPOS7"), New JProperty("IntegrationType", "1001"), New JProperty("TxnType", txnType),
             New JProperty("CounterName", counter), New JProperty("MacID", "AA-BB"), New JProperty("IsServer", "true"), New JProperty("IsOffline", "false"),
             New JProperty("IsConfigEdit", "0"), New JProperty("Contact", New JArray(New JObject(New JProperty("Mail", "shop@example.com"), New JProperty("PhNo", "9800000000")))),
-            New JProperty("SMSConfig", sms), New JProperty("BillNo", billNo), New JProperty("Amount", amount), New JProperty("UserId", "cashier"))
-        Dim reply As String = New payConnect.payConnectClass().selectOpr(request.ToString())
+            New JProperty("SMSConfig", sms), New JProperty("BillNo", billNo), New JProperty("Amount", amount), New JProperty("UserId", "cashier")).ToString()
+    End Function
+
+    Private Function Send(ByVal txnType As String, Optional ByVal amount As String = "150.00", Optional ByVal billNo As String = "B-1", Optional ByVal sms As String = "0") As JObject
+        Dim reply As String = New payConnect.payConnectClass().selectOpr(Request(txnType, amount, billNo, sms))
         Return If(reply = "", New JObject(), JObject.Parse(reply))
     End Function
 
@@ -143,6 +146,29 @@ Public Class JioTests
         End Using
         Assert.Equal(Color.Green, grid.CurrentRow.Cells(0).Style.BackColor)
         Assert.Equal("C", Sql("RPOS7", "select MDTH_POS_TRAN_STATUS from MED_DIGITAL_TRAN_HISTORY where MDTH_REF_NO = @p0 and MDTH_RESPONSE_ID = 1", rrn))
+    End Sub
+
+    <Fact>
+    Public Sub ASaleRefundedFromTheListIsRepliedOnceTheCashierClosesTheList()
+        Configured()
+        Dim sale As JObject
+        Using New Dialogs().On("paymentFrm", Pay("998877"))
+            sale = Send("wallet", amount:="64.00")
+        End Using
+        Dim closedByEscape As Boolean
+        Using driver = New Dialogs().On("refundWoItem", Sub(form)
+                                                            Dim grid = Dialogs.Control(Of DataGridView)(form, "dgvPendingList")
+                                                            Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(3).Value) = CStr(sale("RefNo")))
+                                                            grid.GetType().GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(3, row.Index)})
+                                                            Dialogs.Press(form, Keys.Escape)
+                                                            closedByEscape = Not form.Visible
+                                                            If Not closedByEscape Then form.Enabled = True : form.Close() ' so that the test fails instead of hanging
+                                                        End Sub).Answer(DialogResult.Yes)
+            Dim reply = JObject.Parse(New jioIntegration.jioIntegrationClass().PerformTransaction(Request("refundwoi", amount:="", billNo:="")))
+            Assert.Equal({"success", CStr(sale("RefNo"))}, {CStr(reply("status")), CStr(reply("RefNo"))})
+            Assert.Contains("Refund Successful!", driver.Messages)
+        End Using
+        Assert.True(closedByEscape, "the list took no input after the refund")
     End Sub
 
     <Fact>
