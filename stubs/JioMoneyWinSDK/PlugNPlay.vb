@@ -142,8 +142,12 @@ Namespace JioMoneyWinSDK
                         If Val(q("amount")) <= 0 OrElse (requestType = 1004 AndAlso q("scanData") = "") Then
                             reply = Result("1004", "Transaction declined: invalid amount or barcode", New JProperty("txnId", ""), New JProperty("transid", ""), New JProperty("rrefNo", ""))
                         Else
+                            Dim rrn As Long = CLng(DateTime.Now.ToString("yyMMddHHmmss"))
+                            Do While transactions.Any(Function(t) CStr(t("rrn")) = rrn.ToString()) ' an RRN is issued once
+                                rrn += 1
+                            Loop
                             Dim txn As New JObject(New JProperty("mid", mid), New JProperty("txnId", "JM" & DateTime.Now.ToString("yyMMddHHmmssfff")),
-                                New JProperty("rrn", DateTime.Now.ToString("yyMMddHHmmss")), New JProperty("amount", q("amount")),
+                                New JProperty("rrn", rrn.ToString()), New JProperty("amount", q("amount")),
                                 New JProperty("origin", q("originatedTransactionId")), New JProperty("refunded", False))
                             transactions.Add(txn)
                             reply = Result("0000", "Transaction successful", New JProperty("txnId", txn("txnId")), New JProperty("transid", txn("txnId")), New JProperty("rrefNo", txn("rrn")))

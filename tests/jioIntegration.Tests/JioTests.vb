@@ -121,7 +121,7 @@ Public Class JioTests
     End Sub
 
     <Fact>
-    Public Sub RefundWithoutItemFindsPicksAndMarksTheRow()
+    Public Sub RefundWithoutItemFindsPicksAndMarksTheRowAndRepliesOnceTheListIsClosed()
         Configured()
         Dim sale As JObject
         Using New Dialogs().On("paymentFrm", Pay("998877"))
@@ -129,6 +129,7 @@ Public Class JioTests
         End Using
         Dim rrn As String = CStr(sale("RefNo"))
         Dim grid As DataGridView = Nothing
+        Dim closedByEscape As Boolean
         Using driver As New Dialogs()
             driver.On("refundWoItem", Sub(form)
                                           grid = Dialogs.Control(Of DataGridView)(form, "dgvPendingList")
@@ -138,37 +139,17 @@ Public Class JioTests
                                           Dialogs.Press(search, Keys.Enter)
                                           Dim cell = grid.CurrentCell
                                           grid.GetType().GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex)})
-                                          form.Close()
+                                          Dialogs.Press(form, Keys.Escape) ' the cashier closes the list
+                                          closedByEscape = Not form.Visible
+                                          If Not closedByEscape Then form.Enabled = True : form.Close() ' so that the test fails instead of hanging
                                       End Sub).Answer(DialogResult.Yes)
-            Dim reply = Send("refundwoi")
+            Dim reply = JObject.Parse(New jioIntegration.jioIntegrationClass().PerformTransaction(Request("refundwoi", amount:="", billNo:="")))
             Assert.Equal({"success", rrn}, {CStr(reply("status")), CStr(reply("RefNo"))})
             Assert.Contains("Transaction refunded successfully!", driver.Messages)
         End Using
+        Assert.True(closedByEscape, "the list took no input after the refund")
         Assert.Equal(Color.Green, grid.CurrentRow.Cells(0).Style.BackColor)
         Assert.Equal("C", Sql("RPOS7", "select MDTH_POS_TRAN_STATUS from MED_DIGITAL_TRAN_HISTORY where MDTH_REF_NO = @p0 and MDTH_RESPONSE_ID = 1", rrn))
-    End Sub
-
-    <Fact>
-    Public Sub ASaleRefundedFromTheListIsRepliedOnceTheCashierClosesTheList()
-        Configured()
-        Dim sale As JObject
-        Using New Dialogs().On("paymentFrm", Pay("998877"))
-            sale = Send("wallet", amount:="64.00")
-        End Using
-        Dim closedByEscape As Boolean
-        Using driver = New Dialogs().On("refundWoItem", Sub(form)
-                                                            Dim grid = Dialogs.Control(Of DataGridView)(form, "dgvPendingList")
-                                                            Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(3).Value) = CStr(sale("RefNo")))
-                                                            grid.GetType().GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(3, row.Index)})
-                                                            Dialogs.Press(form, Keys.Escape)
-                                                            closedByEscape = Not form.Visible
-                                                            If Not closedByEscape Then form.Enabled = True : form.Close() ' so that the test fails instead of hanging
-                                                        End Sub).Answer(DialogResult.Yes)
-            Dim reply = JObject.Parse(New jioIntegration.jioIntegrationClass().PerformTransaction(Request("refundwoi", amount:="", billNo:="")))
-            Assert.Equal({"success", CStr(sale("RefNo"))}, {CStr(reply("status")), CStr(reply("RefNo"))})
-            Assert.Contains("Refund Successful!", driver.Messages)
-        End Using
-        Assert.True(closedByEscape, "the list took no input after the refund")
     End Sub
 
     <Fact>
