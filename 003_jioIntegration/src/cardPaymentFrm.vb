@@ -289,6 +289,7 @@ Public Class cardPaymentFrm
                                 sentRecpt.phnoText.Enabled = False
                             End If
                             sentRecpt.ShowDialog()
+                            sentRecpt.Dispose()
                         End If
                     End If
                     ' The worker has finished or been joined by now, and Exit Function skips
@@ -347,6 +348,7 @@ Public Class cardPaymentFrm
                         sendRecpt.phnoText.Enabled = False
                     End If
                     sendRecpt.ShowDialog()
+                    sendRecpt.Dispose()
                 Else
                     ' The result is returned only on this branch. After the receipt dialog, or
                     ' after a caught exception, the function returns Nothing, so callers read

@@ -56,6 +56,7 @@ Public Class jioIntegrationClass
                         ExecuteScripts(PrdName, True)
                         Dim configFrm As New TerminalConfig
                         configFrm.ShowDialog()
+                        configFrm.Dispose()
                         ' TerminalConfig reports back through the shared Res. A "failed"
                         ' result stops here, so the merchant profile is never fetched for an
                         ' unfinished setup.
@@ -73,6 +74,7 @@ Public Class jioIntegrationClass
                     payFrm.amountText.Text = reqCollection.SelectToken("Amount")
                     payFrm.amountText.Enabled = False
                     payFrm.ShowDialog()
+                    payFrm.Dispose()
                 Case "card"
                     If IsServer = "false" And IsOffline = "true" Then
                         con = New classConnection(PrdName, True)
@@ -85,6 +87,7 @@ Public Class jioIntegrationClass
                         ExecuteScripts(PrdName, True)
                         Dim configFrm As New TerminalConfig
                         configFrm.ShowDialog()
+                        configFrm.Dispose()
                         If Res.Contains("failed") Then
                             Return Res
                         End If
@@ -95,6 +98,7 @@ Public Class jioIntegrationClass
                     End If
                     cardPayment = New cardPaymentFrm
                     cardPayment.ShowDialog()
+                    cardPayment.Dispose()
                 Case "refund"
                     If IsServer = "false" And IsOffline = "true" Then
                         con = New classConnection(PrdName, True)
@@ -107,6 +111,7 @@ Public Class jioIntegrationClass
                         ExecuteScripts(PrdName, True)
                         Dim configFrm As New TerminalConfig
                         configFrm.ShowDialog()
+                        configFrm.Dispose()
                         If Res.Contains("failed") Then
                             Return Res
                         End If
@@ -122,6 +127,7 @@ Public Class jioIntegrationClass
                     refund.rrnText.Enabled = False
                     refund.refundText.Text = refundAmount
                     refund.ShowDialog()
+                    refund.Dispose()
                 Case "refundwoi"
                     If IsServer = "false" And IsOffline = "true" Then
                         con = New classConnection(PrdName, True)
@@ -134,6 +140,7 @@ Public Class jioIntegrationClass
                         ExecuteScripts(PrdName, True)
                         Dim configFrm As New TerminalConfig
                         configFrm.ShowDialog()
+                        configFrm.Dispose()
                         If Res.Contains("failed") Then
                             Return Res
                         End If
@@ -144,6 +151,7 @@ Public Class jioIntegrationClass
                     End If
                     Dim refundWo As New refundWoItem
                     refundWo.ShowDialog()
+                    refundWo.Dispose()
             End Select
         Catch ex As Exception
             ' Exceptions, including bad JSON, are logged and not rethrown. The caller gets
@@ -192,6 +200,7 @@ Public Class jioIntegrationClass
             If IsConfigEdit = "1" And userDetails.Rows.Count > 0 Then
                 Dim config As New TerminalConfig
                 config.ShowDialog()
+                config.Dispose()
                 If Res.Contains("exit about screen") Or Res.Contains("failed") Then
                     Return Res
                 End If
@@ -214,6 +223,7 @@ Public Class jioIntegrationClass
                 ExecuteScripts(PrdName, True)
                 Dim config As New TerminalConfig
                 config.ShowDialog()
+                config.Dispose()
             End If
             If Res.Contains("exit about screen") Or Res.Contains("failed") Then
                 Return Res
@@ -237,8 +247,10 @@ Public Class jioIntegrationClass
         Dim config As New dongleFrm
         Dim mapMyDevice As New mapMyDevice
         config.ShowDialog()
+        config.Dispose()
         If Res.Contains("success") Then
             mapMyDevice.ShowDialog()
+            mapMyDevice.Dispose()
         Else
             Return Res
         End If

@@ -24,6 +24,7 @@ Public Class paymentFrm
             If RadioButton1.Checked = True Then
                 Me.Visible = False
                 obj.ShowDialog()
+                obj.Dispose()
             End If
 
             If RadioButton2.Checked = True Then
@@ -206,6 +207,7 @@ newTry:
                             objReceiptMail2.phnoText.Enabled = False
                         End If
                         objReceiptMail2.ShowDialog()
+                        objReceiptMail2.Dispose()
                     End If
                     t2.Abort()
                     Exit Sub
@@ -266,6 +268,7 @@ newTry:
                         objReceiptMail.phnoText.Enabled = False
                     End If
                     objReceiptMail.ShowDialog()
+                    objReceiptMail.Dispose()
                 End If
             Catch ex As Exception
                 ErrorHandler.WriteErrorLog(ex.Message, False, "paymentFrm", "", True)

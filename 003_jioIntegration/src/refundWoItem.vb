@@ -112,6 +112,7 @@ Public Class refundWoItem
 
                     commonFn.IsRefundWoi = True
                     refundFrm.ShowDialog()
+                    refundFrm.Dispose()
                 End If
             Else
                 MsgBox("This transaction is already refunded!", MsgBoxStyle.OkOnly, "JM-Wallet/CC/DC Refund")

@@ -23,6 +23,7 @@ Public Class finjaIntegrationClass
                         ExecuteScripts(PrdName, True)
                         Dim configScreen As New TerminalConfig()
                         configScreen.ShowDialog()
+                        configScreen.Dispose()
                         If Res.ToLower().Contains("failed") Then
                             Return Res
                         End If
@@ -30,6 +31,7 @@ Public Class finjaIntegrationClass
                     Dim screen As New paymentFrm()
                     paymentAmount = obj.SelectToken("Amount")
                     screen.ShowDialog()
+                    screen.Dispose()
             End Select
 
         Catch ex As Exception
@@ -60,6 +62,7 @@ Public Class finjaIntegrationClass
                 ExecuteScripts(PrdName, True)
                 Dim configScreen As New TerminalConfig()
                 configScreen.ShowDialog()
+                configScreen.Dispose()
             End If
             If Res.ToLower().Contains("failed") Then
                 Return Res

@@ -45,6 +45,7 @@ Public Class mosambeeIntegrationClass
                     ' needed for terminal related information
                     Dim terminal_config_form As New TerminalConfig
                     terminal_config_form.ShowDialog()
+                    terminal_config_form.Dispose()
                     ' Res is read after the setup dialog closes. If it contains "failed", the
                     ' payment window never opens.
                     If Res.Contains("failed") Then
@@ -58,10 +59,12 @@ Public Class mosambeeIntegrationClass
                 paymentFrm1.cash_amount_tb.Enabled = False
                 paymentFrm1.cus_mob_num_tb.Text = phno
                 paymentFrm1.ShowDialog()
+                paymentFrm1.Dispose()
             ElseIf jtApplicationOwner = "status" Then
                 Dim trnsts As New transstatus
                 Dim paymentFrm As New transstatus
                 paymentFrm.ShowDialog()
+                paymentFrm.Dispose()
             End If
 
         Catch ex As Exception
@@ -118,6 +121,7 @@ Public Class mosambeeIntegrationClass
             If IsConfigEdit = "1" And isCounterConfigured(1003) Then
                 Dim terminal_config_form As New TerminalConfig
                 terminal_config_form.ShowDialog()
+                terminal_config_form.Dispose()
                 If Res.Contains("exit about screen") Or Res.Contains("failed") Then
                 End If
                 Return Res
@@ -138,6 +142,7 @@ Public Class mosambeeIntegrationClass
                 ' needed for terminal related information
                 Dim terminal_config_form As New TerminalConfig
                 terminal_config_form.ShowDialog()
+                terminal_config_form.Dispose()
             End If
 
             If Res.Contains("exit about screen") Or Res.Contains("failed") Then

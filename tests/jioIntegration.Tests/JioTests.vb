@@ -128,17 +128,18 @@ Public Class JioTests
             sale = Send("wallet", amount:="40.00")
         End Using
         Dim rrn As String = CStr(sale("RefNo"))
-        Dim grid As DataGridView = Nothing
+        Dim marked As Color
         Dim closedByEscape As Boolean
         Using driver As New Dialogs()
             driver.On("refundWoItem", Sub(form)
-                                          grid = Dialogs.Control(Of DataGridView)(form, "dgvPendingList")
+                                          Dim grid = Dialogs.Control(Of DataGridView)(form, "dgvPendingList")
                                           Dim search = Dialogs.Control(Of TextBox)(form, "searchBox")
                                           search.Focus()
                                           search.Text = rrn
                                           Dialogs.Press(search, Keys.Enter)
                                           Dim cell = grid.CurrentCell
                                           grid.GetType().GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex)})
+                                          marked = grid.CurrentRow.Cells(0).Style.BackColor
                                           Dialogs.Press(form, Keys.Escape) ' the cashier closes the list
                                           closedByEscape = Not form.Visible
                                           If Not closedByEscape Then form.Enabled = True : form.Close() ' so that the test fails instead of hanging
@@ -148,7 +149,7 @@ Public Class JioTests
             Assert.Contains("Transaction refunded successfully!", driver.Messages)
         End Using
         Assert.True(closedByEscape, "the list took no input after the refund")
-        Assert.Equal(Color.Green, grid.CurrentRow.Cells(0).Style.BackColor)
+        Assert.Equal(Color.Green, marked)
         Assert.Equal("C", Sql("RPOS7", "select MDTH_POS_TRAN_STATUS from MED_DIGITAL_TRAN_HISTORY where MDTH_REF_NO = @p0 and MDTH_RESPONSE_ID = 1", rrn))
     End Sub
 

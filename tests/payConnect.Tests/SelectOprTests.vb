@@ -39,4 +39,29 @@ Public Class SelectOprTests
     Public Sub MalformedJsonThrowsToTheCaller()
         Assert.ThrowsAny(Of Newtonsoft.Json.JsonException)(Function() New payConnect.payConnectClass().selectOpr("{""ProductName"":"))
     End Sub
+
+    <Fact>
+    Public Sub DialogsOfTwoPlugInsAreDisposedOnceAnsweredSoThatACollectionCannotEndTheProcess()
+        Dim request = "{""ProductName"":""RPOS7"",""CounterName"":""G" & Guid.NewGuid().ToString("N").Substring(0, 6) & """,""MacID"":""AA-BB"",""IsServer"":""true"",""IsOffline"":""false"",""IsConfigEdit"":""0"",""Contact"":[{""Mail"":""a@b.in"",""PhNo"":""9811122233""}],""SMSConfig"":""0"",""UserId"":""cashier"",""BillNo"":""B-1"",""Amount"":""25"","
+        Dim shown As New List(Of Form)
+        ' Setup of an unknown counter, cancelled: Mosambee confirms it in a message box that its setup dialog owns.
+        Using New Dialogs().On("TerminalConfig", Sub(form)
+                                                     shown.Add(form)
+                                                     Dialogs.Press(Dialogs.Control(Of TextBox)(form, "partner_id"), Keys.F7)
+                                                 End Sub).Answer(DialogResult.Yes)
+            Assert.Equal("configure failed", CStr(Send(request & """IntegrationType"":""1003"",""TxnType"":""init""}")("message")))
+        End Using
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Using New Dialogs().On("TerminalConfig", Sub(form)
+                                                     shown.Add(form)
+                                                     Dialogs.Control(Of Button)(form, "cancel").PerformClick()
+                                                 End Sub)
+            Assert.Equal("action cancelled by user", CStr(Send(request & """IntegrationType"":""1001"",""TxnType"":""wallet""}")("message")))
+        End Using
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Assert.Equal({"MosambeeIntegration", "jioIntegration"}, shown.Select(Function(f) f.GetType().Assembly.GetName().Name))
+        Assert.All(shown, Sub(f) Assert.True(f.IsDisposed))
+    End Sub
 End Class
