@@ -510,16 +510,15 @@ Public Class ClsPrinterStatus
     End Function
 
     ''' <summary>
-    ''' Returns the folder of the executing assembly without a trailing backslash. For example,
-    ''' "C:\App\Lib.dll" gives "C:\App". The location must contain a backslash, or Substring fails
-    ''' once the index goes below zero.
+    ''' Returns the folder of the executing assembly without a trailing directory separator. For
+    ''' example, "C:\App\Lib.dll" gives "C:\App", and "/opt/app/Lib.dll" gives "/opt/app".
     ''' </summary>
     Public Function GetAppPath() As String
         Dim AppPath As String
         AppPath = [Assembly].GetExecutingAssembly.Location
         Dim I As Integer
         I = AppPath.Length - 1
-        While AppPath.Substring(I, 1) <> "\"
+        While AppPath.Substring(I, 1) <> IO.Path.DirectorySeparatorChar
             I -= 1
         End While
         AppPath = AppPath.Substring(0, I)

@@ -7,7 +7,7 @@
 '                                 pointing at the stand-ins on this machine
 '   <folder>\NewPrePrinting.exe  the EasyPrint designer stand-in, which 009's preview starts
 '   <folder>\Binn\payConnect\     TouchKeyboard.exe, 012's dllConfig.ini; Binn\logs for the parts' logs
-'   HKCU\Software\Evvevo          RPOS7PATH, RPOSPATH, DEPATH, NTPATH pointing at the folder
+'   HKCU\Software\Evvevo          RPOS7PATH, RPOSPATH, DEPATH, NTPATH, TRUEPOSPATH pointing at the folder
 ' Usage: Install.exe FOLDER [DATA_SOURCE [DBNAME]]   (data source default 127.0.0.1,14330)
 '        Install.exe --sql CATALOG FILE [DATA_SOURCE]  (see Sql.vb)
 Imports payConnectDatalayer
@@ -55,7 +55,7 @@ Public Module Install
         IO.File.WriteAllLines(IO.Path.Combine(folder, "localdata.ini"), lines, Text.Encoding.GetEncoding(1252))
 
         Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Evvevo")
-            For Each name In {"RPOS7PATH", "RPOSPATH", "DEPATH", "NTPATH"}
+            For Each name In {"RPOS7PATH", "RPOSPATH", "DEPATH", "NTPATH", "TRUEPOSPATH"}
                 key.SetValue(name, folder)
             Next
         End Using

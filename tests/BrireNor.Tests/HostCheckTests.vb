@@ -15,4 +15,9 @@ Public Class HostCheckTests
         Assert.False(status.TelNetConnect("127.0.0.1", port.ToString()))
     End Sub
 
+    <Fact>
+    Public Sub GetAppPathIsTheFolderOfTheLibrary()
+        Assert.Equal(IO.Path.GetDirectoryName(GetType(ClsPrinterStatus).Assembly.Location), New ClsPrinterStatus().GetAppPath())
+    End Sub
+
 End Class

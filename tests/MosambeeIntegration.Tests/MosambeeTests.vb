@@ -41,8 +41,11 @@ Public Class MosambeeTests
         End Using
     End Function
 
-    Private Shared Function PayWithOtp(ByVal otp As Func(Of String, String)) As Action(Of Form)
+    Private walletShown As String
+
+    Private Function PayWithOtp(ByVal otp As Func(Of String, String)) As Action(Of Form)
         Return Sub(form)
+                   walletShown = Dialogs.Control(Of RadioButton)(form, "PYTM").Text
                    Dialogs.Control(Of RadioButton)(form, "PYTM").Checked = True
                    Dialogs.Control(Of Button)(form, "proceed").PerformClick()
                    Dialogs.Control(Of TextBox)(form, "otp_tb").Text = otp(OtpSent())
@@ -78,6 +81,7 @@ Public Class MosambeeTests
         Using New Dialogs().On("paymentFrm", PayWithOtp(Function(sent) sent))
             Dim reply = Send("wallet")
             Assert.Equal({"success", "100", "Paytm", "250"}, {CStr(reply("status")), CStr(reply("statusCode")), CStr(reply("PaymentType")), CStr(reply("Amount"))})
+            Assert.Equal("Paytm", walletShown) ' the button carries the wallet's name
             Assert.Equal(1, CInt(Sql("RPOS7", "select count(*) from MED_DIGITAL_TRAN_HISTORY where MDTH_TXNID = @p0 and MDTH_CTR_CODE = @p1", "req_" & CStr(reply("TxnId")), counter)))
         End Using
     End Sub
