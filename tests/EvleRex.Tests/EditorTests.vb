@@ -84,7 +84,7 @@ Public Class EditorTests
                                                               Dialogs.Control(Of TextBox)(form, "TxtLanguageName").Text = "Marathi"
                                                               Dialogs.Control(Of Button)(form, "ButSave").PerformClick()
                                                               Dialogs.Control(Of Button)(form, "ButEdit").PerformClick()
-                                                              Dim grid = CType(form.GetType().GetProperty("DGV", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(form), DataGridView)
+                                                              Dim grid = Dialogs.Control(Of DataGridView)(form, "DGV")
                                                               grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "Kannda").Cells(0)
                                                               Raise(grid, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, grid.CurrentCell.RowIndex))
                                                               Dialogs.Control(Of TextBox)(form, "TxtLanguageName").Text = "Kannada"
