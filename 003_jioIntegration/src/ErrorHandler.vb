@@ -10,6 +10,7 @@ Module ErrorHandler
                 myAppName = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name
                 regRkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Evvevo", True)
                 rogofficepath = CStr(regRkey.GetValue("RPOS7PATH"))
+                regRkey.Close()
                 myLogFile = rogofficepath + "\Binn\Jio\logs\" + myAppName + "_log.txt"
                 myFile = New System.IO.FileInfo(myLogFile)
                 myFile.Directory.Create()

@@ -42,11 +42,11 @@ Public Class TerminalConfig
 
                 noConfig.Visible = False
                 ' Only the first matching row is shown.
-                lblMID.Text = dt.Rows(0).Item(0)
-                lblTID.Text = dt.Rows(0).Item(1)
-                lblMName.Text = dt.Rows(0).Item(2)
-                lblBName.Text = dt.Rows(0).Item(3)
-                lblPhno.Text = dt.Rows(0).Item(4)
+                lblMID.Text = dt.Rows(0).Item(0).ToString
+                lblTID.Text = dt.Rows(0).Item(1).ToString
+                lblMName.Text = dt.Rows(0).Item(2).ToString
+                lblBName.Text = dt.Rows(0).Item(3).ToString
+                lblPhno.Text = dt.Rows(0).Item(4).ToString
             Else
                 ' Hides both values and captions, so only the not-configured message remains.
                 noConfig.Visible = True
@@ -101,8 +101,9 @@ Public Class TerminalConfig
                     MID = midText.Text
                     TID = terText.Text
                     aCode = actText.Text
-                    ' Only updates an existing row for this counter; it never inserts one.
+                    ' Updates the counter's row, and inserts it where there is none.
                     objCon1.ExecuteQryUHE("update JIO_INTG_DTL set mid = '" & Replace(MID, "'", "''") & "',tid = '" & Replace(TID, "'", "''") & "', token = '" & Replace(aCode, "'", "''") & "' where counter_name = '" & Replace(cntrName, "'", "''") & "' ", True)
+                    objCon.ExecuteParamQry("insert into JIO_INTG_DTL(counter_name,mac_id,mid,tid,token) select @p0,@p1,@p2,@p3,@p4 where not exists (select 1 from JIO_INTG_DTL where counter_name = @p0)", cntrName, mac, MID, TID, aCode)
                     ' Res is set before Close so the caller can read it after the dialog ends. On
                     ' an exception the form stays open and Res is unchanged.
                     Res = "{""status"":""success"",""message"":""configured successfully""}"
@@ -136,8 +137,9 @@ Public Class TerminalConfig
 
         End If
 
-        ' Removes every row for this counter, not just the credentials.
-        objCon.ExecuteQryUHE("delete from JIO_INTG_DTL where counter_name = '" & Replace(cntrName, "'", "''") & "'", True)
+        ' Removes the counter's row only while it is not configured (as at load: mid or merchant_name
+        ' missing), so cancelling an edit keeps the stored configuration.
+        objCon.ExecuteQryUHE("delete from JIO_INTG_DTL where counter_name = '" & Replace(cntrName, "'", "''") & "' and (mid is NULL or merchant_name is NULL)", True)
         Me.Close()
     End Sub
 

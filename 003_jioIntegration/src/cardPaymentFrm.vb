@@ -153,7 +153,7 @@ Public Class cardPaymentFrm
                             Dim tDate As String = date1.ToString("yyyy/MM/dd")
                             date1 = Date.Now
                             Dim tTime As String = date1.ToString("HH:mm:ss")
-                            connTran.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','user cancelled payment','','" & SqlText(paymentAmount) & "',0,'user cancelled payment','P'," & txnTypeCode & ")", True)
+                            connTran.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Card','no response from server','','" & SqlText(paymentAmount) & "',0,'no response from server','P'," & txnTypeCode & ")", True)
                             connTran.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'no response from server' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
                             Me.Close()
                             Exit Function
@@ -168,10 +168,9 @@ Public Class cardPaymentFrm
                         t.Abort()
                     End While
 
-                    ' retry is 3 once three timed-out replies have been retried. The reply of the
-                    ' fourth attempt is then not parsed, and the outcome is recorded as no
-                    ' response.
-                    If retry >= 3 Then
+                    ' A reply that still says "timed out" after the three retries is recorded as no
+                    ' response; any other reply, the fourth included, is parsed below.
+                    If statusRes.ToLower.Contains("timed out") Then
                         t.Abort()
                         commonFn.Res = "{""status"":""failed"",""message"":""no response from server"",""PaymentType"":""JioMoney Wallet"",""TxnId"":"""",""RefNo"":"""",""BillNo"":""" & billNo & """,""ContactInfo"":[{""PhNo"":""" & phno & """,""Mail"":""" & mail & """}],""Amount"":""" & paymentAmount & """}"
 
@@ -194,7 +193,7 @@ Public Class cardPaymentFrm
                         Dim tDate As String = date1.ToString("yyyy/MM/dd")
                         date1 = Date.Now
                         Dim tTime As String = date1.ToString("HH:mm:ss")
-                        connTran.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','user cancelled payment','','" & SqlText(paymentAmount) & "',0,'user cancelled payment','P'," & txnTypeCode & ")", True)
+                        connTran.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Card','no response from server','','" & SqlText(paymentAmount) & "',0,'no response from server','P'," & txnTypeCode & ")", True)
                         connTran.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'no response from server' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
                         Me.Close()
                         Exit Function
@@ -233,7 +232,7 @@ Public Class cardPaymentFrm
 
                     resMsg = resObj2("message").ToString
 
-                    If respCode <> "RPSL_NAVI_BUS_NOT_FOUND_001" And respCode <> "RPSL_NAVI_TCH_APP_ERR_001" And respCode <> "RPSL_NAVI_BUS_AUTH_ERR_001" And respCode <> "0200" And respCode <> "9999" Then
+                    If respCode <> "RPSL_NAVI_BUS_NOT_FOUND_001" And respCode <> "RPSL_NAVI_TCH_APP_ERR_001" And respCode <> "RPSL_NAVI_BUS_AUTH_ERR_001" And respCode <> "0200" And respCode <> "9999" And respCode <> "5112" Then
                         ' With smsConfig "1" the result carries statusCode 102 and the receipt
                         ' dialog is shown below. Otherwise it carries 100.
                         If smsConfig = "1" Then
@@ -278,7 +277,7 @@ Public Class cardPaymentFrm
 
                     Dim sentRecpt As New sendReceiptFrm
 
-                    If respCode <> "RPSL_NAVI_BUS_NOT_FOUND_001" And respCode <> "RPSL_NAVI_TCH_APP_ERR_001" And respCode <> "RPSL_NAVI_BUS_AUTH_ERR_001" And respCode <> "0200" And respCode <> "9999" Then
+                    If respCode <> "RPSL_NAVI_BUS_NOT_FOUND_001" And respCode <> "RPSL_NAVI_TCH_APP_ERR_001" And respCode <> "RPSL_NAVI_BUS_AUTH_ERR_001" And respCode <> "0200" And respCode <> "9999" And respCode <> "5112" Then
                         If smsConfig = "1" Then
                             If mail <> "" Then
                                 sentRecpt.mailText.Text = mail

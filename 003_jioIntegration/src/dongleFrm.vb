@@ -15,8 +15,13 @@ Public Class dongleFrm
             Me.Visible = False
             plugnplay.getDongleId()
             instance.onResponse(Me)
+            ' Waits about 66 seconds at most, handling the window's messages meanwhile, so that the
+            ' application stays responsive and an answer delivered on this thread can arrive.
             While responseData = ""
-                System.Threading.Thread.Sleep(1000)
+                For wait As Integer = 1 To 10
+                    Application.DoEvents()
+                    System.Threading.Thread.Sleep(100)
+                Next
                 i = i + 1
                 If i > 65 Then
                     Exit While

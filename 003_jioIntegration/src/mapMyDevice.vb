@@ -87,7 +87,7 @@ Public Class mapMyDevice
                 channelUser = tmpData1.Rows(0).Item(5)
                 merchantLegalName = tmpData1.Rows(0).Item(8)
 
-                plainReq = "requestType=1008&mid=" & merchantBusKey & "&deviceId=" & envProfile & "&manufacturer=" & manufacturer & "&deviceStatus=A&linkDate=" & deviceStatus & "&deLinkDate=" & deLinkDtl & "&superMerchantId=" & superMerchantId & "&userName=" & channelUser & "&businessLegalName=" & merchantLegalName & "&tid=" & termid & ""
+                plainReq = "requestType=1008&mid=" & merchantBusKey & "&deviceId=" & envProfile & "&manufacturer=" & manufacturer & "&deviceStatus=A&linkDate=" & deviceStatus & "&deLinkDate=" & deLinkDtl & "&superMerchantId=" & superMerchantId & "&userName=" & Uri.EscapeDataString(channelUser) & "&businessLegalName=" & Uri.EscapeDataString(merchantLegalName) & "&tid=" & termid & ""
                 ' The key is the first 16 characters of the token, so a shorter token throws here.
                 EncReq = EnCrypt(Trim(plainReq), JIOKeyVal.Substring(0, 16))
                 Dim JioIntgObj As New PlugNPlay

@@ -183,7 +183,7 @@ newTry:
                             connection.ExecuteQryUHE("delete from jio_intg_dtl where counter_name = '" & SqlText(cntrName) & "'", True)
                         End If
                     End If
-                    If String.Compare(resCode, "0200") <> 0 And String.Compare(resCode, "9999") <> 0 Then
+                    If resCode <> "RPSL_NAVI_BUS_NOT_FOUND_001" And resCode <> "RPSL_NAVI_TCH_APP_ERR_001" And resCode <> "RPSL_NAVI_BUS_AUTH_ERR_001" And resCode <> "0200" And resCode <> "9999" Then
                         newTok = Decrypt(jsonTrans1.SelectToken("newToken"), tokenAct.Substring(0, 16))
                         mid = rs.Rows(0)(0)
                         conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','" & SqlText(txnIdStat) & "','" & SqlText(rrnStat) & "','" & SqlText(paymentAmount) & "',1,'" & SqlText(newtime) & "','P'," & txnTypeCode & ")", True)
@@ -194,6 +194,8 @@ newTry:
                     Else
                         conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','','','" & SqlText(paymentAmount) & "',0,'" & SqlText(newtime) & "','P'," & txnTypeCode & ")", True)
                         conn2.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'transaction failed' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
+                        ' A failure reply carries the terminal's new token too.
+                        If String.Compare(resCode, "0200") <> 0 And String.Compare(resCode, "9999") <> 0 Then Call New jioIntegrationClass().SetNewToken(newtime)
                     End If
                     Me.Visible = False
                     Dim objReceiptMail2 As New sendReceiptFrm
@@ -244,7 +246,7 @@ newTry:
                         connection.ExecuteQryUHE("delete from jio_intg_dtl where counter_name = '" & SqlText(cntrName) & "'", True)
                     End If
                 End If
-                If String.Compare(resultCode, "0200") <> 0 And String.Compare(resultCode, "9999") <> 0 Then
+                If resultCode = "0000" Then
                     newTok = Decrypt(jsonTrans.SelectToken("newToken"), tokenAct.Substring(0, 16))
                     mid = rs.Rows(0)(0)
                     conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','" & SqlText(txnIdStatus) & "','" & SqlText(rrnStatus) & "','" & SqlText(paymentAmount) & "',1,'" & SqlText(resText) & "','P'," & txnTypeCode & ")", True)
@@ -255,6 +257,8 @@ newTry:
                 Else
                     conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','" & SqlText(resMess) & "','','" & SqlText(paymentAmount) & "',0,'" & SqlText(resText) & "','P'," & txnTypeCode & ")", True)
                     conn2.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'transaction failed' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
+                    ' A declined payment's reply carries the terminal's new token too.
+                    If String.Compare(resultCode, "0200") <> 0 And String.Compare(resultCode, "9999") <> 0 Then Call New jioIntegrationClass().SetNewToken(resText)
                 End If
                 Me.Visible = False
                 Dim objReceiptMail As New sendReceiptFrm

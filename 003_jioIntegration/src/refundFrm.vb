@@ -67,8 +67,8 @@ Public Class refundFrm
 
                     Dim fetch As New jioIntegrationClass
                     token = fetch.GetToken()
-                    ' This reads the first row of the whole table, with no counter filter.
-                    dt1 = conn1.GetDataTable("Select issue_refund from JIO_INTG_DTL", Nothing)
+                    ' The refund permission of this counter's terminal.
+                    dt1 = conn1.GetParamTable("Select issue_refund from JIO_INTG_DTL where counter_name = @p0", cntrName)
                     Dim issueRefund As String = dt1.Rows(0)(0)
                     request = "requestType=1002&mid=" + mercId + "&amount=" + Trim(refund) + "&tid=" + tId + "&rrno=" + rrn.Substring(0, 12) + "&imei=111111111111111&issueRefund=" + issueRefund
                     ' The first 16 characters of the token are the key. The same slice decrypts

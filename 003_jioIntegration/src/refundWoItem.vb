@@ -30,10 +30,11 @@ Public Class refundWoItem
         rsPending = conn.GetDataTable("select MDTH_TRAN_DATETIME,MDTH_CTR_CODE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT from MED_DIGITAL_TRAN_HISTORY where MDTH_VENDOR_CODE = 1001 AND MDTH_POS_TRAN_STATUS = 'P' AND MDTH_RESPONSE_ID = 1 and isnull(MDTH_REF_NO,'') <> '' and MDTH_REF_NO <> 'null' order by MDTH_TRAN_DATETIME", Nothing)
         dgvPendingList.DataSource = rsPending
 
-        ' This runs while AllowUserToAddRows is still True, so the new-row placeholder keeps
-        ' Rows(0) valid when no rows load. The placeholder is turned off only afterward.
-        Dim firstRow As DataGridViewRow = dgvPendingList.Rows(0)
-        dgvPendingList.CurrentCell = firstRow.Cells(3)
+        ' The grid is read-only, so it has no new-row placeholder: an empty list has no first row.
+        If dgvPendingList.Rows.Count > 0 Then
+            Dim firstRow As DataGridViewRow = dgvPendingList.Rows(0)
+            dgvPendingList.CurrentCell = firstRow.Cells(3)
+        End If
         dgvPendingList.AllowUserToAddRows = False
     End Sub
 
@@ -93,7 +94,7 @@ Public Class refundWoItem
 
             Dim refundFrm As refundFrm = New refundFrm()
 
-            Dim amount As String = commonFn.selectedRow.Cells(4).Value
+            Dim amount As String = commonFn.selectedRow.Cells(4).Value.ToString
             Dim rrnVal As String = commonFn.selectedRow.Cells(3).Value
             refundFrm.rrnText.Text = rrnVal
             refundFrm.refundText.Text = amount

@@ -77,6 +77,39 @@ Public Class classConnection
         Done(closeAfter, trans)
     End Sub
 
+    ''' <summary>A command for qry with the values bound to @p0, @p1, ... (Nothing as NULL).</summary>
+    Private Function ParamCommand(ByVal qry As String, ByVal values() As Object) As DbCommand
+        Dim cmd As DbCommand = NewCommand(qry, Nothing, 30)
+        For i As Integer = 0 To values.Length - 1
+            Dim p As DbParameter = cmd.CreateParameter()
+            p.ParameterName = "@p" & i
+            p.Value = If(values(i), DBNull.Value)
+            cmd.Parameters.Add(p)
+        Next
+        Return cmd
+    End Function
+
+    ''' <summary>GetDataTable with the values bound to @p0, @p1, ...</summary>
+    Public Function GetParamTable(ByVal qry As String, ByVal ParamArray values() As Object) As DataTable
+        Try
+            Using reader As DbDataReader = ParamCommand(qry, values).ExecuteReader()
+                Dim dt As New DataTable
+                dt.Load(reader)
+                Done(True, Nothing)
+                Return dt
+            End Using
+        Catch ex As Exception
+            WriteErrorLog(ex.Message & vbCrLf & qry, True, "classConnection", "GetParamTable", False)
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>ExecuteQryUHE (closing after) with the values bound to @p0, @p1, ...; returns the rows it changed.</summary>
+    Public Function ExecuteParamQry(ByVal qry As String, ByVal ParamArray values() As Object) As Integer
+        ExecuteParamQry = ParamCommand(qry, values).ExecuteNonQuery()
+        Done(True, Nothing)
+    End Function
+
     Public Sub closeConnection()
         If con IsNot Nothing Then con.Close()
     End Sub

@@ -63,6 +63,28 @@ Public Class JioTests
     End Sub
 
     <Fact>
+    Public Sub EditingTheSetupKeepsTheTerminalOnCancelAndStoresItOnConfigure()
+        Configured()
+        Dim edit = JObject.Parse(Request("init"))
+        edit("IsConfigEdit") = "1"
+        Using New Dialogs().On("TerminalConfig", Sub(form) Dialogs.Control(Of Button)(form, "cancel").PerformClick())
+            Assert.Equal("action cancelled by user", CStr(JObject.Parse(New payConnect.payConnectClass().selectOpr(edit.ToString()))("message")))
+        End Using
+        Assert.Equal(mid, Row("mid"))
+        Dim token = CStr(Row("token"))
+        Using New Dialogs().On("TerminalConfig", Sub(form)
+                                                     Sql("RPOS7", "delete from JIO_INTG_DTL where counter_name = @p0", counter) ' the row is gone meanwhile
+                                                     Dialogs.Control(Of TextBox)(form, "midText").Text = mid
+                                                     Dialogs.Control(Of TextBox)(form, "terText").Text = Tid
+                                                     Dialogs.Control(Of TextBox)(form, "actText").Text = token
+                                                     Dialogs.Control(Of Button)(form, "config").PerformClick()
+                                                 End Sub)
+            Call New payConnect.payConnectClass().selectOpr(edit.ToString())
+        End Using
+        Assert.Equal(Tid, Row("tid"))
+    End Sub
+
+    <Fact>
     Public Sub WalletPaymentsKeepTheTokenInStepWithTheService()
         Configured()
         For Each bill In {"B-1", "B-2"}
@@ -80,6 +102,10 @@ Public Class JioTests
         Using New Dialogs().On("paymentFrm", Pay("998877"))
             Dim reply = Send("wallet", amount:="0")
             Assert.Equal({"failed", "101"}, {CStr(reply("status")), CStr(reply("statusCode"))})
+        End Using
+        Assert.Equal(0, CInt(Sql("RPOS7", "select count(*) from MED_DIGITAL_TRAN_HISTORY where MDTH_CTR_CODE = @p0 and MDTH_TRAN_STATUS = 1 and MDTH_POS_TRAN_STATUS = 'P'", counter)))
+        Using New Dialogs().On("paymentFrm", Pay("998877"))
+            Assert.Equal("success", CStr(Send("wallet")("status"))) ' the declined reply's token was kept
         End Using
         Using New Dialogs().On("paymentFrm", Sub(form) Dialogs.Control(Of Button)(form, "cancel").PerformClick())
             Assert.Equal("payment cancelled by user", CStr(Send("wallet")("message")))
