@@ -4,10 +4,13 @@ Module ErrorHandler
     Public Sub WriteErrorLog(Msg As String, Optional isError As Boolean = False, Optional Formname As String = "", Optional methodname As String = "", Optional stoprun As Boolean = False)
         Try
             Dim appname = Reflection.Assembly.GetExecutingAssembly().GetName().Name
-            Dim strPath = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Evvevo", True).GetValue("RPOS7PATH")) & "\Binn\Finja\logs\" & appname & "_log.txt"
+            Dim strPath As String
+            Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Evvevo", True)
+                strPath = CStr(key.GetValue("RPOS7PATH")) & "\Binn\Finja\logs\" & appname & "_log.txt"
+            End Using
             Dim fileInfo = New FileInfo(strPath)
             fileInfo.Directory.Create()
-            Res = "{""status"":""failed"",""message"":" & """" & Msg & """" & "}"
+            Res = "{""status"":""failed"",""message"":" & Newtonsoft.Json.JsonConvert.ToString(Msg) & "}"
             Using writer = New System.IO.StreamWriter(System.IO.File.Open(strPath, System.IO.FileMode.Append, System.IO.FileAccess.Write))
                 Dim sb = New Text.StringBuilder()
                 sb.AppendLine("Date : " & My.Computer.Clock.LocalTime.ToString)

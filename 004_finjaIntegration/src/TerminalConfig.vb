@@ -65,7 +65,7 @@ Public Class TerminalConfig
 
                 merchantId = txtMid.Text
                 custId = getCustId()
-                rJson = "{" & Chr(34) & "merchant_id" & Chr(34) & ":" & Chr(34) & merchantId & Chr(34) & "," & Chr(34) & "customer_id" & Chr(34) & ":" & Chr(34) & custId & Chr(34) & ","
+                rJson = "{" & Chr(34) & "merchant_id" & Chr(34) & ":" & Newtonsoft.Json.JsonConvert.ToString(merchantId) & "," & Chr(34) & "customer_id" & Chr(34) & ":" & Newtonsoft.Json.JsonConvert.ToString(custId) & ","
                 rJson = rJson & Chr(34) & "devices" & Chr(34) & ":" & "["
                 Dim x As Integer
                 Dim jsonWithRes As JObject
@@ -78,7 +78,7 @@ Public Class TerminalConfig
                     Exit Sub
                 End If
                 For x = 0 To dgvTillDtls.Rows.Count - 1
-                    rJson = rJson & "{" & Chr(34) & "device_name" & Chr(34) & ":" & Chr(34) & dgvTillDtls.Rows(x).Cells("TillName").Value & Chr(34) & "," & Chr(34) & "finja_till_id" & Chr(34) & ":" & Chr(34) & dgvTillDtls.Rows(x).Cells("TillId").Value & Chr(34) & "},"
+                    rJson = rJson & "{" & Chr(34) & "device_name" & Chr(34) & ":" & Newtonsoft.Json.JsonConvert.ToString(Convert.ToString(dgvTillDtls.Rows(x).Cells("TillName").Value)) & "," & Chr(34) & "finja_till_id" & Chr(34) & ":" & Newtonsoft.Json.JsonConvert.ToString(Convert.ToString(dgvTillDtls.Rows(x).Cells("TillId").Value)) & "},"
 
                 Next
                 ' Drops the comma after the last device object before the array is closed. For

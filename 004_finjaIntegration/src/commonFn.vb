@@ -21,7 +21,7 @@ Module commonFn
     Public failedRRN As String
     Public RefundUser As String
     Public selectedRow As Object
-    Private Declare Function InternetGetConnectedState Lib "wininet" (ByRef dwFlags As Long, ByVal dwReserved As Long) As Long
+    Private Declare Function InternetGetConnectedState Lib "wininet" (ByRef dwFlags As Integer, ByVal dwReserved As Integer) As Integer
     Public Property Res As String
         Get
             Res = response
@@ -39,7 +39,7 @@ Module commonFn
         End Set
     End Property
     Public Function IsInternetOn() As Boolean
-        Dim dwFlags As Long
+        Dim dwFlags As Integer
         If InternetGetConnectedState(dwFlags, 0) = 1 Then
             IsInternetOn = True
         Else
@@ -244,6 +244,8 @@ Module commonFn
             conn = New classConnection(PrdName)
         End If
         conn.ExecuteQryUHE("update MED_ADDON_PAYMENT_INFO set MAPI_CONFIG_VALUE = '" & SqlText(config_value) & "' where MAPI_VENDOR_CODE = " & vendor_code & " and MAPI_COUNTER_CODE = '" & SqlText(counter_code) & "' and MAPI_CONFIG_NAME = '" & SqlText(config_name) & "'", True)
+        ' A setting with no row yet (first configuration, or removed by a failed one) is inserted.
+        conn.ExecuteParamQry("insert into MED_ADDON_PAYMENT_INFO(MAPI_VENDOR_CODE,MAPI_COUNTER_CODE,MAPI_CONFIG_NAME,MAPI_CONFIG_VALUE) select @p0,@p1,@p2,@p3 where not exists (select 1 from MED_ADDON_PAYMENT_INFO where MAPI_VENDOR_CODE = @p0 and MAPI_COUNTER_CODE = @p1 and MAPI_CONFIG_NAME = @p2)", vendor_code, counter_code, config_name, config_value)
     End Sub
     Public Sub deleteConfigValue(vendor_code As Integer, counter_code As String)
         InitApplicationPrep(PrdName)

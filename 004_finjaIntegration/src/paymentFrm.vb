@@ -42,6 +42,7 @@ Public Class paymentFrm
 
                     Response = commonFn.WRequest(Url, jsonObj.ToString(), authToken)
                     If Response = Nothing Then
+                        isLoaded = False
                         Exit Sub
                     Else
 
@@ -63,6 +64,7 @@ Public Class paymentFrm
                             respToDevice.Add("status", "failed")
                             respToDevice.Add("message", jsonResp.SelectToken("msg").ToString)
                             commonFn.Res = respToDevice.ToString
+                            isLoaded = False
                             Exit Sub
                         End If
                     End If
@@ -91,6 +93,9 @@ Public Class paymentFrm
 
                 Response = commonFn.WRequest(Url, jsonObj.ToString(), authToken)
                 If Response = Nothing Then
+                    ' WRequest's error log leaves the failed result; the request row is closed as cancelled.
+                    Timer1.Stop()
+                    Call New classConnection(commonFn.PrdName, commonFn.IsServer = "false" And commonFn.IsOffline = "true").ExecuteParamQry("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'payment cencelled' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = @p0", commonFn.cntrName)
                     Exit Sub
                 Else
                     jsonResp = JObject.Parse(Response)
@@ -149,7 +154,7 @@ Public Class paymentFrm
             If rs.Rows.Count > 0 And timeout <= 20 Then
                 Dim id As String
                 Timer1.Stop()
-                Dim desc As String = rs.Rows(0)("FTD_TXN_DESC")
+                Dim desc As String = rs.Rows(0)("FTD_TXN_DESC").ToString
                 conn.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1004,'" & commonFn.cntrName & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','FINJA','" & txnId.Replace("'", "''") & "','" & txnId.Replace("'", "''") & "','" & txtAmount.Text & "',1,'" & desc.Replace("'", "''") & "','P',1)", True)
                 id = "req_" & txnId
                 conn.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = '" & id.Replace("'", "''") & "' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & commonFn.cntrName & "'", True)
@@ -219,6 +224,7 @@ Public Class paymentFrm
             End If
         Catch ex As Exception
             ErrorHandler.WriteErrorLog(ex.Message, False, "paymentFrm", "", True)
+            Timer1.Start() ' stopped above for a confirmed payment: the next tick tries again
         End Try
     End Sub
 End Class

@@ -87,6 +87,10 @@ Public Class FinjaTests
             Assert.Equal({"success", "100", "250", "FINJA"}, {CStr(reply("status")), CStr(reply("statusCode")), CStr(reply("Amount")), CStr(reply("PaymentType"))})
             Assert.Equal("req_" & CStr(reply("TxnId")), Sql("RPOS7", "select MDTH_TXNID from MED_DIGITAL_TRAN_HISTORY where MDTH_TXNID like 'req_%' and MDTH_CTR_CODE = @p0", counter))
         End Using
+        ' A confirmation that comes without a description
+        Using New Dialogs().On("paymentFrm", WhenPending(Sub(form, code) Sql("RPOS7", "update FINJA_TXN_DTL set FTD_STATUS = '0', FTD_TXN_DESC = NULL where FTD_TXNCODE = @p0", code)))
+            Assert.Equal("success", CStr(Send("wallet", amount:="90")("status")))
+        End Using
     End Sub
 
     <Fact>
