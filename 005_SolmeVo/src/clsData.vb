@@ -112,7 +112,7 @@ Public Class clsData
         xpos = InStr(PrintConnection, "data source=", CompareMethod.Text)
 
         If (xpos > 0) Then
-            dsourcestr = Mid(PrintConnection, xpos, Val(InStr(xpos, PrintConnection, ";") - xpos))
+            dsourcestr = Mid(PrintConnection, xpos, Val(InStr(xpos, PrintConnection & ";", ";") - xpos)) ' to the line's end when no ";" follows
         End If
 
         Return "user id=" & DBUid & ";password=" & DBPwd & ";initial catalog=" & DBName & ";" & dsourcestr
@@ -224,10 +224,10 @@ Public Class clsData
         Dim AutoID As Long
 
         ' @@IDENTITY is the session's last identity, including from triggers; it returns 0 when no
-        ' row is read.
+        ' row is read, or when the session made no identity insert (NULL).
         m_dataReader = GET_READ_ONLY_DATA("SELECT @@IDENTITY")
         While m_dataReader.Read
-            AutoID = m_dataReader(0)
+            If Not IsDBNull(m_dataReader(0)) Then AutoID = m_dataReader(0)
         End While
         m_dataReader.Close()
 

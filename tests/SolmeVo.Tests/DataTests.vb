@@ -45,6 +45,7 @@ Public Class DataTests
                      Run("""data source=" & StandIn.DataSource & ";""", "table " & query, "dataset " & query, "reader " & query, "value " & query))
         ' Without one, the server is this machine's default instance; a server that does not answer fails the connection.
         Assert.Equal("connected" & vbLf & "Central" & vbLf & "exit 0", Run("", "value select mac_name from med_area_code where mac_code = " & code))
+        Assert.Equal("connected" & vbLf & "Central" & vbLf & "exit 0", Run("data source=" & StandIn.DataSource, "value select mac_name from med_area_code where mac_code = " & code)) ' no ";" after it
         Assert.StartsWith("error: ", Run("""x data source=127.0.0.1,1;Connect Timeout=2"""))
     End Sub
 
