@@ -20,6 +20,7 @@ Public Class PaymentForm
     Private statusmsg As String
     Private responsemsg As String
     Private response_code As String
+    Private processing As Boolean ' DoProcess has begun: a key or click queued meanwhile sends no second request
 
     ''' <summary>
     ''' Both declarations bind the same entry point, and the argument count picks one. DoProcess
@@ -143,6 +144,8 @@ Public Class PaymentForm
 
     Public Sub DoProcess()
         Dim connStr As String
+        If processing Then Exit Sub
+        processing = True
         Try
             Dim responseCode As String = ""
             Dim responseMesg As String = ""
@@ -219,7 +222,7 @@ Public Class PaymentForm
         Try
             WriteSetupLog("I", "Getting Data", "GetData")
             Dim cmd As SqlCommand
-            Dim conn As New SqlConnection(connStr)
+            Using conn As New SqlConnection(connStr)
             conn.Open()
             Dim dt As DataTable
             Dim strQuery As String = "select ISNULL(max(INID_ID),0)  as table_count from SYRIRA_INTG_DTL "
@@ -229,6 +232,7 @@ Public Class PaymentForm
             conn.Close()
 
             Return dt
+            End Using
         Catch ex As Exception
             WriteSetupLog("I", "GetData Error : " & ex.Message, "GetData")
         End Try

@@ -48,9 +48,9 @@ Public Class innovtiIntegrationClass
             Return Respond(New PaymentForm(TxnMode, TxnTypeNo, Amount, TxnId, Pos_ref_no, StrTransDateTime, productName)) 'Creates a new Payment Form Object for the Payment Processing Form
 
         Catch ex As Exception
-            ' Any exception, including unparsable jsonIp, is logged here and the function then
-            ' returns Nothing.
+            ' Any exception, including unparsable jsonIp, is logged here and answered as a failure.
             PaymentForm.WriteSetupLog("I", "Error " & ex.Message, "PerformTransaction", "")
+            Return "{""status"":""Failure"", ""message"": " & Newtonsoft.Json.JsonConvert.ToString("Error " & ex.Message) & "}"
         End Try
 
     End Function
@@ -87,10 +87,10 @@ Public Class innovtiIntegrationClass
             formResultMessage2 = formResultMessage2 & formResultMessage
         End If
 
+        objPayForm.Dispose()
         Dim jsonOpstring As String
-        ' Status and message are inserted verbatim between quotes, so the result parses as
-        ' JSON only when neither holds a double quote or backslash.
-        jsonOpstring = "{" & Chr(34) & "status" & Chr(34) & ":""" & formResult & """, " & Chr(34) & "message" & Chr(34) & ": """ & formResultMessage2 & """}"
+        ' Status and message are written as JSON strings, escaped.
+        jsonOpstring = "{" & Chr(34) & "status" & Chr(34) & ":" & Newtonsoft.Json.JsonConvert.ToString(formResult) & ", " & Chr(34) & "message" & Chr(34) & ": " & Newtonsoft.Json.JsonConvert.ToString(formResultMessage2) & "}"
 
         jsonOp = jsonOpstring
         Return jsonOp

@@ -26,10 +26,21 @@ Public Class SyriraTests
     End Function
 
     <Fact>
-    Public Sub ApprovedSale()
-        Dim reply = Pay("submit", Card("125.50"))
+    Public Sub ApprovedSaleIsRequestedOnce()
+        Dim calls = Function() Text.RegularExpressions.Regex.Matches(Log(), "Dll invoke started").Count
+        Dim before = calls()
+        Dim reply As JObject
+        Using New Dialogs().On("PaymentForm", Sub(form)
+                                                  Dim submit = Dialogs.Control(Of Button)(form, "submit")
+                                                  Dim key = form.GetType().GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                                  form.BeginInvoke(Sub() key.Invoke(form, {New Message(), Keys.Enter})) ' Enter pressed while the terminal works
+                                                  submit.PerformClick()
+                                              End Sub)
+            reply = JObject.Parse(Send(Card("125.50")))
+        End Using
         Assert.Equal({"Success", "[Syrira Code - 00]. APPROVED"}, {CStr(reply("status")), CStr(reply("message"))})
         Assert.Contains("<Amnt>12550</Amnt>", Log())
+        Assert.Equal(before + 1, calls())
     End Sub
 
     <Fact>
@@ -39,8 +50,10 @@ Public Class SyriraTests
     End Sub
 
     <Fact>
-    Public Sub ARequestWithoutTransTimeIsLoggedAndAnsweredWithNothing()
-        Assert.Null(Send(Card("10", time:="")))
+    Public Sub ARequestWithoutTransTimeIsLoggedAndAnsweredAsAFailure()
+        Dim reply = JObject.Parse(Send(Card("10", time:="")))
+        Assert.Equal("Failure", CStr(reply("status")))
+        Assert.StartsWith("Error Value cannot be null.", CStr(reply("message")))
         Assert.Contains("Error Value cannot be null.", Log())
     End Sub
 
