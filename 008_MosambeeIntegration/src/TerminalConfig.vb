@@ -174,6 +174,8 @@ Public Class TerminalConfig
 
         If msgdialog = MsgBoxResult.Yes Then
             Close()
+        Else
+            Return ' the cashier stays on the form: nothing is removed or answered
         End If
 
         ' The stored SERVE values are removed only when not editing and 1003 is configured.

@@ -108,6 +108,7 @@ Module common_connection
                 iniPath = CType(regKey.GetValue("DEPATH") & "\localdata.ini", String)
             End If
         End If
+        If regKey IsNot Nothing Then regKey.Close()
 
         If File.Exists(iniPath) Then
             sql_username = fndecript(readIniValue(iniPath, "LOCAL", "username"))

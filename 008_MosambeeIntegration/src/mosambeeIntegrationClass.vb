@@ -151,6 +151,7 @@ Public Class mosambeeIntegrationClass
                 Return Res
             End If
         Catch ex As Exception
+            WriteErrorLog(ex.Message, False, "mosambeeIntegrationClass", "InitPayConnect", False) ' leaves the failed result
         End Try
 
         Return Res

@@ -167,6 +167,10 @@ Public Class paymentFrm
             ' credentials and ERROR does not. Both mark the pending row and close the form. Any
             ' other status leaves the form open with whatever wallets were already added.
             WriteErrorLog(ex.Message, False, "paymentFrm", "Form Load", False)
+            If requestTxnRes Is Nothing Then ' the error came before any reply: WriteErrorLog left the failed result
+                Me.Close()
+                Return
+            End If
 
             Dim respjson As JObject = JObject.Parse(requestTxnRes)
 
@@ -398,7 +402,7 @@ Public Class paymentFrm
                     Dim posResponse As New ResponseToPOS() With {
                            .status = "failed",
                            .statusCode = "101",
-                           .message = sdepostresp.GetValue("status").ToString,
+                           .message = sdepostresp.GetValue("message").ToString,
                            .PaymentType = walletProviderFullName,
                            .TxnId = transRefId,
                            .RefNo = "",

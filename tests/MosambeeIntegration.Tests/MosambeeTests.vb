@@ -68,8 +68,14 @@ Public Class MosambeeTests
 
     <Fact>
     Public Sub CancelledSetupForgetsTheSettings()
-        Using New Dialogs().On("TerminalConfig", Sub(form) Dialogs.Press(Dialogs.Control(Of TextBox)(form, "partner_id"), Keys.F7)).Answer(DialogResult.Yes)
+        Dim keptOnNo As Integer
+        Using New Dialogs().On("TerminalConfig", Sub(form)
+                                                     Dialogs.Press(Dialogs.Control(Of TextBox)(form, "partner_id"), Keys.F7) ' No: the form stays
+                                                     keptOnNo = CInt(Sql("RPOS7", "select count(*) from MED_ADDON_PAYMENT_INFO where MAPI_VENDOR_CODE = 1003"))
+                                                     Dialogs.Press(Dialogs.Control(Of TextBox)(form, "partner_id"), Keys.F7)
+                                                 End Sub).Answer(DialogResult.No).Answer(DialogResult.Yes)
             Dim reply = Send("init")
+            Assert.NotEqual(0, keptOnNo)
             Assert.Equal({"failed", "configure failed"}, {CStr(reply("status")), CStr(reply("message"))})
         End Using
         Assert.Equal(0, CInt(Sql("RPOS7", "select count(*) from MED_ADDON_PAYMENT_INFO where MAPI_VENDOR_CODE = 1003")))
