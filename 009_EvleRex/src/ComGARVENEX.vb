@@ -468,13 +468,13 @@ Public Class ComGARVENEX
             bdColCode = boColor.ToArgb
 
             If TempDocType = DocType.Print Then
-                ' In Print mode, Line takes BHVWidth and BHVHeight as the far corner of the box.
-                ' In Preview, DrawRectangle takes them as width and height.
+                ' A box's BHVWidth and BHVHeight are its width and height in both modes; Line takes
+                ' the far corner.
                 If shapeType = 1 Then 'If rectangle type is 1 then code inside the if block will be executed
                     vbPrinter.FillColor = fillColor
                     vbPrinter.FillStyle = fillStyle
                     vbPrinter.DrawWidth = borderWidth
-                    vbPrinter.Line(CurrentX, CurrentY, BHVWidth, BHVHeight, bdColCode, True, False)
+                    vbPrinter.Line(CurrentX, CurrentY, CurrentX + BHVWidth, CurrentY + BHVHeight, bdColCode, True, False)
                 ElseIf shapeType = 2 Then 'If rectangle type is 2 then code inside the if block will be executed
                     ' For both line types the last value is an absolute end coordinate, not a
                     ' length, in both modes.
@@ -947,7 +947,7 @@ Public Class ComGARVENEX
                     fontAlg.Alignment = StringAlignment.Near
                     fontSetting = New System.Drawing.Font(BarCodeArray(1), fontSize, FontStyle.Regular)
 
-                    grp.DrawString(printContent, fontSetting, New SolidBrush(Color.Black), currentX, currentY, fontAlg)
+                    grp.DrawString(BarCodeArray(0), fontSetting, New SolidBrush(Color.Black), currentX, currentY, fontAlg)
                 End If
 
             Else
@@ -960,6 +960,7 @@ Public Class ComGARVENEX
                             vbPrinter.PaintPicture(img, currentX, currentY, Single.NaN, Single.NaN)
                         Else
                             grp.DrawImage(img, currentX, currentY)
+                            img.Dispose() ' drawn; a printed one stays with the page until the document ends
 
                         End If
                     End If
@@ -1284,7 +1285,7 @@ Public Class ComGARVENEX
 
 
                 If (DotmatrixEnabled = 1) Then
-                    vbPrinter.ScaleY(CurrentY, ScaleModeConstants.vbHimetric, -1)
+                    vbPrinter.CurrentY = vbPrinter.ScaleY(CurrentY, ScaleModeConstants.vbHimetric, -1)
                 Else
                     vbPrinter.CurrentY = CurrentY
                 End If

@@ -535,10 +535,9 @@ Public Class FrmCustomerMaster
             Dim dgvC As DataGridView = dgv_customermaster
             Dim valid As Boolean = True
             For index As Integer = 0 To dgvC.Rows.Count - 1
-                ' A row counts as changed only when the length of its input differs from the
-                ' length of its stored value. Len of Nothing and of an empty string are both 0, so
-                ' a cleared grid always passes. dvFilter uses the same test.
-                If Len(dgvC.Rows(index).Cells("UnicodeInputvalue").Value) <> Len(dgvC.Rows(index).Cells("UnicodeOldValue").Value) Then
+                ' A row counts as changed when its input differs from its stored value. Nothing and
+                ' an empty string count as the same, so a cleared grid always passes.
+                If Convert.ToString(dgvC.Rows(index).Cells("UnicodeInputvalue").Value) <> Convert.ToString(dgvC.Rows(index).Cells("UnicodeOldValue").Value) Then
                     valid = False
                     Exit For
                 End If
@@ -734,6 +733,7 @@ Public Class FrmCustomerMaster
 #End Region
 
     Private Sub saveCustomer()
+        Dim tran As SqlTransaction = Nothing
         Try
             Dim validationPassed As Boolean
             Dim query As String
@@ -788,16 +788,17 @@ Public Class FrmCustomerMaster
                 End If
             Next
             query = "insert into med_unicode_cust_master(" & coulmn & ") values(" & values & ")"
-            cmd = New SqlCommand(deleteQuery, glb_RLE_CON)
+            tran = glb_RLE_CON.BeginTransaction()
+            cmd = New SqlCommand(deleteQuery, glb_RLE_CON, tran)
             ' A reader left open would block the next command on the same connection, so each
-            ' reader is closed at once. The delete and the insert are separate commands with no
-            ' transaction. If the insert throws, the delete has already removed the customer's
-            ' row, and the catch only shows the message.
+            ' reader is closed at once. The delete and the insert share one transaction: if the
+            ' insert throws, the catch rolls the delete back and shows the message.
             dr = cmd.ExecuteReader
             dr.Close()
-            cmd = New SqlCommand(query, glb_RLE_CON)
+            cmd = New SqlCommand(query, glb_RLE_CON, tran)
             dr = cmd.ExecuteReader
             dr.Close()
+            tran.Commit()
             ' Reloads so the mapped status includes this save. The reload replaces obj_dataview,
             ' so the user's filter is no longer applied to the list.
             setLovList()
@@ -805,6 +806,7 @@ Public Class FrmCustomerMaster
             IsSaved = True
             dgv_custLov.Focus()
         Catch ex As Exception
+            If tran IsNot Nothing AndAlso tran.Connection IsNot Nothing Then tran.Rollback()
             MessageBox.Show("Form Name :- " + Me.Name + vbCrLf + "Function :- saveCustomer" + vbCrLf + ex.Message, "GARVENEX Regional Language Editor", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1)
         End Try
     End Sub

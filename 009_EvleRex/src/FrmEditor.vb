@@ -1258,7 +1258,7 @@ Friend Class FrmEditor
                             saveCode = ToUnicodeTemplate(glb_RLE_InsertQuery).Replace("@regcaption", UnicodeCaption_Data.Replace("'", "''"))
                             saveCode = saveCode.Replace("@normalcaption", normalCaption.Replace("'", "''"))
                             saveCode = saveCode.Replace("@hexcode", englishCaption_Hexadecimal)
-                            saveCode = saveCode.Replace("@langname", glb_RLE_FilterMenuFontName.Replace("'", "''"))
+                            saveCode = saveCode.Replace("@langname", If(glb_RLE_FilterMenuFontName, "").Replace("'", "''"))
                             saveCode = saveCode.Replace("@unicaption8formate", unicodeCaption_8Forma.Replace("'", "''"))
                             saveCode = saveCode.Replace("@insertcode", insertCode.Replace("'", "''"))
                             saveCode = saveCode.Replace("@primarykey", primaryKey.Replace("'", "''"))
@@ -1370,8 +1370,8 @@ Friend Class FrmEditor
             End If
             While ObjReader.Read
                 strlangName = ObjReader("langName").ToString()
-                blnInstalled = CType(ObjReader("installed").ToString(), Integer)
-                blnInstalled1 = CType(ObjReader("installed1").ToString(), Integer)
+                blnInstalled = Val(ObjReader("installed").ToString()) ' a NULL flag counts as 0
+                blnInstalled1 = Val(ObjReader("installed1").ToString())
                 If temp_obj_POSSupLangNameListToolStripMenuItem.Length - 1 < intLocCount Then
                     ReDim Preserve temp_obj_POSSupLangNameListToolStripMenuItem(temp_obj_POSSupLangNameListToolStripMenuItem.Length)
                     temp_obj_POSSupLangNameListToolStripMenuItem(intLocCount) = New ToolStripMenuItem

@@ -24,9 +24,9 @@ Friend Class FrmNewLanguage
                 ' In Edit mode the row being renamed is left out, so its own current name does not
                 ' count as a match. TxtLanguageName.Tag holds its locale id and stays empty until
                 ' a row is double-clicked.
-                obj_dataview.RowFilter = "langName like '" & TxtLanguageName.Text.Trim() & "%' and mll_locale_id<>'" & TxtLanguageName.Tag & "'"
+                obj_dataview.RowFilter = "langName like '" & TxtLanguageName.Text.Trim().Replace("'", "''") & "%' and mll_locale_id<>'" & TxtLanguageName.Tag & "'"
             Else
-                obj_dataview.RowFilter = "langName like '" & TxtLanguageName.Text.Trim() & "%'"
+                obj_dataview.RowFilter = "langName like '" & TxtLanguageName.Text.Trim().Replace("'", "''") & "%'"
             End If
         Catch ex As Exception
             MessageBox.Show("Form Name :- " & Me.Name & vbNewLine & "Function :- TxtLanguageName_TextChanged" & vbNewLine & ex.Message, "GARVENEX Regional Language Editor", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
@@ -82,9 +82,9 @@ Friend Class FrmNewLanguage
 
             If DGV.Rows.Count = 0 Then
                 MessageBox.Show("No records", "GARVENEX Regional Language Editor", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                ' If nothing is listed, the form switches to New mode, which reloads the list
-                ' without the GFT restriction.
-                ButNew_Click(ButNew, New System.EventArgs)
+                ' If nothing is listed in Edit mode, the form switches to New mode, which reloads
+                ' the list without the GFT restriction; an empty New list stays as it is.
+                If Me.Tag = "Edit" Then ButNew_Click(ButNew, New System.EventArgs)
             End If
         Catch ex As Exception
             MessageBox.Show("Form Name :- " & Me.Name & vbNewLine & "Function :- loadLanguageName" & vbNewLine & ex.Message, "GARVENEX Regional Language Editor", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)

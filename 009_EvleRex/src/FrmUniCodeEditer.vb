@@ -114,7 +114,7 @@ Public Class FrmUniCodeEditer
             End If
 
 
-            If Not cnSqliteRegLong Is Nothing Then
+            If cnSqliteRegLong Is Nothing Then
                 cnRegLong.Close()
             Else
                 cnSqliteRegLong.Cancel()

@@ -235,6 +235,7 @@ Module ModBCWFont
             ' Converting the value into Bars and return the value
             sResult = Chr(205) & sResult & C128ToBars(Result) & Chr(206)
         Catch ex As Exception
+            sResult = "" ' a pair that is not numeric: no barcode, rather than one without its start, check and stop
         End Try
         BCW_Code128C = sResult
 

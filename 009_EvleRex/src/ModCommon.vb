@@ -183,6 +183,9 @@ Module ModCommon
             End If
             garvenexPdfFileName = ""
             Dim DocNo As Long = (Directory.GetFiles(garvenexDesignPath & "\PDFDownload\" & garvenexProfileType).Length) + 1
+            Do While File.Exists(garvenexDesignPath & "\PDFDownload\" & garvenexProfileType & "\" & "DOC" & DocNo & "_" & garvenexProfileType & ".pdf")
+                DocNo = DocNo + 1 ' a number left free by a deleted document is taken by an existing one
+            Loop
             garvenexPdfFileName = garvenexDesignPath & "\PDFDownload\" & garvenexProfileType & "\" & "DOC" & DocNo & "_" & garvenexProfileType & ".pdf"
             Dim idx As Integer
             For idx = 0 To pic.PicBox.Length - 1

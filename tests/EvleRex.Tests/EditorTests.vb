@@ -146,4 +146,22 @@ Public Class EditorTests
         Assert.InRange(nameWidth, listWidth - 10, listWidth) ' the names fill the list
         Assert.Equal("அனிதா", Sql(catalog, "select mucm_cust_name from med_unicode_cust_master where mucm_cust_code = 4409"))
     End Sub
+
+    <Fact>
+    Public Sub AnEditOfTheSameLengthIsNotDroppedOnPickingAnotherCustomer()
+        TwoCustomers()
+        Sql(catalog, "insert into med_unicode_cust_master (mucm_cust_code, mucm_cust_name) values (4409, 'abcd')")
+        Using driver = New Dialogs().On("FrmCustomerMaster", Sub(form)
+                                                                 Dim list = Dialogs.Control(Of DataGridView)(form, "dgv_custLov")
+                                                                 list.CurrentCell = list.Rows(1).Cells(1)
+                                                                 Raise(list, "OnClick", EventArgs.Empty)
+                                                                 Dialogs.Control(Of DataGridView)(form, "dgv_customermaster").Rows(1).Cells("UnicodeInputvalue").Value = "abce"
+                                                                 list.CurrentCell = list.Rows(0).Cells(1)
+                                                                 Raise(list, "OnClick", EventArgs.Empty)
+                                                                 Dialogs.Control(Of Button)(form, "butClose").PerformClick()
+                                                             End Sub).Answer(DialogResult.OK).Answer(DialogResult.Yes)
+            doc.ShowCustomerMaster(0)
+            Assert.Contains("Please Save entry then try again.", driver.Messages)
+        End Using
+    End Sub
 End Class

@@ -103,6 +103,14 @@ Public Class PrintingTests
         Using image As New Bitmap(page & ".png")
             Assert.InRange(Enumerable.Range(0, image.Width).Last(Function(x) image.GetPixel(x, 225).GetBrightness() < 0.5), 990, 1010)
         End Using
+        ' After DOC1 is deleted, the next document does not take DOC2's name from the file count.
+        Dim first As String = doc.getPdfFileName().Replace("\", "/")
+        DrawTwoPages(ComGARVENEX.DocType.Print, convertToPdf:=1)
+        doc.endDoc()
+        IO.File.Delete(first)
+        DrawTwoPages(ComGARVENEX.DocType.Print, convertToPdf:=1)
+        doc.endDoc()
+        Assert.EndsWith("DOC3_INVOICE.pdf", doc.getPdfFileName())
     End Sub
 
     <Fact>
