@@ -98,6 +98,8 @@ Public Module common_connection
                 iniPath = evvevo_reg_key.GetValue("DEPATH") & "\localdata.ini"
             End If
         End If
+        If rpos_reg_key IsNot Nothing Then rpos_reg_key.Close()
+        If evvevo_reg_key IsNot Nothing Then evvevo_reg_key.Close()
 
         If System.IO.File.Exists(iniPath) Then
             sql_username = fndecript(readIniValue(iniPath, "LOCAL", "username"), "lambent")
@@ -132,6 +134,7 @@ Public Module common_connection
     Public Function writeIniValue(ByVal iniPath As String, ByVal section As String, ByVal key As String, ByVal value As String) As String
         Dim res As Integer
         res = WritePrivateProfileString(section, key, value, iniPath)
+        writeIniValue = res
     End Function
 
     Public Function setLocalData(ByVal key As String, ByVal value As String, Optional ByVal section As String = "LOCAL") As Boolean

@@ -46,7 +46,7 @@ Public Class payConnectDatalayer
                 baseDbName = "RPOS7"
                 TracDbName = "RPOS7TracDB"
                 AudDbName = "MedAudDBRPOS7"
-            ElseIf prdname = "RPOS6" Then
+            ElseIf prdname = "RPOS6" Or prdname = "RPOS6.5" Or prdname = "RPOS" Then ' as InitApplicationPrep takes them
                 baseDbName = "medishopdb"
                 TracDbName = "RPOSTracDB"
                 AudDbName = "rposauditdb"

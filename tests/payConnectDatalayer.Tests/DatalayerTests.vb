@@ -16,6 +16,7 @@ Public Class DatalayerTests
     <Theory>
     <InlineData("RPOS7", "RPOS7", "RPOS7TracDB", "MedAudDBRPOS7")>
     <InlineData("RPOS6", "medishopdb", "RPOSTracDB", "rposauditdb")>
+    <InlineData("RPOS6.5", "medishopdb", "RPOSTracDB", "rposauditdb")>
     <InlineData("DE", "AlreLin", "DETRACDB", "MedAudDBDE")>
     Public Sub NamesTheDatabasesOfEachProduct(product As String, base As String, trac As String, aud As String)
         Dim pd As New payConnectDatalayer(product)
