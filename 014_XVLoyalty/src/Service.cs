@@ -53,9 +53,7 @@ namespace XVLoyalty
 
         public object PostCancelAmt(RequestParam requestParam, RequestAPI request, string mobileNumber = "")
         {
-            // Reads the same URL key as GetIsRegistered, so decline posts to the registration
-            // endpoint.
-            string url = GetURL("getIsRegistered");
+            string url = GetURL("postCancelAmtURL");
             string postData = Newtonsoft.Json.JsonConvert.SerializeObject(request);
 
             return Post(url + "serviceUserId=" + requestParam.serviceUserId + "&passCode=" + requestParam.passCode +

@@ -24,7 +24,7 @@ namespace XVLoyalty
 
         public static string mobile;
 
-        public static bool Notclosed;
+        public static volatile bool Notclosed; // cleared on the dialog's thread, read afresh by the waiting caller
 
         public static Request request;
 
@@ -73,7 +73,7 @@ namespace XVLoyalty
                     // returns, so res holds the dialog's result before it is logged and returned.
                     do
                     {
-
+                        Thread.Sleep(50);
                     } while (Notclosed != false);
                 }
                 else
@@ -137,7 +137,7 @@ namespace XVLoyalty
             threadShowSales.Start();
             do
             {
-
+                Thread.Sleep(50);
             } while (Notclosed != false);
             Service.log("Final response to POS on Tender::::" + res.ToString());
             return res.ToString();

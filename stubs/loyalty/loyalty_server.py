@@ -5,7 +5,7 @@ A small HTTP server on 127.0.0.1 answering the five calls of 014's Service, at t
 014_XVLoyalty/src/XVLoyalty.config names:
   GET  loyalty/isRegistered   XML: a known mobile is registered; an unknown one is sent an OTP
   GET  loyalty/verifyOTP      XML: the right OTP registers the mobile
-  POST loyalty/transactionStatus, loyalty/redeem, and loyalty/isRegistered (the decline), JSON:
+  POST loyalty/transactionStatus, loyalty/redeem, and loyalty/cancel (the decline), JSON:
        a known redemption request ID (the body's otp) has its amount and the customer's balance
 Every call needs the shop's serviceUserId, passCode and rootOrderNo. What lies outside the
 suite is done through the stand-in's own paths: POST standin/customer {"mobile"} registers a
@@ -113,7 +113,7 @@ class Handler(BaseHTTPRequestHandler):
                 request['state'] = 'redeemed'
                 request['balance'] = request['balance'] - request['amount']
                 return self.answer(json_reply(200, 'Redeemed', dict(request, billId=body.get('billId'))))
-            if path == 'loyalty/isRegistered':
+            if path == 'loyalty/cancel':
                 request['state'] = 'declined'
                 return self.answer(json_reply(200, 'Request declined'))
         self.send_error(404)

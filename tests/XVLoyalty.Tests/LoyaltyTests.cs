@@ -73,7 +73,7 @@ namespace XVLoyalty.Tests
                 "GET loyalty/verifyOTP?" + shop + "&mobile=9800000003&otp=123456",
                 "POST loyalty/transactionStatus?" + shop + "&skewCode=724",
                 "POST loyalty/redeem?" + shop + "&skewCode=724",
-                "POST loyalty/isRegistered?" + shop + "&skewCode=724" }, sent);
+                "POST loyalty/cancel?" + shop + "&skewCode=724" }, sent);
         }
 
         [Fact]
