@@ -153,11 +153,11 @@ Public Class ClsPrinterStatus
                             StatusMessagePOP = "Printer Status:-Paused"
                             PrintDirectlyToPrinterInfo = PrintDirectlyToPrinterInfo + " Status is Paused."
                             PrinterPopup = 2
-                        ElseIf TempPrinterState = 4 Then
+                        ElseIf TempPrinterStatus = 4 Then
                             StatusMessagePOP = "Printer Status:-Printing"
                             PrintDirectlyToPrinterInfo = PrintDirectlyToPrinterInfo + " Status is Printing."
                             PrinterPopup = 2
-                        ElseIf TempPrinterState = 5 Then
+                        ElseIf TempPrinterStatus = 5 Then
                             StatusMessagePOP = "Printer Status:-Warming up"
                             PrintDirectlyToPrinterInfo = PrintDirectlyToPrinterInfo + " Status is Warming up."
                             PrinterPopup = 2
@@ -441,7 +441,7 @@ Public Class ClsPrinterStatus
         Try
             ' Concatenating the Boolean writes "True" or "False" into the command. Shell is called
             ' with wait True, so this blocks until wmic exits.
-            Shell(WMICMMD & SelectedPrinterName.Replace("'", "\'") & "' set Direct=" & EnableDisable, vbHide, True)
+            Shell(WMICMMD & EscapeWqlValue(SelectedPrinterName) & "' set Direct=" & EnableDisable, vbHide, True)
         Catch ex As System.Management.ManagementException
         End Try
     End Sub
@@ -474,7 +474,7 @@ Public Class ClsPrinterStatus
                         ' runs, so that step has to stay ahead of the delete loop.
                         If DefaultPrinterName.ToLower = PrinterName.ToLower Then
                             For J = 0 To TotalPrinterList.Count - 1
-                                If TotalPrinterList(J).ToString.ToLower <> PrinterName.ToString.ToLower Then
+                                If Not StrSplitValue.Contains(TotalPrinterList(J).ToString, StringComparer.OrdinalIgnoreCase) Then ' one that stays
                                     SetDefaultSystemPrinter(TotalPrinterList(J).ToString)
                                     Exit For
                                 End If
