@@ -95,9 +95,9 @@ Public Class SylaZa
                     ' 2.5 gives 2.
                     updateversion = row("NPU_UPDATE_VERSION").ToString & "." & CStr(Math.Round(Convert.ToDouble(row("NPU_UPDATE_EXE_VERSION").ToString())))
                 ElseIf baseProduct = 5 Then
-                    ' The double is stored as text, so trailing zeros are lost: 7.50 becomes "7.5"
-                    ' and gives minor 5.
-                    updateversion = Convert.ToDouble(row("NPU_UPDATE_EXE_VERSION").ToString())
+                    ' The exe version is taken as written, so "7.10" gives minor 10, as the current
+                    ' version's text does.
+                    updateversion = row("NPU_UPDATE_EXE_VERSION").ToString().Trim()
                 End If
                 If baseProduct = 3 Or baseProduct = 5 Then
                     Try

@@ -43,7 +43,7 @@ Public Class SylaZaTests
     <Theory>
     <InlineData(3, "4.9", "4", "10", "2/P")>
     <InlineData(3, "4", "4", "0.4", "7/C")>
-    <InlineData(5, "7.5", "", "7.50", "7/C")>
+    <InlineData(5, "7.9", "", "7.10", "2/P")>
     <InlineData(1, "1.2.3", "122", "", "8/C")>
     Public Sub ComparesVersionsAsEachEditionDoes(edition As Integer, current As String, update As String, exe As String, expected As String)
         Dim patches = Install(edition, current, {"301", "1", "P", update, exe})
