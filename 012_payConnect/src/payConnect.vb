@@ -43,6 +43,7 @@ Public Class payConnectClass
             ElseIf productName = "TRUEPOS" Then
                 currentDir = regKey.GetValue("TRUEPOSPATH")
             End If
+            If regKey IsNot Nothing Then regKey.Close()
             ' The DllClass entry is read for every request, but only the Case Else branch uses it;
             ' the INI section is the integration type code.
             dllClass = readConfiguration.readIniValue(currentDir & "\Binn\PayConnect\dllConfig.ini", intergrationType, "DllClass")
