@@ -56,8 +56,7 @@ Public Class ClsPrinterStatus
     ''' server answers.
     ''' </summary>
     Public Function SystemNetworkConnection() As Boolean
-        Dim Connect As Boolean = My.Computer.Network.IsAvailable
-        Return Connect
+        Return My.Computer.Network.IsAvailable
     End Function
 
     ''' <summary>
@@ -81,12 +80,11 @@ Public Class ClsPrinterStatus
         Dim objWMIService As Object = New ManagementScope(ManagementPath.DefaultPath)
         objWMIService.Connect()
 
-        Dim SampleQuery As New SelectQuery
-        SampleQuery.QueryString = PrinterAPIQuery + EscapeWqlValue(StatusPrinterName) + "'"
-        Dim Search As New ManagementObjectSearcher(objWMIService, SampleQuery)
+        Dim PrinterQuery As New SelectQuery
+        PrinterQuery.QueryString = PrinterAPIQuery + EscapeWqlValue(StatusPrinterName) + "'"
+        Dim Search As New ManagementObjectSearcher(objWMIService, PrinterQuery)
         Dim BaseObjects As ManagementObjectCollection = Search.Get()
-        Dim PrinterStatusInfo As String
-        PrinterStatusInfo = ""
+        Dim PrinterStatusInfo As String = ""
         Try
             Dim Obj As ManagementObject
             Dim GetPrinterName As String = ""
@@ -194,9 +192,9 @@ Public Class ClsPrinterStatus
         Catch ex As System.Management.ManagementException
             ' Only ManagementException is caught here. The report string, status text and message
             ' all carry the same exception text.
-            StatusMessagePOP = "Exception:-" + ex.Message.ToString
-            PrinterStatusInfo = "Exception:-" + ex.Message.ToString
-            MessageBoxMessage = "Exception:-" + ex.Message.ToString
+            StatusMessagePOP = "Exception:-" + ex.Message
+            PrinterStatusInfo = "Exception:-" + ex.Message
+            MessageBoxMessage = "Exception:-" + ex.Message
             PrinterPopup = 3
         End Try
         Return PrinterStatusInfo
@@ -228,12 +226,11 @@ Public Class ClsPrinterStatus
         Dim objWMIService As Object = New ManagementScope(ManagementPath.DefaultPath)
         objWMIService.Connect()
 
-        Dim SampleQuery As New SelectQuery
-        SampleQuery.QueryString = PrinterAPIQuery + EscapeWqlValue(StatusPrinterName) + "'"
-        Dim Search As New ManagementObjectSearcher(objWMIService, SampleQuery)
+        Dim PrinterQuery As New SelectQuery
+        PrinterQuery.QueryString = PrinterAPIQuery + EscapeWqlValue(StatusPrinterName) + "'"
+        Dim Search As New ManagementObjectSearcher(objWMIService, PrinterQuery)
         Dim BaseObjects As ManagementObjectCollection = Search.Get()
         Dim StatusInfo As New ArrayList
-        StatusInfo.Clear()
         Try
             Dim Obj As ManagementObject
             Dim GetPrinterName As String = ""
@@ -264,7 +261,7 @@ Public Class ClsPrinterStatus
                 End If
             Next
         Catch ex As System.Management.ManagementException
-            StatusInfo.Add("Exception:-" + ex.Message.ToString)
+            StatusInfo.Add("Exception:-" + ex.Message)
         End Try
         Return StatusInfo
     End Function
@@ -276,13 +273,12 @@ Public Class ClsPrinterStatus
         Dim objWMIService As Object = New ManagementScope(ManagementPath.DefaultPath)
         objWMIService.Connect()
 
-        Dim SampleQuery As New SelectQuery
-        SampleQuery.QueryString = PrinterAPIQuery + EscapeWqlValue(StatusPrinterName) + "'"
-        Dim Search As New ManagementObjectSearcher(objWMIService, SampleQuery)
+        Dim PrinterQuery As New SelectQuery
+        PrinterQuery.QueryString = PrinterAPIQuery + EscapeWqlValue(StatusPrinterName) + "'"
+        Dim Search As New ManagementObjectSearcher(objWMIService, PrinterQuery)
         Dim BaseObjects As ManagementObjectCollection = Search.Get()
 
-        Dim PrinterStatusInfo As String
-        PrinterStatusInfo = ""
+        Dim PrinterStatusInfo As String = ""
         Try
             Dim Obj As ManagementObject
             Dim GetPrinterName As String = ""
@@ -326,7 +322,7 @@ Public Class ClsPrinterStatus
                 End If
             Next
         Catch ex As System.Management.ManagementException
-            PrinterStatusInfo = "Exception:-" + ex.Message.ToString
+            PrinterStatusInfo = "Exception:-" + ex.Message
         End Try
         Return PrinterStatusInfo
     End Function
@@ -370,15 +366,12 @@ Public Class ClsPrinterStatus
 
     Public Function GetSetAsDefaultPrinter() As String
         ' A new PrinterSettings starts with the current default printer's name.
-        Dim Settings As New PrinterSettings
-        Dim DefaultPrinter As String = Settings.PrinterName
-        Return DefaultPrinter
+        Return New PrinterSettings().PrinterName
     End Function
 
     Public Function GetPrinterList() As ArrayList
         Dim I As Integer
         Dim PrinterList As New ArrayList
-        PrinterList.Clear()
         ' Keeps the order of PrinterSettings.InstalledPrinters.
         For I = 0 To PrinterSettings.InstalledPrinters.Count - 1
             PrinterList.Add(PrinterSettings.InstalledPrinters.Item(I))
@@ -392,11 +385,10 @@ Public Class ClsPrinterStatus
     ''' default.
     ''' </summary>
     Public Function SharePrinterSystemPing(ByVal SharePrinterName As String) As Boolean
-        Dim SystenName As String
-        SystenName = GetSharePrinterServerName(SharePrinterName)
-        If SystenName <> "" Then
-            If Not IPSystemNamePing(SystenName) Then
-                If Not TelNetConnect(SystenName, 139) Then Return False
+        Dim ServerName As String = GetSharePrinterServerName(SharePrinterName)
+        If ServerName <> "" Then
+            If Not IPSystemNamePing(ServerName) Then
+                If Not TelNetConnect(ServerName, 139) Then Return False
                 Return True
             Else
                 Return True
@@ -405,11 +397,8 @@ Public Class ClsPrinterStatus
     End Function
 
     Private Function GetSharePrinterServerName(ByVal SharePrinterName As String) As String
-        Dim SharePrinterSystemName As String
-        SharePrinterSystemName = ""
-        Dim FullShareName As String
-        FullShareName = ""
-        FullShareName = SharePrinterName
+        Dim SharePrinterSystemName As String = ""
+        Dim FullShareName As String = SharePrinterName
         ' "\\srv\prn" splits on "\" into {"", "", "srv", "prn"}, four parts, and index 2 is the
         ' server. Any other shape gives "".
         If FullShareName.Split("\").Length = 4 Then
@@ -422,11 +411,9 @@ Public Class ClsPrinterStatus
         Try
             Dim p As New Ping()
             Dim reply As PingReply
-            Dim PingStatus As String
             ' Any exception, such as an unresolvable host, ends in the Catch and yields False.
             reply = p.Send(IpSystemName)
-            PingStatus = reply.Status.ToString
-            If PingStatus.ToString = IPStatus.Success.ToString Then
+            If reply.Status = IPStatus.Success Then
                 Return True
             Else
                 Return False
@@ -436,17 +423,16 @@ Public Class ClsPrinterStatus
         End Try
     End Function
 
-    Private Const WMICMMD As String = "wmic printer where Name='"
+    Private Const WmicPrinterByName As String = "wmic printer where Name='"
     Public Sub PrintDirectlyToThePrinterEnableDisable(ByVal EnableDisable As Boolean, ByVal SelectedPrinterName As String)
         Try
             ' Concatenating the Boolean writes "True" or "False" into the command. Shell is called
             ' with wait True, so this blocks until wmic exits.
-            Shell(WMICMMD & EscapeWqlValue(SelectedPrinterName) & "' set Direct=" & EnableDisable, vbHide, True)
+            Shell(WmicPrinterByName & EscapeWqlValue(SelectedPrinterName) & "' set Direct=" & EnableDisable, vbHide, True)
         Catch ex As System.Management.ManagementException
         End Try
     End Sub
 
-    Private Const WMICMDDELETE As String = "wmic printer where Name='"
 
     ''' <summary>
     ''' Takes one name or several separated by commas. Nothing happens when only one printer is
@@ -486,7 +472,7 @@ Public Class ClsPrinterStatus
                         PrinterName = StrSplitValue(I).ToString
                         ' Share names get their backslashes doubled for the wmic WQL literal.
                         ComparePrinter = AddSlashSharePrinterName(PrinterName)
-                        Shell(WMICMMD & ComparePrinter.Replace("'", "\'") & "' Delete", vbHide, True)
+                        Shell(WmicPrinterByName & ComparePrinter.Replace("'", "\'") & "' Delete", vbHide, True)
                     Next
                 End If
             End If
@@ -496,10 +482,7 @@ Public Class ClsPrinterStatus
 
     Private Function AddSlashSharePrinterName(ByVal PrinterName As String) As String
         Dim EncodeShareName As String
-        EncodeShareName = ""
-        Dim FullShareName As String
-        FullShareName = ""
-        FullShareName = PrinterName
+        Dim FullShareName As String = PrinterName
         If FullShareName.Split("\").Length = 4 Then
             ' "\\srv\prn" becomes "\\\\srv\\prn".
             EncodeShareName = "\\\\" + FullShareName.Split("\").GetValue(2).ToString + "\\" + FullShareName.Split("\").GetValue(3).ToString
