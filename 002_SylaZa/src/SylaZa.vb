@@ -49,7 +49,7 @@ Public Class SylaZa
 
     End Sub
 
-    ''updateing
+    ' Classifies each pending patch against the installed version.
     Public Sub processPatch()
         Dim strqry As String = "select npu_code,NPU_UPDATE_VERSION,NPU_UPDATE_EXE_VERSION from NT_PATCHES_UPDATE where NPU_REMARKS=1 and ISNULL(NULLIF(NPU_STATUS,''),'P') ='P'"
 
@@ -58,31 +58,30 @@ Public Class SylaZa
             WriteErrorLog("No patch is pending", False, "", "", False)
             Exit Sub
         End If
-        Dim strcurversion As String
         ' This call also sets baseDbName as a side effect, and updateStatus writes its
         ' notification into that database, so it must run before the loop below.
-        strcurversion = getPosVersion(baseProduct)
-        Dim incServerVersion_maj As Integer
-        Dim incServerVersion_min As Integer
-        Dim incCurrentVersion_maj As Integer
-        Dim incCurrentVersion_min As Integer
+        Dim currentVersion As String = getPosVersion(baseProduct)
+        Dim serverMajor As Integer
+        Dim serverMinor As Integer
+        Dim currentMajor As Integer
+        Dim currentMinor As Integer
         If baseProduct = 3 Or baseProduct = 5 Then
             Try
                 ' A version with no dot makes index 1 throw, so the catch uses minor 0. For
                 ' example, "4" gives 4.0.
-                incCurrentVersion_min = strcurversion.Split(".")(1)
-                incCurrentVersion_maj = strcurversion.Split(".")(0)
+                currentMinor = currentVersion.Split(".")(1)
+                currentMajor = currentVersion.Split(".")(0)
 
             Catch ex As Exception
-                incCurrentVersion_min = 0
-                incCurrentVersion_maj = strcurversion.Split(".")(0)
+                currentMinor = 0
+                currentMajor = currentVersion.Split(".")(0)
             End Try
 
         Else
             ' For other editions the dots are dropped and the result is one number, so "1.2.3"
             ' becomes major 123 with minor 0.
-            incCurrentVersion_maj = strcurversion.Replace(".", "")
-            incCurrentVersion_min = 0
+            currentMajor = currentVersion.Replace(".", "")
+            currentMinor = 0
         End If
 
         If dt.Rows.Count > 0 Then
@@ -101,26 +100,26 @@ Public Class SylaZa
                 End If
                 If baseProduct = 3 Or baseProduct = 5 Then
                     Try
-                        incServerVersion_min = updateversion.Split(".")(1)
-                        incServerVersion_maj = updateversion.Split(".")(0)
+                        serverMinor = updateversion.Split(".")(1)
+                        serverMajor = updateversion.Split(".")(0)
 
                     Catch ex As Exception
-                        incServerVersion_min = 0
-                        incServerVersion_maj = updateversion.Split(".")(0)
+                        serverMinor = 0
+                        serverMajor = updateversion.Split(".")(0)
                     End Try
                 Else
-                    incServerVersion_maj = updateversion
-                    incServerVersion_min = 0
+                    serverMajor = updateversion
+                    serverMinor = 0
                 End If
                 ' Major is compared first, then minor, both as integers, so 4.10 is newer than
                 ' 4.9. Newer versions get code 2 and stay 'P'. Equal versions get 7 and older ones
                 ' get 8, both closed with 'C'.
-                If incServerVersion_maj > incCurrentVersion_maj Then
+                If serverMajor > currentMajor Then
                     updateStatus(row("NPU_CODE").ToString, "2", "P", "New update info received")
-                ElseIf incServerVersion_maj = incCurrentVersion_maj Then
-                    If incServerVersion_min > incCurrentVersion_min Then
+                ElseIf serverMajor = currentMajor Then
+                    If serverMinor > currentMinor Then
                         updateStatus(row("NPU_CODE").ToString, "2", "P", "New update info received")
-                    ElseIf incServerVersion_min = incCurrentVersion_min Then
+                    ElseIf serverMinor = currentMinor Then
                         updateStatus(row("NPU_CODE").ToString, "7", "C", "Patch already applied")
                     Else
                         updateStatus(row("NPU_CODE").ToString, "8", "C", "Patch lesser than current patch")
@@ -194,12 +193,11 @@ Public Class SylaZa
         If product = "5" Then
             samVersion = "7.0.0.RC" + strVersion
         ElseIf product = "3" Then
-            Dim strinc() As String
-            strinc = Split(strVersion, ".")
-            If strinc.Length = 1 Then
-                samVersion = strinc(0).ToString().Insert(1, ".").Insert(3, ".").Insert(5, ".")
+            Dim versionParts() As String = Split(strVersion, ".")
+            If versionParts.Length = 1 Then
+                samVersion = versionParts(0).Insert(1, ".").Insert(3, ".").Insert(5, ".")
             Else
-                samVersion = strinc(0).ToString().Insert(1, ".").Insert(3, ".").Insert(5, ".") + "_" + strinc(1).ToString()
+                samVersion = versionParts(0).Insert(1, ".").Insert(3, ".").Insert(5, ".") + "_" + versionParts(1)
             End If
         ElseIf product = "1" Then
             samVersion = strVersion
@@ -207,8 +205,7 @@ Public Class SylaZa
         Return samVersion
     End Function
     Public Function getSAMUrl() As String
-        Dim solbeniaServer As String
-        solbeniaServer = getLocalData("GFTSERVER", "LOCAL")
+        Dim solbeniaServer As String = getLocalData("GFTSERVER", "LOCAL")
         ' An unset server address is raised as an error instead of being returned as an empty
         ' string.
         If String.IsNullOrEmpty(solbeniaServer) Then
