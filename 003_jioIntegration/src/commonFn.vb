@@ -33,9 +33,9 @@ Module commonFn
     Private Declare Function InternetGetConnectedState Lib "wininet" (ByRef dwFlags As Integer, ByVal dwReserved As Integer) As Integer
 
     Public Function IsInternetOn() As Boolean
-        Dim lngFlags As Integer = Nothing
+        Dim flags As Integer
 
-        If InternetGetConnectedState(lngFlags, 0) = 1 Then
+        If InternetGetConnectedState(flags, 0) = 1 Then
             Return True
         Else
             Return False
@@ -52,7 +52,6 @@ Module commonFn
     Sub init(ByVal ip As String)
         Dim inputParam As JObject = JObject.Parse(ip)
         Dim jsonStr, pType, currentDate, currentTime, msg As String
-        Dim dn As DataTable
         Dim objDB As classConnection
         jsonStr = inputParam.SelectToken("Contact").ToString()
 
@@ -65,7 +64,6 @@ Module commonFn
         Dim array As JArray = JArray.Parse(jsonStr)
 
         Dim jsonObj As JToken = array.First
-        dn = New DataTable()
         mail = jsonObj("Mail").ToString()
         phno = jsonObj("PhNo").ToString()
 
@@ -152,11 +150,11 @@ Module commonFn
 
         'Decryption
         Crypted = Convert.FromBase64String(cryptText)
-        Dim str(Crypted.Length - 1) As Byte
+        Dim plainBytes(Crypted.Length - 1) As Byte
         Dim mstream2 As New MemoryStream(Crypted)
         EncrStream = New CryptoStream(mstream2, Decryptor, CryptoStreamMode.Read)
-        Dim count As Integer = EncrStream.Read(str, 0, str.Length)
-        Return System.Text.Encoding.UTF8.GetString(str, 0, count)
+        Dim count As Integer = EncrStream.Read(plainBytes, 0, plainBytes.Length)
+        Return System.Text.Encoding.UTF8.GetString(plainBytes, 0, count)
     End Function
 
     Sub getMerchantProfile()
@@ -168,19 +166,17 @@ Module commonFn
         Dim superMerchantId As String
         Dim mccCode As String
         Dim objDB As classConnection
-        Dim objDBCron As classConnection
-        Dim jioDTL As String
+        Dim merchantId As String
         Dim tid As String
         Dim respCode As String
         Dim message As String
         Dim notificationNum As String
         Dim data As DataTable
-        Dim dongleId As String
+        Dim storedToken As String
         Dim businessName As String
-        Dim issRefund As String
+        Dim issueRefund As String
         Dim tipPermission As String
         Dim tipPercent As String
-        Dim objDBFail As classConnection
 
         Dim objDBFailOff As classConnection
 
@@ -190,33 +186,26 @@ Module commonFn
 
         If IsOffline = "true" And IsServer = "false" Then
             objDB = New classConnection(PrdName, True)
-            objDBFail = New classConnection(PrdName, True)
-            objDBCron = New classConnection(PrdName, True)
             objDBFailOff = New classConnection(PrdName, True)
         Else
             objDB = New classConnection(PrdName)
-            objDBFail = New classConnection(PrdName)
-            objDBCron = New classConnection(PrdName)
             objDBFailOff = New classConnection(PrdName)
 
         End If
 
-
-        data = New DataTable
-
         Try
             data = objDB.GetDataTable("select * from JIO_INTG_DTL where counter_name = '" & SqlText(cntrName) & "'", Nothing)
-            jioDTL = data.Rows(0).Item(0)
+            merchantId = data.Rows(0).Item(0)
             tid = data.Rows(0).Item(1)
 
             Dim jioObj As New jioIntegrationClass
-            dongleId = jioObj.GetToken()
+            storedToken = jioObj.GetToken()
 
             'Requesting Merchant Profile
-            reqParams = "requestType=1006&mid=" & jioDTL & "&tid=" & tid
-            encryptedReq = EnCrypt(Trim(reqParams), dongleId.Substring(0, 16))
+            reqParams = "requestType=1006&mid=" & merchantId & "&tid=" & tid
+            encryptedReq = EnCrypt(Trim(reqParams), storedToken.Substring(0, 16))
             Dim plugnplay As New JioMoneyWinSDK.PlugNPlay
-            profile = plugnplay.doTransaction(encryptedReq, jioDTL, tid, "0.00", 1006, "PROD", Nothing)
+            profile = plugnplay.doTransaction(encryptedReq, merchantId, tid, "0.00", 1006, "PROD", Nothing)
             Dim objRes As JObject = JObject.Parse(profile)
             If profile.Contains("merProfile") = False Then
                 Dim array As JArray = JArray.Parse(objRes.SelectToken("result").ToString)
@@ -250,7 +239,7 @@ Module commonFn
 
                 Dim array2 As JArray = JArray.Parse(terminalList)
                 Dim jsonObj2 As JToken = array2.First
-                issRefund = jsonObj2.SelectToken("permissions")("issueRefund").ToString()
+                issueRefund = jsonObj2.SelectToken("permissions")("issueRefund").ToString()
 
                 message = objRes.SelectToken("responseMessage")
             End If
@@ -266,12 +255,11 @@ Module commonFn
 
             If String.Compare(respCode, "0200") <> 0 And String.Compare(respCode, "9999") <> 0 Then
 
-                Dim newToken As String = Decrypt(objRes.SelectToken("newToken"), dongleId.Substring(0, 16))
+                Dim newToken As String = Decrypt(objRes.SelectToken("newToken"), storedToken.Substring(0, 16))
                 'Update Into MerchantProfile Table
-                objDBFailOff.ExecuteQryUHE("update JIO_INTG_DTL set merchant_name = '" & SqlText(merchantname) & "' , super_merchant_id = '" & SqlText(superMerchantId) & "',mcc_code = '" & SqlText(mccCode) & "',business_name = '" & SqlText(businessName) & "',tip_permission = '" & SqlText(tipPermission) & "',tip_percent = '" & SqlText(tipPercent) & "',notification_number = '" & SqlText(notificationNum) & "',issue_refund = '" & SqlText(issRefund) & "' where counter_name = '" & SqlText(cntrName) & "' ", True)
+                objDBFailOff.ExecuteQryUHE("update JIO_INTG_DTL set merchant_name = '" & SqlText(merchantname) & "' , super_merchant_id = '" & SqlText(superMerchantId) & "',mcc_code = '" & SqlText(mccCode) & "',business_name = '" & SqlText(businessName) & "',tip_permission = '" & SqlText(tipPermission) & "',tip_percent = '" & SqlText(tipPercent) & "',notification_number = '" & SqlText(notificationNum) & "',issue_refund = '" & SqlText(issueRefund) & "' where counter_name = '" & SqlText(cntrName) & "' ", True)
 
-                Dim token As New jioIntegrationClass
-                token.SetNewToken(profile)
+                jioObj.SetNewToken(profile)
 
             End If
         Catch ex As Exception

@@ -27,8 +27,6 @@ Public Class jioIntegrationClass
         Res = ""
         Dim cardPayment As cardPaymentFrm
         Dim con As classConnection
-        Dim offme As mapMyDevice
-        Dim config As TerminalConfig
         Dim payFrm As paymentFrm
         Dim refund As refundFrm
         Try
@@ -160,8 +158,6 @@ Public Class jioIntegrationClass
         Finally
             payFrm = Nothing
             refund = Nothing
-            config = Nothing
-            offme = Nothing
         End Try
         Return Res
     End Function
@@ -193,8 +189,7 @@ Public Class jioIntegrationClass
             Else
                 confDet = New classConnection(PrdName)
             End If
-            Dim userDetails As New DataTable
-            userDetails = confDet.GetDataTable("select * from JIO_INTG_DTL where counter_name = '" & SqlText(cntrName) & "'", Nothing)
+            Dim userDetails As DataTable = confDet.GetDataTable("select * from JIO_INTG_DTL where counter_name = '" & SqlText(cntrName) & "'", Nothing)
             ' With IsConfigEdit "1" and a registered counter, setup reopens and the profile is
             ' refreshed. The method then returns without taking the registration path.
             If IsConfigEdit = "1" And userDetails.Rows.Count > 0 Then
@@ -207,16 +202,14 @@ Public Class jioIntegrationClass
                 Call getMerchantProfile()
                 Return Res
             End If
-            Dim chk As New DataTable
-            chk = confDet.GetDataTable("select * from sys.tables where name = 'JIO_INTG_DTL'", Nothing)
+            Dim chk As DataTable = confDet.GetDataTable("select * from sys.tables where name = 'JIO_INTG_DTL'", Nothing)
             Dim con As classConnection
             If IsServer = "false" And IsOffline = "true" Then
                 con = New classConnection(PrdName, True)
             Else
                 con = New classConnection(PrdName)
             End If
-            Dim dt As New DataTable
-            dt = con.GetDataTable("select * from JIO_INTG_DTL where counter_name = '" & SqlText(cntrName) & "'", Nothing)
+            Dim dt As DataTable = con.GetDataTable("select * from JIO_INTG_DTL where counter_name = '" & SqlText(cntrName) & "'", Nothing)
             ' First call for a counter inserts its row and shows setup. Res is checked after
             ' this block either way.
             If dt.Rows.Count = 0 Then
@@ -292,8 +285,8 @@ Public Class jioIntegrationClass
     ''' </summary>
     Public Function GetToken() As String
         Dim con As classConnection
-        Dim dt As New DataTable
-        Dim toke As String = ""
+        Dim dt As DataTable
+        Dim token As String = ""
         Try
             InitApplicationPrep(PrdName)
             initializeConnectionObject(PrdName)
@@ -303,11 +296,11 @@ Public Class jioIntegrationClass
                 con = New classConnection(PrdName)
             End If
             dt = con.GetDataTable("select token from JIO_INTG_DTL where counter_name = '" & SqlText(cntrName) & "'", Nothing)
-            toke = CStr(dt.Rows(0).Item(0))
+            token = CStr(dt.Rows(0).Item(0))
         Catch ex As Exception
             WriteErrorLog(ex.Message, False, "jioIntegrationClass", "", False)
         End Try
-        Return toke
+        Return token
     End Function
 
     Public Sub SetNewToken(response As String)
@@ -323,12 +316,12 @@ Public Class jioIntegrationClass
             Else
                 con = New classConnection(PrdName)
             End If
-            Dim ToKe As String = GetToken()
+            Dim storedToken As String = GetToken()
             ' The first 16 characters of the stored token are the key for decrypting the new
             ' one. A stored token shorter than 16, including the "" GetToken returns on
             ' failure, makes Substring throw. That error is logged and the stored token stays
             ' unchanged.
-            Dim newToken As String = Decrypt(CStr(reqCollection.SelectToken("newToken")), ToKe.Substring(0, 16))
+            Dim newToken As String = Decrypt(CStr(reqCollection.SelectToken("newToken")), storedToken.Substring(0, 16))
             con.ExecuteQryUHE("update JIO_INTG_DTL set token = '" & SqlText(newToken) & "' where counter_name = '" & SqlText(cntrName) & "'", True)
         Catch ex As Exception
             WriteErrorLog(ex.Message, False, "jioIntegrationClass", "", False)
