@@ -49,7 +49,7 @@ Public Class TerminalConfig
     End Sub
 
     Private Sub cmdConfig_Click(sender As Object, e As EventArgs) Handles cmdConfig.Click
-        Dim merchantId, custId, rJson, authtoke As String
+        Dim merchantId, custId, rJson, authToken As String
         Dim jsonWithoutRes As New JObject
         Dim objcon As classConnection
 
@@ -89,10 +89,10 @@ Public Class TerminalConfig
 
                 rJson = rJson & "]}"
 
-                jsonWithRes = JObject.Parse(WRequest(FinjaServer("FINJASERVER", "https://pos-payment-qa.example") & "/payments/finja/register", rJson.ToString, ""))
+                jsonWithRes = JObject.Parse(WRequest(FinjaServer("FINJASERVER", "https://pos-payment-qa.example") & "/payments/finja/register", rJson, ""))
 
-                authtoke = ""
-                Dim fintId As String = ""
+                authToken = ""
+                Dim tillId As String = ""
                 ' Only code "0" counts as success. Any other code reads "msg" and clears this
                 ' terminal's settings.
                 If jsonWithRes.SelectToken("code").ToString() = "0" Then
@@ -103,8 +103,8 @@ Public Class TerminalConfig
                         ' The match on this terminal's name ignores case. If several devices
                         ' match, the last one's key and till ID are kept.
                         If getJson("device_name").ToString().ToUpper() = cntrName.ToUpper() Then
-                            authtoke = getJson("auth_key").ToString()
-                            fintId = getJson("finja_till_id").ToString()
+                            authToken = getJson("auth_key").ToString()
+                            tillId = getJson("finja_till_id").ToString()
 
                         End If
                         ' Only the device name is upper-cased, so user_name must be stored in
@@ -128,8 +128,8 @@ Public Class TerminalConfig
                     ' as empty strings.
                     updateConfigValue(1004, cntrName, "customer_id", custId)
                     updateConfigValue(1004, cntrName, "merchant_id", merchantId)
-                    updateConfigValue(1004, cntrName, "till_id", fintId)
-                    updateConfigValue(1004, cntrName, "auth_token", authtoke)
+                    updateConfigValue(1004, cntrName, "till_id", tillId)
+                    updateConfigValue(1004, cntrName, "auth_token", authToken)
 
                     jsonWithoutRes("status") = "success"
                     jsonWithoutRes("message") = "configured successfully"

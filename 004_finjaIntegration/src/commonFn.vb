@@ -62,12 +62,9 @@ Module commonFn
         IsServer = jsonObj.SelectToken("IsServer").ToString().ToLower()
         IsOffline = jsonObj.SelectToken("IsOffline").ToString().ToLower()
         Dim arrayObj As JToken = JArray.Parse(contact).First()
-        Dim dtCont As New DataTable()
         mail = arrayObj("Mail").ToString()
         phno = arrayObj("PhNo").ToString()
         billNo = jsonObj.SelectToken("BillNo").ToString()
-        Dim nDate = Date.Now.ToString("yyyy/MM/dd")
-        Dim nTime = Date.Now.ToString("HH:mm:ss")
         Dim strTxnType As String = jsonObj.SelectToken("TxnType").ToString()
         If strTxnType = "refund" Or strTxnType = "refundwoi" Then
             RefundUser = jsonObj.SelectToken("UserId").ToString()
@@ -140,26 +137,25 @@ Module commonFn
         Return Encoding.UTF8.GetString(bytes, 0, readCount)
     End Function
     Public Sub tagCheck(input As String)
-        Dim o As JObject
-        o = JObject.Parse(input)
-        Dim m1 As JToken = o.SelectToken("TxnType")
-        Select Case m1
+        Dim request As JObject = JObject.Parse(input)
+        Dim txnType As JToken = request.SelectToken("TxnType")
+        Select Case txnType
             Case "card"
-                If o.SelectToken("Amount").ToString() = "" Then
+                If request.SelectToken("Amount").ToString() = "" Then
                     WriteErrorLog("Amount is mandatory!", False, "paymentFrm", "", True)
                     Res = "{""status"":""failed"",""message"":" & """Amount missing in JSON request""}"
                     MsgBox("Amount is mandatory!")
                     Exit Sub
                 End If
             Case "wallet"
-                If o.SelectToken("Amount").ToString() = "" Then
+                If request.SelectToken("Amount").ToString() = "" Then
                     WriteErrorLog("Amount is mandatory!", False, "paymentFrm", "", True)
                     Res = "{""status"":""failed"",""message"":" & """Amount missing in JSON request""}"
                     MsgBox("Amount is mandatory!")
                     Exit Sub
                 End If
             Case "refund"
-                If o.SelectToken("BillNo").ToString() = "" Or o.SelectToken("Amount").ToString() = "" Then
+                If request.SelectToken("BillNo").ToString() = "" Or request.SelectToken("Amount").ToString() = "" Then
                     WriteErrorLog("RR Number and Amount are mandatory!", False, "paymentFrm", "", True)
                     Res = "{""status"":""failed"",""message"":" & """RR Number/Amount is missing in JSON request""}"
                     MsgBox("RR Number and Amount are mandatory!")
@@ -203,8 +199,7 @@ Module commonFn
             Else
                 conn = New classConnection(PrdName)
             End If
-            Dim dtCont As New DataTable()
-            dtCont = conn.GetDataTable("select MSM_CUSTOMERID from med_shop_mast")
+            Dim dtCont As DataTable = conn.GetDataTable("select MSM_CUSTOMERID from med_shop_mast")
             getCustId = dtCont.Rows(0)(0).ToString()
         Catch ex As Exception
             getCustId = Nothing
@@ -212,7 +207,6 @@ Module commonFn
         End Try
     End Function
     Public Function getConfigValue(vendor_code As Integer, counter_code As String, config_name As String) As String
-        Dim dtCont As New DataTable()
         InitApplicationPrep(PrdName)
         initializeConnectionObject(PrdName)
         Dim conn As classConnection
@@ -259,7 +253,6 @@ Module commonFn
         conn.ExecuteQryUHE("delete from MED_ADDON_PAYMENT_INFO where MAPI_VENDOR_CODE = " & vendor_code & " and MAPI_COUNTER_CODE = '" & SqlText(counter_code) & "'", True)
     End Sub
     Public Function isCounterConfigured(vendor_code As Integer, counter_name As String) As Boolean
-        Dim dtCont As New DataTable()
         InitApplicationPrep(PrdName)
         initializeConnectionObject(PrdName)
         Dim conn As classConnection

@@ -31,8 +31,7 @@ Public Class paymentFrm
                     Else
                         conn = New classConnection(commonFn.PrdName)
                     End If
-                    Dim dtUniqueId As New DataTable
-                    dtUniqueId = conn.GetDataTable("select MDTH_TSID from MED_DIGITAL_TRAN_HISTORY where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & commonFn.cntrName & "'")
+                    Dim dtUniqueId As DataTable = conn.GetDataTable("select MDTH_TSID from MED_DIGITAL_TRAN_HISTORY where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & commonFn.cntrName & "'")
                     uniqueId = dtUniqueId.Rows(0)(0)
                     authToken = commonFn.getConfigValue(1004, commonFn.cntrName, "auth_token")
                     jsonObj.Add("amount", commonFn.paymentAmount)
@@ -49,14 +48,11 @@ Public Class paymentFrm
                         Dim jsonResp As JObject = JObject.Parse(Response)
                         Dim respToDevice As New JObject
                         If (jsonResp.SelectToken("code") = "200") Then
-                            Dim stream As New System.IO.MemoryStream
                             Dim dataUrl As JObject = JObject.Parse(jsonResp.SelectToken("data").ToString())
                             txnId = dataUrl.SelectToken("txnCode").ToString
-                            Dim b() As Byte = Convert.FromBase64String(dataUrl.SelectToken("qr_attachment").ToString.Replace(" ", "+"))
-                            Dim newlogo As Image
-                            newlogo = Image.FromStream(New MemoryStream(b))
+                            Dim qrBytes() As Byte = Convert.FromBase64String(dataUrl.SelectToken("qr_attachment").ToString.Replace(" ", "+"))
                             lblLoading.Visible = False
-                            picQRCode.Image = newlogo
+                            picQRCode.Image = Image.FromStream(New MemoryStream(qrBytes))
                             conn.ExecuteQryUHE("insert into FINJA_TXN_DTL values('" & dataUrl.SelectToken("tid").ToString().Replace("'", "''") & "','" & txnId.Replace("'", "''") & "','PENDING','')", True)
                             txtAmount.Text = dataUrl.SelectToken("amount").ToString
                             txtShopName.Text = dataUrl.SelectToken("storeName").ToString
