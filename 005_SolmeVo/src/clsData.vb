@@ -48,33 +48,19 @@ Public Class clsData
 
     Public Function GET_DATASET(ByVal SQL As String) As DataSet
 
-        Dim ds_get As New DataSet
-
-        ds_get = DB_LIB.GetDataSet(SQL)
-
-        Return ds_get
+        Return DB_LIB.GetDataSet(SQL)
 
     End Function
 
     Public Function GET_TABLE(ByVal SQL As String) As DataTable
 
-        Dim dt_get As New DataTable
-        Dim ds_get As New DataSet
-        ds_get = DB_LIB.GetDataSet(SQL)
-
-        dt_get = ds_get.Tables(0)
-
-        Return dt_get
+        Return DB_LIB.GetDataSet(SQL).Tables(0)
 
     End Function
 
     Public Function Get_Value_From_Table(ByVal SQL As String) As String
 
-        Dim dt_get As New DataTable
-        Dim ds_get As New DataSet
-        ds_get = DB_LIB.GetDataSet(SQL)
-
-        dt_get = ds_get.Tables(0)
+        Dim dt_get As DataTable = DB_LIB.GetDataSet(SQL).Tables(0)
         If (dt_get.Rows.Count > 0) Then
             Return dt_get.Rows(0)(0).ToString
         End If
@@ -134,7 +120,7 @@ Public Class clsData
     End Function
     Public Function readIniValue(ByVal iniPath As String, ByVal section As String, ByVal key As String) As String
 
-        Dim len As Object
+        Dim len As Integer
         Dim dataBuffer As New System.Text.StringBuilder(255)
         ' The buffer holds at least 255 characters; the value is cut to that size, and a missing
         ' key gives "".
@@ -146,7 +132,7 @@ Public Class clsData
         End If
 
         GetPrivateProfileString(section, key, "", dataBuffer, len, iniPath)
-        Return Trim(Left(dataBuffer.ToString, CInt(len)))
+        Return Trim(Left(dataBuffer.ToString, len))
 
     End Function
     Public Function getLocalData(ByVal key As String, Optional ByVal section As String = "LOCAL") As Object
@@ -211,10 +197,8 @@ Public Class clsData
     ''' </summary>
     Public Function GET_READ_ONLY_DATA(ByVal SQL As String) As SqlDataReader
 
-        Dim m_dataReader As SqlClient.SqlDataReader
-        m_dataReader = DB_LIB.ExecuteReader(SQL)
+        Return DB_LIB.ExecuteReader(SQL)
 
-        Return m_dataReader
 
     End Function
 
