@@ -7,7 +7,7 @@ Public Class PaymentForm
     ''' Built once, from the working directory at first use of the class. If Binn\logs does not
     ''' exist, every write fails and the failure is swallowed, so nothing is logged.
     ''' </summary>
-    Private Shared filename As String = "" & System.Environment.CurrentDirectory & "\Binn\logs\syrira_log.log"
+    Private Shared filename As String = System.Environment.CurrentDirectory & "\Binn\logs\syrira_log.log"
     Private txnMode As Integer
     Private txnType As Integer
     Dim req As String
@@ -83,16 +83,15 @@ Public Class PaymentForm
     ''' it.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
-        Dim KeyCode As System.Windows.Forms.Keys = keyData
-        If KeyCode = Keys.F7 Then
+        If keyData = Keys.F7 Then
             Status = "Failure"
             Response = "Cancelled"
             WriteSetupLog("I", "Cancelling transaction", "ProcessCmdKey")
             Me.Close()
-        ElseIf KeyCode = Keys.F6 Then
+        ElseIf keyData = Keys.F6 Then
             WriteSetupLog("I", "Processing transaction", "ProcessCmdKey")
             DoProcess()
-        ElseIf KeyCode = Keys.Enter Then
+        ElseIf keyData = Keys.Enter Then
             WriteSetupLog("I", "Processing transaction", "ProcessCmdKey")
             DoProcess()
         Else
@@ -174,10 +173,10 @@ Public Class PaymentForm
             ' stays unset on a first run and the check below throws.
             Dim list As XmlNodeList = doc.GetElementsByTagName("HostResponse")
             For Each node As XmlNode In list
-                responseCode = node.ChildNodes.Item(0).InnerText.ToString()
+                responseCode = node.ChildNodes.Item(0).InnerText
                 ResponseCodeSyrira = "Syrira Code - " & responseCode
                 WriteSetupLog("I", "XML Response Code:" & responseCode, "DoProcess")
-                Response = node.ChildNodes.Item(1).InnerText.ToString()
+                Response = node.ChildNodes.Item(1).InnerText
                 WriteSetupLog("I", "XML Response Message:" & Response, "DoProcess")
             Next
 
@@ -209,7 +208,7 @@ Public Class PaymentForm
             End If
             WriteSetupLog("I", "STATUS : " & Status, "")
             WriteSetupLog("I", "RESPONSE : " & Response, "")
-            WriteSetupLog("I", "EXCEPTION : " & ex.Message.ToString)
+            WriteSetupLog("I", "EXCEPTION : " & ex.Message)
             Me.Close()
         End Try
     End Sub

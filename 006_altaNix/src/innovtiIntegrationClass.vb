@@ -11,10 +11,7 @@ Public Class innovtiIntegrationClass
     ''' <returns>string in json with values initialised.</returns>
     Public Function InitPayConnect(ByVal jsonIp As String) As String
         ' jsonIp is not read; this always reports success.
-        Dim jsonOp As String
-        jsonOp = "{""status"":""success""}"
-
-        Return jsonOp
+        Return "{""status"":""success""}"
 
     End Function
 
@@ -36,10 +33,9 @@ Public Class innovtiIntegrationClass
             Dim Amount As String = request.SelectToken("Amount")
             Dim Pos_ref_no As String = request.SelectToken("Pos_ref_no") 'Reference - Invoice Number, Bill Number, Order ID, etc.... // NOT MANDATORY
             Dim Trans_time As DateTime = request.SelectToken("Trans_time") 'Transaction Date Time in UTC
-            Dim StrTransDateTime As String
             ' Quoted literal separators keep this format independent of the current culture's date
             ' and time separators.
-            StrTransDateTime = Trans_time.ToUniversalTime.ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fff'Z'")
+            Dim StrTransDateTime As String = Trans_time.ToUniversalTime.ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss'.'fff'Z'")
 
 
             Dim productName As String = request.SelectToken("ProductName") 'Concatenated if more than 1 Item otherwise single Item.
@@ -59,16 +55,12 @@ Public Class innovtiIntegrationClass
     ''' Shows the payment form and answers its outcome as {"status","message"}.
     ''' </summary>
     Private Function Respond(ByVal objPayForm As PaymentForm) As String
-        Dim jsonOp As String
-        Dim formResult As String = ""
-        Dim formResultStatus As String = ""
         Dim formResultMessage As String = ""
         Dim formResultMessage2 As String = ""
-        formResult = objPayForm.ShowDialog
+        objPayForm.ShowDialog()
 
-        ' The status sent back comes from objPayForm.Status, not from the dialog result
-        ' assigned just above.
-        formResult = objPayForm.Status
+        ' The status sent back comes from objPayForm.Status, not from the dialog result.
+        Dim formResult As String = objPayForm.Status
         formResultMessage = objPayForm.Response
         ' A response code is put before the message, e.g. code "05" with message "Declined"
         ' gives "[05]. Declined".
@@ -88,12 +80,8 @@ Public Class innovtiIntegrationClass
         End If
 
         objPayForm.Dispose()
-        Dim jsonOpstring As String
         ' Status and message are written as JSON strings, escaped.
-        jsonOpstring = "{" & Chr(34) & "status" & Chr(34) & ":" & Newtonsoft.Json.JsonConvert.ToString(formResult) & ", " & Chr(34) & "message" & Chr(34) & ": " & Newtonsoft.Json.JsonConvert.ToString(formResultMessage2) & "}"
-
-        jsonOp = jsonOpstring
-        Return jsonOp
+        Return "{" & Chr(34) & "status" & Chr(34) & ":" & Newtonsoft.Json.JsonConvert.ToString(formResult) & ", " & Chr(34) & "message" & Chr(34) & ": " & Newtonsoft.Json.JsonConvert.ToString(formResultMessage2) & "}"
 
     End Function
 
