@@ -208,19 +208,19 @@ namespace PriceUpdate
 		private string ColName;
 		private int lastcolindx;
 		private bool IsPasting;
-		private string PasteVlaue;
-		internal System.Windows.Forms.Form ModWndw {
-			get { return _ModWndw; }
-			set { if (_ModWndw != null) {} _ModWndw = value; if (_ModWndw != null) {} }
+		private string PasteValue;
+		internal System.Windows.Forms.Form ModifiedWindow {
+			get { return _ModifiedWindow; }
+			set { _ModifiedWindow = value; }
 		}
-		private System.Windows.Forms.Form _ModWndw;
+		private System.Windows.Forms.Form _ModifiedWindow;
 		private string Col2Focus;
 		private decimal FindVal;
 		private decimal ReplaceVal;
-		private string Repstr;
+		private string ReplaceStr;
 		private string FindStr;
-		private int PrevCOlPos;
-		private string PrevCOlName;
+		private int PrevColPos;
+		private string PrevColName;
 		private System.Collections.Hashtable hshRowCol;
 		private bool SkipChar;
 		private System.Collections.Hashtable hshColVsPos;
@@ -236,7 +236,7 @@ namespace PriceUpdate
 			KeyPress += frmPriceUpdate_KeyPress;
 			FormClosing += frmMarginSetting_FormClosing;
 			IsPasting = false;
-			PasteVlaue = "";
+			PasteValue = "";
 			hshRowCol = new System.Collections.Hashtable();
 			hshColVsPos = new System.Collections.Hashtable();
 			//This call is required by the Windows Form Designer.

@@ -187,10 +187,10 @@ namespace PriceUpdate
         private void lblrep_Click(object sender, EventArgs e)
         {
             ReplaceVal = Num_EditiorComp.Value;
-            Repstr = ReplaceVal.ToString("0.00");
+            ReplaceStr = ReplaceVal.ToString("0.00");
             var found = RowsWithFindVal();
             found.ForEach(row => row.Cells[MarginColumn].Value = ReplaceVal);
-            lblrep.Text = "Replace " + FindStr + " by " + Repstr + ": " + found.Count;
+            lblrep.Text = "Replace " + FindStr + " by " + ReplaceStr + ": " + found.Count;
         }
 
         /// <summary>Pastes the copied value into every selected margin.</summary>
@@ -198,17 +198,17 @@ namespace PriceUpdate
         {
             IsPasting = true;
             var cells = grditems.SelectedCells.Cast<DataGridViewCell>().Where(cell => cell.OwningColumn.Name == MarginColumn).ToList();
-            cells.ForEach(cell => cell.Value = decimal.Parse(PasteVlaue));
+            cells.ForEach(cell => cell.Value = decimal.Parse(PasteValue));
             IsPasting = false;
-            lblsplpaste.Text = "Pasted " + PasteVlaue + ": " + cells.Count;
+            lblsplpaste.Text = "Pasted " + PasteValue + ": " + cells.Count;
             ShowPosition();
         }
 
         /// <summary>The changed margins, their group and old and new values, in a window of their own.</summary>
         private void btnModifed_Click(object sender, EventArgs e)
         {
-            if (ModWndw != null)
-                ModWndw.Close();
+            if (ModifiedWindow != null)
+                ModifiedWindow.Close();
             var list = new DataGridView { Dock = DockStyle.Fill, ReadOnly = true, AllowUserToAddRows = false, ColumnCount = 4 };
             list.Columns[0].HeaderText = "Code";
             list.Columns[1].HeaderText = "Group";
@@ -219,9 +219,9 @@ namespace PriceUpdate
                 var row = margins.Rows[index];
                 list.Rows.Add(row["mms_group_code"], row["mms_group_name"], row[MarginColumn, DataRowVersion.Original], row[MarginColumn]);
             }
-            ModWndw = new Form { Text = "Modified margins: " + hshRowCol.Count, Size = new Size(500, 300), StartPosition = FormStartPosition.CenterParent };
-            ModWndw.Controls.Add(list);
-            ModWndw.Show(this);
+            ModifiedWindow = new Form { Text = "Modified margins: " + hshRowCol.Count, Size = new Size(500, 300), StartPosition = FormStartPosition.CenterParent };
+            ModifiedWindow.Controls.Add(list);
+            ModifiedWindow.Show(this);
         }
 
         private void btnClear_Click(object sender, EventArgs e)
@@ -261,8 +261,8 @@ namespace PriceUpdate
 
         private void frmMarginSetting_FormClosing(object sender, FormClosingEventArgs e)
         {
-            if (ModWndw != null)
-                ModWndw.Close();
+            if (ModifiedWindow != null)
+                ModifiedWindow.Close();
         }
 
         private void frmPriceUpdate_Activated(object sender, EventArgs e)
@@ -289,10 +289,10 @@ namespace PriceUpdate
             else if (e.Control && e.KeyCode == Keys.H) lblrep_Click(lblrep, e);
             else if (e.Control && e.KeyCode == Keys.C && grditems.CurrentCell != null && grditems.CurrentCell.OwningColumn.Name == MarginColumn)
             {
-                PasteVlaue = Margin(grditems.CurrentCell.OwningRow).ToString("0.00");
-                lblcv.Text = PasteVlaue;
+                PasteValue = Margin(grditems.CurrentCell.OwningRow).ToString("0.00");
+                lblcv.Text = PasteValue;
             }
-            else if (e.Control && e.KeyCode == Keys.V && PasteVlaue != "") SpecialPaste();
+            else if (e.Control && e.KeyCode == Keys.V && PasteValue != "") SpecialPaste();
             else if (e.KeyCode == Keys.Return && grditems.Focused && !grditems.IsCurrentCellInEditMode && cmbenter.SelectedIndex == 1 && grditems.CurrentCell != null)
             {
                 var cell = grditems.CurrentCell;

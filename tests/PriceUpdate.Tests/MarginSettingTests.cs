@@ -51,7 +51,7 @@ namespace PriceUpdate.Tests
             Assert.Equal("2 / 3", form.lblRowNo.Text);
 
             form.btnModifed.PerformClick();
-            var list = (DataGridView)form.ModWndw.Controls[0];
+            var list = (DataGridView)form.ModifiedWindow.Controls[0];
             Assert.Equal(new object[] { 2, "Syrups", 12.5m, 15m }, list.Rows[0].Cells.Cast<DataGridViewCell>().Select(c => c.Value is double d ? (object)(decimal)d : c.Value));
             Assert.Equal(1, list.Rows.Count);
 
@@ -68,7 +68,7 @@ namespace PriceUpdate.Tests
             form.grditems["mms_margin", 0].Value = 21m; // Creams
             form.grditems["mms_margin", 2].Value = 24m; // Tablets
             form.btnModifed.PerformClick();
-            var list = (DataGridView)form.ModWndw.Controls[0];
+            var list = (DataGridView)form.ModifiedWindow.Controls[0];
             Assert.Equal(new[] { "Tablets", "Creams" }, list.Rows.Cast<DataGridViewRow>().Select(r => (string)r.Cells[1].Value));
             Press(Keys.F6);
             Assert.Equal("24 12.5 21", Saved());
@@ -128,7 +128,7 @@ namespace PriceUpdate.Tests
         public void ExitClosesTheWindowAndItsModifiedList()
         {
             form.btnModifed.PerformClick();
-            var list = form.ModWndw;
+            var list = form.ModifiedWindow;
             Press(Keys.Escape);
             Assert.True(form.IsDisposed || !form.Visible);
             Assert.True(list.IsDisposed);
