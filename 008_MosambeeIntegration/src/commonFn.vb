@@ -33,9 +33,8 @@ Module commonFn
     ''' Returns True only when the call returns exactly 1.
     ''' </summary>
     Public Function IsInternetOn() As Boolean
-        Dim lngvotes As Integer
-        lngvotes = 0
-        Dim x As Integer = InternetGetConnectedState(lngvotes, 0)
+        Dim flags As Integer = 0
+        Dim x As Integer = InternetGetConnectedState(flags, 0)
         If x = 1 Then
             Return True
         Else
@@ -60,8 +59,6 @@ Module commonFn
     ''' because a missing one makes ToString throw.
     ''' </summary>
     Sub init(ByVal ip As String)
-        Dim dtcb As New DataTable
-
         Dim json_parsed As JObject = JObject.Parse(ip)
         Dim contact_details_json = json_parsed.SelectToken("Contact").ToString
         cntrName = json_parsed.SelectToken("CounterName").ToString
@@ -159,9 +156,9 @@ Module commonFn
     ''' Amount token throws.
     ''' </summary>
     Sub tagCheck(ByVal input As String)
-        Dim json_parsed__ As JObject = JObject.Parse(input)
-        Dim tranName = json_parsed__.SelectToken("TxnType")
-        Dim tranamt = json_parsed__.SelectToken("Amount").ToString
+        Dim request As JObject = JObject.Parse(input)
+        Dim tranName = request.SelectToken("TxnType")
+        Dim tranamt = request.SelectToken("Amount").ToString
         If String.Equals(CType(tranName, String), "wallet") Then
             If tranamt = "" Then
                 ErrorHandler.WriteErrorLog("Amount is mandatory!", False, "paymentFrm", "", True)
@@ -188,7 +185,6 @@ Module commonFn
     End Function
 
     Function getConfigValue(ByVal vendor_code As Integer, ByVal counter_code As String, ByVal config_name As String) As String
-        Dim dtcb As New DataTable
         modApplicationPropertyInit_dotNet.InitApplicationPrep(PrdName)
         common_connection.initializeConnectionObject(PrdName)
         Dim connection As classConnection
@@ -200,8 +196,8 @@ Module commonFn
 
         ' Rows(0) throws when no row matches. When several rows match, the first one returned is
         ' used.
-        Dim conv_kp_val = connection.GetDataTable("select MAPI_CONFIG_VALUE from MED_ADDON_PAYMENT_INFO where MAPI_VENDOR_CODE = " & vendor_code & " and MAPI_COUNTER_CODE = '" & EscapeSql(counter_code) & "' and MAPI_CONFIG_NAME = '" & EscapeSql(config_name) & "'", Nothing).Rows(0)("MAPI_CONFIG_VALUE")
-        Return conv_kp_val
+        Dim configValue = connection.GetDataTable("select MAPI_CONFIG_VALUE from MED_ADDON_PAYMENT_INFO where MAPI_VENDOR_CODE = " & vendor_code & " and MAPI_COUNTER_CODE = '" & EscapeSql(counter_code) & "' and MAPI_CONFIG_NAME = '" & EscapeSql(config_name) & "'", Nothing).Rows(0)("MAPI_CONFIG_VALUE")
+        Return configValue
 
 
     End Function
@@ -241,7 +237,6 @@ Module commonFn
         connection.ExecuteQryUHE("delete from MED_ADDON_PAYMENT_INFO where MAPI_VENDOR_CODE = " & vendor_code & " and MAPI_COUNTER_CODE = '" & EscapeSql(counter_code) & "'", True)
     End Sub
     Function isCounterConfigured(ByVal vendor_code As Integer) As Boolean
-        Dim dtcb As New DataTable
         modApplicationPropertyInit_dotNet.InitApplicationPrep(PrdName)
         common_connection.initializeConnectionObject(PrdName)
         Dim connection As classConnection

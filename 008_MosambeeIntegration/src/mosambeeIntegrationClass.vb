@@ -20,17 +20,16 @@ Public Class mosambeeIntegrationClass
     ''' </summary>
     Function PerformTransaction(jsonIp As String) As String
 
-        Dim jsonOwner As JObject
+        Dim request As JObject
         Try
-            jsonOwner = JObject.Parse(jsonIp)
+            request = JObject.Parse(jsonIp)
 
             Call tagCheck(jsonIp)
             Call init(jsonIp)
 
-            Dim jtApplicationOwner As JToken
-            jtApplicationOwner = jsonOwner.SelectToken("TxnType")
+            Dim txnType As JToken = request.SelectToken("TxnType")
 
-            If jtApplicationOwner = "wallet" Then
+            If txnType = "wallet" Then
                 ' Only a counter with IsServer "false" and IsOffline "true" connects with the
                 ' extra True flag. Every other pair uses the default connection.
                 If IsServer = "false" And IsOffline = "true" Then
@@ -55,16 +54,15 @@ Public Class mosambeeIntegrationClass
                 Dim paymentFrm1 As New paymentFrm
                 ' The amount comes from the request and the box is disabled, so the cashier cannot
                 ' change the charged amount.
-                paymentFrm1.cash_amount_tb.Text = jsonOwner.SelectToken("Amount")
+                paymentFrm1.cash_amount_tb.Text = request.SelectToken("Amount")
                 paymentFrm1.cash_amount_tb.Enabled = False
                 paymentFrm1.cus_mob_num_tb.Text = phno
                 paymentFrm1.ShowDialog()
                 paymentFrm1.Dispose()
-            ElseIf jtApplicationOwner = "status" Then
-                Dim trnsts As New transstatus
-                Dim paymentFrm As New transstatus
-                paymentFrm.ShowDialog()
-                paymentFrm.Dispose()
+            ElseIf txnType = "status" Then
+                Dim statusFrm As New transstatus
+                statusFrm.ShowDialog()
+                statusFrm.Dispose()
             End If
 
         Catch ex As Exception
@@ -80,8 +78,7 @@ Public Class mosambeeIntegrationClass
 
         ' Any exception here ends the call without logging. The caller gets Res as it stands.
         Try
-            Dim Requestjs As JObject
-            Requestjs = JObject.Parse(RequestPhrase)
+            Dim Requestjs As JObject = JObject.Parse(RequestPhrase)
 
             type = Requestjs.SelectToken("IntegrationType")
             CounterName = Requestjs.SelectToken("CounterName")
@@ -127,8 +124,7 @@ Public Class mosambeeIntegrationClass
                 Return Res
             End If
 
-            Dim dtblPayment As New DataTable
-            dtblPayment = cntObj.GetDataTable("select * from sys.tables where name = 'MOSAMBEE_INTG_DTL'", Nothing)
+            Dim dtblPayment As DataTable = cntObj.GetDataTable("select * from sys.tables where name = 'MOSAMBEE_INTG_DTL'", Nothing)
 
             If IsServer = "false" And IsOffline = "true" Then
 

@@ -219,17 +219,17 @@ Public Class paymentFrm
             requestTxnRes = WRequest(walleturl, reqstring)
             requestTxnRes.Replace("""", "")
 
-            Dim sdepostresp As JObject = JObject.Parse(requestTxnRes)
+            Dim txnResponse As JObject = JObject.Parse(requestTxnRes)
             Dim responseid As Int16 = 1
 
             ' String.Compare is case-sensitive, so the status is upper-cased before comparing.
-            If (String.Compare(sdepostresp.GetValue("status").ToString.ToUpper(), "SUCCESS") = 0) Then
+            If (String.Compare(txnResponse.GetValue("status").ToString.ToUpper(), "SUCCESS") = 0) Then
 
                 ' transId is stored as both TXNID and REF_NO, along with the raw response and
                 ' MDTH_RESPONSE_ID 1.
-                conn.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1003,'" & SqlText(commonFn.cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','wallet','" & SqlText(sdepostresp.GetValue("transId").ToString) & "','" & SqlText(sdepostresp.GetValue("transId").ToString) & "','" & SqlText(cash_amount) & "',1,'" & SqlText(requestTxnRes) & "','P'," & responseid & ")", True)
+                conn.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1003,'" & SqlText(commonFn.cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','wallet','" & SqlText(txnResponse.GetValue("transId").ToString) & "','" & SqlText(txnResponse.GetValue("transId").ToString) & "','" & SqlText(cash_amount) & "',1,'" & SqlText(requestTxnRes) & "','P'," & responseid & ")", True)
 
-                Dim tsid As String = "req_" & sdepostresp.GetValue("transId").ToString
+                Dim tsid As String = "req_" & txnResponse.GetValue("transId").ToString
 
                 ' Renaming the pending row away from 'request' stops later queries for this
                 ' counter from matching it again. The insert above runs first, so the history row
@@ -241,10 +241,10 @@ Public Class paymentFrm
                 Dim posResponse As New ResponseToPOS() With {
                               .status = "success",
                               .statusCode = "100",
-                               .message = sdepostresp.GetValue("message").ToString,
+                               .message = txnResponse.GetValue("message").ToString,
                               .PaymentType = walletProviderFullName,
-                              .TxnId = sdepostresp.GetValue("transId").ToString,
-                              .RefNo = sdepostresp.GetValue("transId").ToString,
+                              .TxnId = txnResponse.GetValue("transId").ToString,
+                              .RefNo = txnResponse.GetValue("transId").ToString,
                               .BillNo = "",
                               .ContactInfo = New List(Of String),
                                .Amount = cash_amount_tb.Text
@@ -257,13 +257,13 @@ Public Class paymentFrm
 
                 Me.Close()
 
-            ElseIf sdepostresp.GetValue("status").ToString.ToLower().Contains("failure") Then
+            ElseIf txnResponse.GetValue("status").ToString.ToLower().Contains("failure") Then
 
 
                 Dim posResponse As New ResponseToPOS() With {
                               .status = "failed",
                               .statusCode = "101",
-                              .message = sdepostresp.GetValue("message").ToString,
+                              .message = txnResponse.GetValue("message").ToString,
                                .PaymentType = walletProviderFullName,
                               .TxnId = transRefId,
                               .RefNo = "",
@@ -372,12 +372,12 @@ Public Class paymentFrm
                 requestTxnRes = WRequest(walletotpurl, reqstring)
                 requestTxnRes.Replace("""", "")
 
-                Dim sdepostresp As JObject = JObject.Parse(requestTxnRes)
+                Dim txnResponse As JObject = JObject.Parse(requestTxnRes)
 
                 ' The form moves to the OTP stage. The wallet panel is disabled so the provider
                 ' cannot change after an OTP was issued for it. cus_mob_num, cash_amount and
                 ' walletProvider keep the values sent here, and submit_Click reuses them.
-                If (String.Compare(sdepostresp.GetValue("status").ToString.ToUpper(), "SUCCESS") = 0) Then
+                If (String.Compare(txnResponse.GetValue("status").ToString.ToUpper(), "SUCCESS") = 0) Then
                     Label1.Hide()
                     Label2.Hide()
                     cash_amount_tb.Hide()
@@ -397,12 +397,12 @@ Public Class paymentFrm
                     otp_tb.Select()
 
                 Else
-                    MessageBox.Show(sdepostresp.GetValue("message").ToString, "Mosambee")
+                    MessageBox.Show(txnResponse.GetValue("message").ToString, "Mosambee")
 
                     Dim posResponse As New ResponseToPOS() With {
                            .status = "failed",
                            .statusCode = "101",
-                           .message = sdepostresp.GetValue("message").ToString,
+                           .message = txnResponse.GetValue("message").ToString,
                            .PaymentType = walletProviderFullName,
                            .TxnId = transRefId,
                            .RefNo = "",
