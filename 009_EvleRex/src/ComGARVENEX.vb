@@ -344,40 +344,40 @@ Public Class ComGARVENEX
                 End If
 
             ElseIf TempDocType = DocType.Preview Then
-                Dim fstlye As FontStyle
-                fstlye = Nothing
+                Dim textStyle As FontStyle
+                textStyle = Nothing
                 strNew = New StringFormat
                 foreColorNew = getColorCode(foreColor)
                 strNew.Alignment = StringAlignment.Near
                 ' Flags count as set only when equal to 1; any other value is off.
                 If fontBold = 1 And fontUnderLine = 1 And fontItalic = 1 And fontStrikethru = 1 Then
-                    fstlye = FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline Or FontStyle.Strikeout
+                    textStyle = FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline Or FontStyle.Strikeout
                 ElseIf fontBold = 1 And fontUnderLine = 1 And fontItalic = 1 And fontStrikethru = 0 Then
-                    fstlye = FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline
+                    textStyle = FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline
                 ElseIf fontBold = 1 And fontUnderLine = 0 And fontItalic = 1 And fontStrikethru = 1 Then
-                    fstlye = FontStyle.Bold Or FontStyle.Italic Or FontStyle.Strikeout
+                    textStyle = FontStyle.Bold Or FontStyle.Italic Or FontStyle.Strikeout
                 ElseIf fontBold = 1 And fontUnderLine = 0 And fontItalic = 0 And fontStrikethru = 1 Then
-                    fstlye = FontStyle.Bold Or FontStyle.Strikeout
+                    textStyle = FontStyle.Bold Or FontStyle.Strikeout
                 ElseIf fontBold = 0 And fontUnderLine = 1 And fontItalic = 1 And fontStrikethru = 1 Then
-                    fstlye = FontStyle.Italic Or FontStyle.Underline Or FontStyle.Strikeout
+                    textStyle = FontStyle.Italic Or FontStyle.Underline Or FontStyle.Strikeout
                 ElseIf fontBold = 0 And fontUnderLine = 1 And fontItalic = 1 And fontStrikethru = 0 Then
-                    fstlye = FontStyle.Italic Or FontStyle.Underline
+                    textStyle = FontStyle.Italic Or FontStyle.Underline
                 ElseIf fontBold = 0 And fontUnderLine = 0 And fontItalic = 1 And fontStrikethru = 1 Then
-                    fstlye = FontStyle.Italic Or FontStyle.Strikeout
+                    textStyle = FontStyle.Italic Or FontStyle.Strikeout
                 ElseIf fontBold = 0 And fontUnderLine = 1 And fontItalic = 0 And fontStrikethru = 1 Then
-                    fstlye = FontStyle.Underline Or FontStyle.Strikeout
+                    textStyle = FontStyle.Underline Or FontStyle.Strikeout
                 ElseIf fontBold = 1 Then
-                    fstlye = FontStyle.Bold
+                    textStyle = FontStyle.Bold
                 ElseIf fontItalic = 1 Then
-                    fstlye = FontStyle.Italic
+                    textStyle = FontStyle.Italic
                 ElseIf fontUnderLine = 1 Then
-                    fstlye = FontStyle.Underline
+                    textStyle = FontStyle.Underline
                 ElseIf fontStrikethru = 1 Then
-                    fstlye = FontStyle.Strikeout
+                    textStyle = FontStyle.Strikeout
                 Else
-                    fstlye = FontStyle.Regular
+                    textStyle = FontStyle.Regular
                 End If
-                fntNew = New Drawing.Font(fontName, fontSize, fstlye)
+                fntNew = New Drawing.Font(fontName, fontSize, textStyle)
 
                 sizePrintContent = grp.MeasureString(printContent, fntNew)
 
@@ -657,11 +657,11 @@ Public Class ComGARVENEX
                 ' Dot-matrix paging. The Y scaled for the whole document is moved into the current
                 ' page by subtracting the pages already fed.
                 If DotmatrixEnabled = 1 Then
-                    ' For example, with CY 300, runningPageCnt 0 and pageHight 16238: tmpY =
+                    ' For example, with CY 300, runningPageCnt 0 and printPageHeight 16238: tmpY =
                     ' 17010, which is over one page. The printer feeds a new page and the text is
                     ' printed at the top, Y 0. A single call advances at most one page.
-                    tmpY = (CY * 56.7) - (runningPageCnt * pageHight)
-                    If (tmpY > pageHight) Then
+                    tmpY = (CY * 56.7) - (runningPageCnt * printPageHeight)
+                    If (tmpY > printPageHeight) Then
 
                         vbPrinter.NewPage()
                         runningPageCnt = runningPageCnt + 1
@@ -759,9 +759,8 @@ Public Class ComGARVENEX
 
         timeAnalysisFunction("endDoc", "S")
         Try
-            Dim reMedy As Integer
-            Dim pHight As Double
-            Dim noPages As Integer
+            Dim fullPages As Integer
+            Dim contentHeight As Double
             Dim idxPrct As Single
             Dim i As Integer
 
@@ -772,17 +771,17 @@ Public Class ComGARVENEX
             ' job.
             If TempDocType = DocType.PrePrint Then
                 noofpage = 0
-                ' The 5 is added to the deepest Y before scaling. With LastY 100 this gives pHight
+                ' The 5 is added to the deepest Y before scaling. With LastY 100 this gives contentHeight
                 ' = 105 * 56.692 = 5952.66, in the same units as vbPrinter.Height.
-                pHight = (LastY + 5) * 56.692
+                contentHeight = (LastY + 5) * 56.692
                 ' The printer height less 600 becomes the full-page height. WriteText's dot-matrix
                 ' paging uses it to decide when to call NewPage. For example, a height of 16838
-                ' gives pageHight 16238.
+                ' gives printPageHeight 16238.
                 orgPrinterHeight = vbPrinter.Height - 600
-                pageHight = orgPrinterHeight
-                idxPrct = pHight / pageHight
-                reMedy = Int(idxPrct)
-                ' This rounds the page count up. For example, 40000 / 16238 = 2.463, so reMedy is
+                printPageHeight = orgPrinterHeight
+                idxPrct = contentHeight / printPageHeight
+                fullPages = Int(idxPrct)
+                ' This rounds the page count up. For example, 40000 / 16238 = 2.463, so fullPages is
                 ' 2 and noofpage is 3. An exact multiple adds no extra page.
                 If idxPrct = Int(idxPrct) Then
                     noofpage = idxPrct
@@ -793,12 +792,12 @@ Public Class ComGARVENEX
                 For i = 1 To noofpage
                     indexValue = New PageDetails
                     indexValue.index = i
-                    ' The first reMedy pages get the full height. The last, partial page gets only
+                    ' The first fullPages pages get the full height. The last, partial page gets only
                     ' the leftover plus 100. For example, 40000 - 2 * 16238 + 100 = 7624.
-                    If i <= reMedy Then
-                        indexValue.height = pageHight
+                    If i <= fullPages Then
+                        indexValue.height = printPageHeight
                     Else
-                        indexValue.height = pHight - ((pageHight * reMedy)) + 100
+                        indexValue.height = contentHeight - ((printPageHeight * fullPages)) + 100
                     End If
                     pageList.Add(indexValue)
 
@@ -1217,7 +1216,6 @@ Public Class ComGARVENEX
 #End Region
 
     Public Function WriteText_Regional_Language_Field(ByVal printContent As String, fontName As String, fontSize As Integer, foreColor As String, ByVal CurrentX As Single, ByVal CurrentY As Single, ByVal fontBold As Integer, ByVal fontUnderLine As Integer, ByVal fontItalic As Integer, ByVal fontStrikethru As Integer, ByVal product As String) As Boolean
-        Dim sqlDaDetails As New SqlDataAdapter
         Dim txt_Query As String
         Dim tbDetails As DataTable = New Data.DataTable
         Dim tmpLength As Object

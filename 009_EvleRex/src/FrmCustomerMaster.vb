@@ -129,17 +129,17 @@ Public Class FrmCustomerMaster
                 .Columns(5).ReadOnly = True
             End With
             Dim caption As String
-            Dim coumnName As String
+            Dim columnName As String
             Dim listCol As String
             Dim index As Integer
             For Each row As DataRowView In obj_mfwAttributeView
                 obj_drv = row.Row
                 caption = obj_drv.Item("col_caption").ToString()
-                coumnName = obj_drv.Item("col_name").ToString()
+                columnName = obj_drv.Item("col_name").ToString()
                 listCol = obj_drv.Item("col_listcol").ToString()
                 ' When col_listcol is set, the row is matched to fieldProperties by that name
                 ' instead of col_name.
-                If Not listCol.Equals("") Then coumnName = listCol
+                If Not listCol.Equals("") Then columnName = listCol
                 With dgv_customermaster
                     index = dgv_customermaster.Rows.Add()
                     .Rows(index).HeaderCell.Value = caption
@@ -149,7 +149,7 @@ Public Class FrmCustomerMaster
                     ' Match ignores case. displayMasterdata and saveCustomer call ToString on the
                     ' hidden name cells, so every attribute row needs a match here.
                     For index1 As Integer = 0 To UBound(fieldProperties)
-                        If fieldProperties(index1, 0).ToLower().ToString().Equals(coumnName.ToLower().ToString()) Then
+                        If fieldProperties(index1, 0).ToLower().Equals(columnName.ToLower()) Then
                             .Rows(index).Cells("MasterFieldName").Value = fieldProperties(index1, 0).ToString()
                             .Rows(index).Cells("UnicodeFieldName").Value = fieldProperties(index1, 1).ToString()
                             .Rows(index).Cells("Mandatory").Value = fieldProperties(index1, 2).ToString()
@@ -158,7 +158,7 @@ Public Class FrmCustomerMaster
                     Next
                     ' The code row takes the master code and becomes the key of the delete and
                     ' insert, so it is not editable.
-                    If coumnName.ToLower().Equals("mcm_cust_code") Or coumnName.ToLower().Equals("code") Then
+                    If columnName.ToLower().Equals("mcm_cust_code") Or columnName.ToLower().Equals("code") Then
                         .Rows(index).Cells("UnicodeInputvalue").ReadOnly = True
                     End If
                 End With
@@ -739,7 +739,7 @@ Public Class FrmCustomerMaster
             Dim query As String
             Dim dr As SqlDataReader
             Dim cmd As SqlCommand
-            Dim coulmn As String
+            Dim columns As String
             Dim values As String
             Dim deleteQuery As String
             IsSaved = False
@@ -768,7 +768,7 @@ Public Class FrmCustomerMaster
             End If
 
             values = ""
-            coulmn = ""
+            columns = ""
             deleteQuery = ""
             ' The customer code comes from row 0 of the input column, so the code attribute must
             ' sort first by col_index. Val turns "1234" into 1234. Text that does not start with a
@@ -776,18 +776,18 @@ Public Class FrmCustomerMaster
             deleteQuery = "delete from med_unicode_cust_master where mucm_cust_code=" & Val(dgv_customermaster.Rows(0).Cells(1).Value.ToString())
             ' Builds one column and one value per grid row, in grid order. Quotes are doubled and
             ' values get the N prefix so regional text stays Unicode. The first empty value is ''
-            ' and later empty ones are N''. Example with three rows: coulmn =
+            ' and later empty ones are N''. Example with three rows: columns =
             ' "mucm_cust_code,mucm_cust_name,mucm_cust_area" and values = "N'1234',N'A''B',N''".
             For Each dr2 As DataGridViewRow In dgv_customermaster.Rows
-                If coulmn.Equals("") Then
-                    coulmn = coulmn & dr2.Cells("UnicodeFieldName").Value.ToString()
+                If columns.Equals("") Then
+                    columns = columns & dr2.Cells("UnicodeFieldName").Value.ToString()
                     If Len(dr2.Cells("UnicodeInputvalue").Value) > 0 Then values = "N'" & dr2.Cells("UnicodeInputvalue").Value.ToString().Replace("'", "''") & "'" Else values = "''"
                 Else
-                    coulmn = coulmn & "," & dr2.Cells("UnicodeFieldName").Value.ToString()
+                    columns = columns & "," & dr2.Cells("UnicodeFieldName").Value.ToString()
                     If Len(dr2.Cells("UnicodeInputvalue").Value) > 0 Then values = values & ",N'" & dr2.Cells("UnicodeInputvalue").Value.ToString().Replace("'", "''") & "'" Else values += ",N''"
                 End If
             Next
-            query = "insert into med_unicode_cust_master(" & coulmn & ") values(" & values & ")"
+            query = "insert into med_unicode_cust_master(" & columns & ") values(" & values & ")"
             tran = glb_RLE_CON.BeginTransaction()
             cmd = New SqlCommand(deleteQuery, glb_RLE_CON, tran)
             ' A reader left open would block the next command on the same connection, so each

@@ -59,14 +59,12 @@ Friend Class FrmEditor
     Private Sub Loadfontlist()
         Try
 
-            Dim InsCol As System.Drawing.Text.InstalledFontCollection
-            Dim Ffam As FontFamily
-            InsCol = New System.Drawing.Text.InstalledFontCollection
-            Dim objFontFamilies As FontFamily()
-            objFontFamilies = InsCol.Families
+            Dim installedFonts As New System.Drawing.Text.InstalledFontCollection
+            Dim family As FontFamily
+            Dim objFontFamilies As FontFamily() = installedFonts.Families
 
-            For Each Ffam In objFontFamilies
-                cmb_FontList.Items.Add(Ffam.Name)
+            For Each family In objFontFamilies
+                cmb_FontList.Items.Add(family.Name)
             Next
         Catch ex As Exception
             MessageBox.Show("Form Name :- " + Me.Name + vbCrLf + _
@@ -563,15 +561,15 @@ Friend Class FrmEditor
             ' before the new view binds.
             DGV.DataSource = Nothing
             DGV.Refresh()
-            Dim objdataba As New SqlDataAdapter()
+            Dim objDataAdapter As New SqlDataAdapter()
             Dim objDataset As New DataSet()
             ' @languagename gets the chosen language with quotes doubled, or an empty string when
             ' none is set.
             Dim objCom As New SqlCommand(glb_RLE_ViewQuery.Replace("@languagename", If(glb_RLE_FilterMenuFontName, "").Replace("'", "''")), glb_RLE_CON)
-            objdataba.SelectCommand = objCom
-            objdataba.Fill(objDataset, "Create DataView")
+            objDataAdapter.SelectCommand = objCom
+            objDataAdapter.Fill(objDataset, "Create DataView")
 
-            objdataba.Dispose()
+            objDataAdapter.Dispose()
             objCom.Dispose()
             obj_dataview = New DataView
             obj_dataview = objDataset.Tables(0).DefaultView

@@ -152,18 +152,18 @@ Public Class FrmViewPrint
 
             ElseIf e.Control And e.KeyCode = Keys.G Then
 
-                Dim strVlaue As Integer
+                Dim gotoIndex As Integer
                 ' Val gives 0 for empty, cancelled or non-numeric input, and the clamp below turns
                 ' that into page 1.
-                strVlaue = Val(InputBox("Enter page number", "Goto Page", "1"))
-                strVlaue = strVlaue - 1
+                gotoIndex = Val(InputBox("Enter page number", "Goto Page", "1"))
+                gotoIndex = gotoIndex - 1
                 ' With 3 pages, an entry of 0 or 1 gives index 0 and an entry of 9 gives index 2.
-                If strVlaue < 0 Then
-                    strVlaue = 0
-                ElseIf PicBox.Length - 1 < strVlaue Then
-                    strVlaue = PicBox.Length - 1
+                If gotoIndex < 0 Then
+                    gotoIndex = 0
+                ElseIf PicBox.Length - 1 < gotoIndex Then
+                    gotoIndex = PicBox.Length - 1
                 End If
-                PicPage.Tag = strVlaue
+                PicPage.Tag = gotoIndex
                 PicPage.Image = PicBox(Val(PicPage.Tag)).Image
                 Text = "EvveVo EasyPrint Preview " & "[" & "Page" & " " & Val(PicPage.Tag) + 1 & "]"
             End If

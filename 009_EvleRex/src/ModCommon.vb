@@ -28,7 +28,7 @@ Module ModCommon
     Public TempDocType As ComGARVENEX.DocType
     Public idxInc As Integer
     Public LastY As Single
-    Public pageHight As Single
+    Public printPageHeight As Single
     Public noofpage As Integer
     Public orgPrinterHeight As Single
     Public runningPageCnt As Single
@@ -171,7 +171,6 @@ Module ModCommon
         Call timeAnalysisFunction("saveToPdf", "S")
         Try
             Dim pdfDoc As New PdfSharp.Pdf.PdfDocument
-            pdfDoc = New PdfSharp.Pdf.PdfDocument()
             If garvenexDesignPath = "" Then
                 garvenexDesignPath = garvenexDesignPath_prop
             End If
@@ -329,13 +328,11 @@ Module ModCommon
         End Try
     End Function
     Public Function killProcessFile(ByVal processName) As Boolean
-        Dim KillPRC As Process
         Try
-            Dim PRoce As Process() = Process.GetProcesses
-            For Each Kill As Process In PRoce
-                If Kill.ProcessName = processName Then
-                    KillPRC = Kill
-                    KillPRC.Kill()
+            Dim processes As Process() = Process.GetProcesses
+            For Each running As Process In processes
+                If running.ProcessName = processName Then
+                    running.Kill()
                     Exit For
                 End If
             Next
