@@ -31,7 +31,6 @@ namespace PriteRix {
         private ToolStripMenuItem _ExitToolStripMenuItem;
         [AccessedThroughProperty("Timer1")]
         private Timer _Timer1;
-        private ListViewGroup[] general_group;
         private ClsPrinterStatus CsPrinterStatus;
 
         public FrmPrinterMonitoring() {
@@ -294,94 +293,83 @@ namespace PriteRix {
             Timer1.Stop();
             this.lvwPrinterStatus.Groups.Clear();
             this.lvwPrinterStatus.Items.Clear();
-            ArrayList list = new ArrayList();
-            list.Clear();
-            list = this.CsPrinterStatus.GetPrinterList();
-            int num2 = checked(list.Count - 1);
-            for (int i = 0; i <= num2; i = checked(i + 1)) {
+            ArrayList printers = this.CsPrinterStatus.GetPrinterList();
+            for (int i = 0; i < printers.Count; i++) {
                 Application.DoEvents();
-                ListViewGroup group = new ListViewGroup(list[i].ToString().ToUpper(), HorizontalAlignment.Left);
+                ListViewGroup group = new ListViewGroup(printers[i].ToString().ToUpper(), HorizontalAlignment.Left);
                 this.lvwPrinterStatus.Groups.Add(group);
-                ArrayList list2 = new ArrayList();
-                list2.Clear();
-                list2 = this.CsPrinterStatus.GetPrinterStatusArray(Conversions.ToString(list[i]));
-                if (list2.Count > 1) {
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "System Name", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Name", list2[1].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Driver Name", list2[2].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Network Printer", list2[3].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Server Name", list2[4].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Shared", list2[5].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Share Name", list2[6].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Spool Enabled", list2[7].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Port Name", list2[8].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "WorkOffline", list2[9].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer State", list2[10].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Status", list2[11].ToString() }, group));
+                ArrayList status = this.CsPrinterStatus.GetPrinterStatusArray(Conversions.ToString(printers[i]));
+                if (status.Count > 1) {
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "System Name", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Name", status[1].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Driver Name", status[2].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Network Printer", status[3].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Server Name", status[4].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Shared", status[5].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Share Name", status[6].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Spool Enabled", status[7].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Port Name", status[8].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "WorkOffline", status[9].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer State", status[10].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Status", status[11].ToString() }, group));
                 }
                 else {
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "System Name", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Name", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Driver Name", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Network Printer", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Server Name", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Shared", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Share Name", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Spool Enabled", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Port Name", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "WorkOffline", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer State", list2[0].ToString() }, group));
-                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Status", list2[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "System Name", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Name", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Driver Name", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Network Printer", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Server Name", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Shared", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Share Name", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Spool Enabled", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Port Name", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "WorkOffline", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer State", status[0].ToString() }, group));
+                    this.lvwPrinterStatus.Items.Add(new ListViewItem(new string[] { "Printer Status", status[0].ToString() }, group));
                 }
             }
             Timer1.Start();
         }
 
-        private void StatusMonitering() {
+        private void StatusMonitoring() {
             try {
-                string strB = "";
-                int num2 = checked(this.lvwPrinterStatus.Items.Count - 1);
-                for (int j = 0; j <= num2; j = checked(j + 1)) {
-                    if (Operators.CompareString(this.lvwPrinterStatus.Items[j].Group.ToString(), strB, false) != 0) {
-                        ArrayList list = new ArrayList();
-                        list.Clear();
-                        list = this.CsPrinterStatus.GetPrinterStatusArray(this.lvwPrinterStatus.Items[j].Group.ToString());
+                string lastGroup = "";
+                for (int j = 0; j < this.lvwPrinterStatus.Items.Count; j++) {
+                    if (Operators.CompareString(this.lvwPrinterStatus.Items[j].Group.ToString(), lastGroup, false) != 0) {
+                        ArrayList list = this.CsPrinterStatus.GetPrinterStatusArray(this.lvwPrinterStatus.Items[j].Group.ToString());
                         if (list.Count > 1) {
-                            this.lvwPrinterStatus.Items[checked(j + 0)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 1)].SubItems[1].Text = list[1].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 2)].SubItems[1].Text = list[2].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 3)].SubItems[1].Text = list[3].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 4)].SubItems[1].Text = list[4].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 5)].SubItems[1].Text = list[5].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 6)].SubItems[1].Text = list[6].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 7)].SubItems[1].Text = list[7].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 8)].SubItems[1].Text = list[8].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 9)].SubItems[1].Text = list[9].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 10)].SubItems[1].Text = list[10].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 11)].SubItems[1].Text = list[11].ToString();
+                            this.lvwPrinterStatus.Items[j].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 1].SubItems[1].Text = list[1].ToString();
+                            this.lvwPrinterStatus.Items[j + 2].SubItems[1].Text = list[2].ToString();
+                            this.lvwPrinterStatus.Items[j + 3].SubItems[1].Text = list[3].ToString();
+                            this.lvwPrinterStatus.Items[j + 4].SubItems[1].Text = list[4].ToString();
+                            this.lvwPrinterStatus.Items[j + 5].SubItems[1].Text = list[5].ToString();
+                            this.lvwPrinterStatus.Items[j + 6].SubItems[1].Text = list[6].ToString();
+                            this.lvwPrinterStatus.Items[j + 7].SubItems[1].Text = list[7].ToString();
+                            this.lvwPrinterStatus.Items[j + 8].SubItems[1].Text = list[8].ToString();
+                            this.lvwPrinterStatus.Items[j + 9].SubItems[1].Text = list[9].ToString();
+                            this.lvwPrinterStatus.Items[j + 10].SubItems[1].Text = list[10].ToString();
+                            this.lvwPrinterStatus.Items[j + 11].SubItems[1].Text = list[11].ToString();
                         }
                         else {
-                            this.lvwPrinterStatus.Items[checked(j + 0)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 1)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 2)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 3)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 4)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 5)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 6)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 7)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 8)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 9)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 10)].SubItems[1].Text = list[0].ToString();
-                            this.lvwPrinterStatus.Items[checked(j + 11)].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 1].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 2].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 3].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 4].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 5].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 6].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 7].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 8].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 9].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 10].SubItems[1].Text = list[0].ToString();
+                            this.lvwPrinterStatus.Items[j + 11].SubItems[1].Text = list[0].ToString();
                         }
-                        strB = this.lvwPrinterStatus.Items[j].Group.ToString();
+                        lastGroup = this.lvwPrinterStatus.Items[j].Group.ToString();
                     }
                 }
             }
-            catch (Exception exception1) {
-                ProjectData.SetProjectError(exception1);
-                Exception ex = exception1;
-                ProjectData.ClearProjectError();
+            catch (Exception) {
             }
         }
 
@@ -395,7 +383,7 @@ namespace PriteRix {
 
         private void lvwPrinterStatus_ColumnClick(object sender, ColumnClickEventArgs e) {
             if (e.Column == 1) {
-                this.StatusMonitering();
+                this.StatusMonitoring();
             }
         }
 
@@ -404,7 +392,7 @@ namespace PriteRix {
         }
 
         private void RefreshStatusToolStripMenuItem_Click(object sender, EventArgs e) {
-            this.StatusMonitering();
+            this.StatusMonitoring();
         }
 
         private void lvwPrinterStatus_MouseDown(object sender, MouseEventArgs e) {
@@ -445,7 +433,7 @@ namespace PriteRix {
 
         private void Timer1_Tick(object sender, EventArgs e) {
             Application.DoEvents();
-            this.StatusMonitering();
+            this.StatusMonitoring();
         }
 
         private void CreateStartUpRegistry() {
