@@ -11,12 +11,12 @@ Public Class TochKeyboard
     End Sub
     Public Sub killTouchKeyboard()
         ' Get a list of all running processes.
-        Dim local() As Process = Process.GetProcesses
+        Dim processes() As Process = Process.GetProcesses
 
-        For Each key As Process In local
-            If key.ProcessName.ToLower.Contains("touchkeyboard") Then
+        For Each running As Process In processes
+            If running.ProcessName.ToLower.Contains("touchkeyboard") Then
                 ' Kill the process.
-                key.Kill()
+                running.Kill()
             End If
         Next
 

@@ -132,9 +132,7 @@ Public Module common_connection
         Return Trim(Left(sb.ToString, capacity))
     End Function
     Public Function writeIniValue(ByVal iniPath As String, ByVal section As String, ByVal key As String, ByVal value As String) As String
-        Dim res As Integer
-        res = WritePrivateProfileString(section, key, value, iniPath)
-        writeIniValue = res
+        Return WritePrivateProfileString(section, key, value, iniPath)
     End Function
 
     Public Function setLocalData(ByVal key As String, ByVal value As String, Optional ByVal section As String = "LOCAL") As Boolean

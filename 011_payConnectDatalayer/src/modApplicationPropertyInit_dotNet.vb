@@ -35,11 +35,7 @@ Public Module modApplicationPropertyInit_dotNet
         objAP = Nothing
     End Sub
     Public Function GetPrdName_AppProperty() As String
-        Dim prdname12 As String
-
-        prdname12 = readIniValue(prodpath & "\localdata.ini", "LOCAL", "ProductName")
-
-        Return prdname12
+        Return readIniValue(prodpath & "\localdata.ini", "LOCAL", "ProductName")
     End Function
 
     Private Function readIniValue(ByVal iniPath As String, ByVal section As String, ByVal key As String) As String
