@@ -26,12 +26,12 @@ Public Class payConnectClass
         Dim response As String
         Dim dllClass As String
         Dim productName As String
-        Dim intergrationType As String
+        Dim integrationType As String
         Dim regKey As RegistryKey
         Dim currentDir As String
         Try
             productName = CStr(jsonobj.SelectToken("ProductName"))
-            intergrationType = CStr(jsonobj.SelectToken("IntegrationType"))
+            integrationType = CStr(jsonobj.SelectToken("IntegrationType"))
             regKey = Registry.CurrentUser.OpenSubKey("Software\Evvevo", True)
 
             If productName = "RPOS7" Then
@@ -46,8 +46,8 @@ Public Class payConnectClass
             If regKey IsNot Nothing Then regKey.Close()
             ' The DllClass entry is read for every request, but only the Case Else branch uses it;
             ' the INI section is the integration type code.
-            dllClass = readConfiguration.readIniValue(currentDir & "\Binn\PayConnect\dllConfig.ini", intergrationType, "DllClass")
-            Select Case intergrationType
+            dllClass = readConfiguration.readIniValue(currentDir & "\Binn\PayConnect\dllConfig.ini", integrationType, "DllClass")
+            Select Case integrationType
                 Case "1008"
                     integrationObj = New PaytmIntegrationClass
                 Case "1007"
