@@ -18,7 +18,7 @@ namespace ConnectedBanking {
         public string selectOpr(InputData data) {
             BankIntegrations.BankIntegrationsClass obj = null;
             var response = default(object);
-            BankIntegrations.Model.InputData inputdata = new BankIntegrations.Model.InputData();
+            BankIntegrations.Model.InputData inputdata;
             try {
                 obj = new BankIntegrations.BankIntegrationsClass();
                 if (obj == null) {
