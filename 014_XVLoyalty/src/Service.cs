@@ -74,10 +74,10 @@ namespace XVLoyalty
             try
             {
 
-                requestParam.serviceUserId = XVLoyaltyIntegration.pd.getValueFromTbl($"select TOP 1 addon_service_user_id from addon_saas_config where addon_prod_code = 724", XVLoyaltyIntegration.pd.baseDbName, isClientOffline);
-                requestParam.passCode = XVLoyaltyIntegration.pd.getValueFromTbl($"select TOP 1 addon_passcode from addon_saas_config where addon_prod_code = 724", XVLoyaltyIntegration.pd.baseDbName, isClientOffline);
+                requestParam.serviceUserId = XVLoyaltyIntegration.pd.getValueFromTbl("select TOP 1 addon_service_user_id from addon_saas_config where addon_prod_code = 724", XVLoyaltyIntegration.pd.baseDbName, isClientOffline);
+                requestParam.passCode = XVLoyaltyIntegration.pd.getValueFromTbl("select TOP 1 addon_passcode from addon_saas_config where addon_prod_code = 724", XVLoyaltyIntegration.pd.baseDbName, isClientOffline);
                 // Hyphens are removed from the licence number before it is used as rootOrderNo.
-                requestParam.rootOrderNo = XVLoyaltyIntegration.pd.getValueFromTbl($"select MSM_RAD_LIC_NO from med_shop_mast where msm_default = 1", XVLoyaltyIntegration.pd.baseDbName, isClientOffline).ToString().Replace("-", "");
+                requestParam.rootOrderNo = XVLoyaltyIntegration.pd.getValueFromTbl("select MSM_RAD_LIC_NO from med_shop_mast where msm_default = 1", XVLoyaltyIntegration.pd.baseDbName, isClientOffline).Replace("-", "");
             }
             catch { }
 
@@ -126,7 +126,7 @@ namespace XVLoyalty
                 using (Stream stream = response.GetResponseStream())
                 using (StreamReader reader = new StreamReader(stream))
                 {
-                    res = reader.ReadToEnd().ToString();
+                    res = reader.ReadToEnd();
                 }
             }
             catch (Exception ex)
@@ -164,7 +164,7 @@ namespace XVLoyalty
                 using (Stream stream = response.GetResponseStream())
                 using (StreamReader reader = new StreamReader(stream))
                 {
-                    res = Newtonsoft.Json.JsonConvert.DeserializeObject<object>(reader.ReadToEnd().ToString());
+                    res = Newtonsoft.Json.JsonConvert.DeserializeObject<object>(reader.ReadToEnd());
                 }
             }
             catch (Exception ex)
@@ -205,7 +205,6 @@ namespace XVLoyalty
             catch
             {
             }
-            finally { }
         }
 
 

@@ -41,16 +41,16 @@ namespace XVLoyalty
             requestParam = service.FetchParamValues(request.isClientOffline);
             Notclosed = true;
             mobile = request.customer.mobile;
-            string sb = service.GetIsRegistered(requestParam, mobile, false);
-            Service.log("Response for customer registration::::" + sb.ToString());
+            string registration = service.GetIsRegistered(requestParam, mobile, false);
+            Service.log("Response for customer registration::::" + registration);
             
                 
                 XmlSerializer serializer = new XmlSerializer(typeof(ResponseXML));
-                StringReader rdr = new StringReader (sb.ToString());
+                StringReader reader = new StringReader (registration);
 
             try
             {
-                ResponseXML resp = (ResponseXML)serializer.Deserialize(rdr);
+                ResponseXML resp = (ResponseXML)serializer.Deserialize(reader);
 
                 // Any code other than "200" is passed back to the till as a failure, using the
                 // service's own message.
