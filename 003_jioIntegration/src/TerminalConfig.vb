@@ -25,7 +25,7 @@ Public Class TerminalConfig
             Dim selectedTab As Integer
             selectedTab = TabControl1.SelectedIndex
             Dim objCon As classConnection
-            Dim dt As DataTable = New DataTable
+            Dim dt As DataTable
             ' Both flags are compared as strings. Only offline, non-server mode uses the
             ' two-argument connection.
             If IsOffline = "true" And IsServer = "false" Then

@@ -9,7 +9,6 @@ Public Class cardPaymentFrm
     ''' </summary>
     Dim responseData As String = ""
     Dim i As Integer
-    Dim strMsgRes As String
     Dim statusRes As String
     Dim encData As String
     Dim rs As New DataTable
@@ -52,8 +51,6 @@ Public Class cardPaymentFrm
         Dim request As String
         Dim merId As String
         Dim termId As String
-        Dim cDt As String
-        Dim cTm As String
         Dim respID As String
         Dim token As String
         Dim strRowStr As String
@@ -77,16 +74,11 @@ Public Class cardPaymentFrm
                 connObj2 = New classConnection(PrdName)
             End If
 
-            Dim reqDt As DataTable = New DataTable
-            Dim tranDt As DataTable = New DataTable
+            Dim tranDt As DataTable
             Dim pnp As New PlugNPlay
             Dim pnp1 As PlugNPlay = PlugNPlay.getInstance()
 
             Try
-                Dim date1 = Date.Now
-                cDt = date1.ToString("yyyy/MM/dd")
-                date1 = Date.Now
-                cTm = date1.ToString("HH:mm:ss")
                 rs = connObj.GetDataTable("select * from JIO_INTG_DTL where counter_name = '" & SqlText(cntrName) & "'", Nothing)
                 merId = rs.Rows(0)(0)
                 termId = rs.Rows(0)(1)
@@ -149,10 +141,6 @@ Public Class cardPaymentFrm
 
                             initializeConnectionObject(PrdName)
 
-                            date1 = Date.Now
-                            Dim tDate As String = date1.ToString("yyyy/MM/dd")
-                            date1 = Date.Now
-                            Dim tTime As String = date1.ToString("HH:mm:ss")
                             connTran.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Card','no response from server','','" & SqlText(paymentAmount) & "',0,'no response from server','P'," & txnTypeCode & ")", True)
                             connTran.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'no response from server' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
                             Me.Close()
@@ -189,10 +177,6 @@ Public Class cardPaymentFrm
 
                         initializeConnectionObject(PrdName)
 
-                        date1 = Date.Now
-                        Dim tDate As String = date1.ToString("yyyy/MM/dd")
-                        date1 = Date.Now
-                        Dim tTime As String = date1.ToString("HH:mm:ss")
                         connTran.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Card','no response from server','','" & SqlText(paymentAmount) & "',0,'no response from server','P'," & txnTypeCode & ")", True)
                         connTran.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'no response from server' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
                         Me.Close()

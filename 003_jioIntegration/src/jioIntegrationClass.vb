@@ -31,7 +31,6 @@ Public Class jioIntegrationClass
         Dim refund As refundFrm
         Try
             Dim reqCollection As JObject = JObject.Parse(jsonIp)
-            Dim newPayFrm As New paymentFrm
             tagCheck(jsonIp)
             Call init(jsonIp)
             ' A TxnType that matches no case opens no screen, and Res is returned as it stood

@@ -8,17 +8,12 @@ Public Class paymentFrm
     Dim uidRs As New DataTable
     Dim barcode As String
     Dim amount As Double
-    Dim rrnNum As Integer
-    Dim conn As New SqlConnection
-    Dim comd As SqlCommand
     Dim tokenAct, barcodeVal, amountVal, requestData, encData, resText, mid, tid, newTok, responseThread, statusRes As String
-    Dim responseData As String = ""
-    Dim i As Integer
     Dim isStatusCheck As Boolean
     Private Function SqlText(ByVal value As String) As String
         Return Replace(value, "'", "''")
     End Function
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles proceed.Click
+    Private Sub proceed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles proceed.Click
         If IsInternetOn() = True Then
             Dim obj As New cardPaymentFrm
             If RadioButton1.Checked = True Then
@@ -54,7 +49,7 @@ Public Class paymentFrm
             statusRes = obj1.doTransaction(Trim(encData), rs.Rows(0)(0), rs.Rows(0)(1), amountVal, 1003, "PROD", Nothing)
         End If
     End Sub
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles submit.Click
+    Private Sub submit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles submit.Click
         Dim counter As Integer = 0
         If IsInternetOn() = True Then
             InitApplicationPrep(PrdName)
@@ -74,8 +69,6 @@ Public Class paymentFrm
             Dim obj1 As PlugNPlay = Nothing
             obj1 = PlugNPlay.getInstance
             Try
-                Dim dateStr As String = Date.Now.ToString("yyyy/MM/dd")
-                Dim curTime As String = Date.Now.ToString("HH:mm:ss")
                 rs = connection.GetDataTable("select * from JIO_INTG_DTL where counter_name = '" & SqlText(cntrName) & "'", Nothing)
                 Dim mid As String = rs.Rows(0)(0)
                 Dim tid As String = rs.Rows(0)(1)
@@ -99,7 +92,7 @@ Public Class paymentFrm
                     Dim requestData1 As String = "requestType=1003&mid=" + mid + "&tid=" + tid + "&version=V2&originatedTransactionId=" + uniqueId
                     encData = EnCrypt(Trim(requestData1), tokenAct.Substring(0, 16))
                     isStatusCheck = True
-                    Dim newtime As String
+                    Dim statusReply As String
                     Dim t2 As New Threading.Thread(AddressOf WorkerThreadMethod)
 newTry:
                     t2 = New Threading.Thread(AddressOf WorkerThreadMethod)
@@ -114,15 +107,13 @@ newTry:
                         End If
                         InitApplicationPrep(PrdName)
                         Call initializeConnectionObject(PrdName)
-                        Dim dateStr3 As String = Date.Now.ToString("yyyy/MM/dd")
-                        Dim curTime3 As String = Date.Now.ToString("HH:mm:ss")
                         conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','user cancelled payment','','" & SqlText(paymentAmount) & "',0,'user cancelled payment','P'," & txnTypeCode & ")", True)
                         conn2.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'no response from server' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
                         Me.Close()
                         Exit Sub
                     Else
-                        newtime = statusRes
-                        If newtime.ToLower.Contains("timed out") And counter < 3 Then
+                        statusReply = statusRes
+                        If statusReply.ToLower.Contains("timed out") And counter < 3 Then
                             counter += 1
                             t2.Abort()
                             GoTo newTry
@@ -137,24 +128,22 @@ newTry:
                             End If
                             InitApplicationPrep(PrdName)
                             Call initializeConnectionObject(PrdName)
-                            Dim dateStr3 As String = Date.Now.ToString("yyyy/MM/dd")
-                            Dim curTime3 As String = Date.Now.ToString("HH:mm:ss")
                             conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','user cancelled payment','','" & SqlText(paymentAmount) & "',0,'user cancelled payment','P'," & txnTypeCode & ")", True)
                             conn2.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'no response from server' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
                             Me.Close()
                             Exit Sub
                         End If
                     End If
-                    Dim jsonTrans1 As JObject = JObject.Parse(newtime)
+                    Dim jsonTrans1 As JObject = JObject.Parse(statusReply)
                     Dim resAr As String = CType(jsonTrans1.SelectToken("result"), JToken).ToString
                     Dim jar1 As JArray = JArray.Parse(resAr)
                     Dim reData1 As JToken = jar1.First
                     Dim resCode As String
                     Dim txnIdStat As String
                     Dim rrnStat As String
-                    If newtime.Contains("responseCode") Then
+                    If statusReply.Contains("responseCode") Then
                         resCode = reData1("responseCode").ToString
-                    ElseIf newtime.Contains("messageCode") Then
+                    ElseIf statusReply.Contains("messageCode") Then
                         resCode = reData1("messageCode").ToString
                     Else
                         resCode = Nothing
@@ -162,7 +151,7 @@ newTry:
                     If resCode <> "0200" And resCode <> "9999" And resCode <> "RPSL_NAVI_BUS_NOT_FOUND_001" And resCode <> "RPSL_NAVI_TCH_APP_ERR_001" And resCode <> "RPSL_NAVI_BUS_AUTH_ERR_001" Then
                         Dim statData As JToken = jar1(2)
                         txnIdStat = statData("transid").ToString
-                        If newtime.Contains("issuerData") Then
+                        If statusReply.Contains("issuerData") Then
                             rrnStat = statData("issuerData").ToString
                         Else
                             rrnStat = statData("rrefNo").ToString
@@ -186,16 +175,16 @@ newTry:
                     If resCode <> "RPSL_NAVI_BUS_NOT_FOUND_001" And resCode <> "RPSL_NAVI_TCH_APP_ERR_001" And resCode <> "RPSL_NAVI_BUS_AUTH_ERR_001" And resCode <> "0200" And resCode <> "9999" Then
                         newTok = Decrypt(jsonTrans1.SelectToken("newToken"), tokenAct.Substring(0, 16))
                         mid = rs.Rows(0)(0)
-                        conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','" & SqlText(txnIdStat) & "','" & SqlText(rrnStat) & "','" & SqlText(paymentAmount) & "',1,'" & SqlText(newtime) & "','P'," & txnTypeCode & ")", True)
+                        conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','" & SqlText(txnIdStat) & "','" & SqlText(rrnStat) & "','" & SqlText(paymentAmount) & "',1,'" & SqlText(statusReply) & "','P'," & txnTypeCode & ")", True)
                         Dim newTxnId As String = "req_" & txnIdStat
                         conn2.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = '" & SqlText(newTxnId) & "' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "'", True)
                         Dim objNewTok As New jioIntegrationClass
-                        objNewTok.SetNewToken(newtime)
+                        objNewTok.SetNewToken(statusReply)
                     Else
-                        conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','','','" & SqlText(paymentAmount) & "',0,'" & SqlText(newtime) & "','P'," & txnTypeCode & ")", True)
+                        conn2.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','','','" & SqlText(paymentAmount) & "',0,'" & SqlText(statusReply) & "','P'," & txnTypeCode & ")", True)
                         conn2.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'transaction failed' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
                         ' A failure reply carries the terminal's new token too.
-                        If String.Compare(resCode, "0200") <> 0 And String.Compare(resCode, "9999") <> 0 Then Call New jioIntegrationClass().SetNewToken(newtime)
+                        If String.Compare(resCode, "0200") <> 0 And String.Compare(resCode, "9999") <> 0 Then Call New jioIntegrationClass().SetNewToken(statusReply)
                     End If
                     Me.Visible = False
                     Dim objReceiptMail2 As New sendReceiptFrm
@@ -284,7 +273,7 @@ newTry:
     End Sub
     Private Sub paymentFrm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F6 Then
-            Call Button2_Click(Nothing, Nothing)
+            Call submit_Click(Nothing, Nothing)
         End If
         If e.KeyCode = Keys.F7 Then
             Me.Close()
@@ -304,10 +293,10 @@ newTry:
     End Sub
     Private Sub barcodeText_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles barcodeText.KeyDown
         If e.KeyCode = Keys.Enter Then
-            Call Button2_Click(Nothing, Nothing)
+            Call submit_Click(Nothing, Nothing)
         End If
         If e.KeyCode = Keys.F6 Then
-            Call Button2_Click(Nothing, Nothing)
+            Call submit_Click(Nothing, Nothing)
         End If
         If e.KeyCode = Keys.F7 Then
             Me.Close()
@@ -323,8 +312,6 @@ newTry:
         End If
         InitApplicationPrep(PrdName)
         Call initializeConnectionObject(PrdName)
-        Dim dateStr2 As String = DateTime.Now.ToString("yyyy/MM/dd")
-        Dim curTime2 As String = DateTime.Now.ToString("HH:mm:ss")
         conn1.ExecuteQryUHE("insert into MED_DIGITAL_TRAN_HISTORY(MDTH_VENDOR_CODE,MDTH_CTR_CODE,MDTH_TRAN_DATETIME,MDTH_PAY_TYPE,MDTH_TXNID,MDTH_REF_NO,MDTH_TRAN_AMOUNT,MDTH_TRAN_STATUS,MDTH_TRAN_RESPONSE,MDTH_POS_TRAN_STATUS,MDTH_RESPONSE_ID) values(1001,'" & SqlText(cntrName) & "','" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "','JioMoney Wallet','user cancelled payment','','" & SqlText(paymentAmount) & "',0,'user cancelled payment','P'," & txnTypeCode & ")", True)
         conn1.ExecuteQryUHE("update MED_DIGITAL_TRAN_HISTORY set MDTH_TXNID = 'transaction cancelled' where MDTH_TXNID = 'request' and MDTH_CTR_CODE = '" & SqlText(cntrName) & "' ", True)
         Me.Close()
