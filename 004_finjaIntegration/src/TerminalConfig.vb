@@ -1,7 +1,6 @@
 Imports System.Data.SqlClient
 Imports Newtonsoft.Json.Linq
 Public Class TerminalConfig
-    Dim spareScrollBar As New VScrollBar
 
     Private Sub TerminalConfig_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim objcon As classConnection
