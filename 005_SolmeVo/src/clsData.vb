@@ -21,8 +21,6 @@ Public Class clsData
     Dim DBName As String
     Dim DBPwd As String
     Dim DBUid As String
-    Dim DBProvider As String = "SQLCLIENT"
-    Dim DSNName As String
     Dim DB_LIB As RayADO = Nothing
 
     Dim ConString As String
