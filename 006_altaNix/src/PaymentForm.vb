@@ -147,7 +147,6 @@ Public Class PaymentForm
         processing = True
         Try
             Dim responseCode As String = ""
-            Dim responseMesg As String = ""
             PnlAmount.Visible = False
             If product_name.ToUpper = "RPOS7" Then
                 connStr = "RPOS7"
