@@ -206,7 +206,6 @@ namespace PriceUpdate
             }
         }
 		private string ColName;
-		private int lastcolindx;
 		private bool IsPasting;
 		private string PasteValue;
 		internal System.Windows.Forms.Form ModifiedWindow {
@@ -219,13 +218,10 @@ namespace PriceUpdate
 		private decimal ReplaceVal;
 		private string ReplaceStr;
 		private string FindStr;
-		private int PrevColPos;
-		private string PrevColName;
 		private System.Collections.Hashtable hshRowCol;
 		private bool SkipChar;
 		private System.Collections.Hashtable hshColVsPos;
 		private bool formloaded = false;
-		private string baseMarginFor;
 		private string[] cmdlinearg;
 		public frmMarginSetting()
 		{
