@@ -85,8 +85,6 @@ Module commonFn
         Dim obj = JArray.Parse(contact_details_json).First
         mail = obj("Mail").ToString
         phno = obj("PhNo").ToString
-        Dim txn_date As String = DateTime.Now.ToString("yyyy/MM/dd")
-        Dim txn_time As String = DateTime.Now.ToString("HH:mm:ss")
         Dim key As String = json_parsed.SelectToken("TxnType").ToString
         Dim price As String = json_parsed.SelectToken("Amount").ToString
 

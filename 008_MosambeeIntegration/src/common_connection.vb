@@ -9,7 +9,6 @@ Imports Microsoft.Win32
 Module common_connection
 
     Dim iniPath, sql_username, sql_password, sql_datasource_name, sql_type, installation_type As String
-    Dim connection_string As String
     Dim Client_datasource_name As String
     Private Declare Auto Function GetPrivateProfileString Lib "kernel32" (ByVal lpAppName As String,
             ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As StringBuilder,

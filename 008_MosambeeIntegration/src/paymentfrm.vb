@@ -18,13 +18,11 @@ Public Class paymentFrm
     Dim resarray As JArray
 
     Dim rb As RadioButton
-    Dim dt As DataTable
     Dim transRefId As String
     Dim cus_mob_num As String
     Dim cash_amount As String
     Dim walletProvider As String
     Dim walletProviderFullName As String
-    Dim otpcount As Int16 = 0
     Dim resp_json As New JObject
 
     ''' <summary>
