@@ -180,8 +180,7 @@ Public Class FrmCustomerMaster
             data.Fill(ds, "Create DataView")
             data.Dispose()
             cmd.Dispose()
-            Dim dt As New DataTable
-            dt = ds.Tables(0)
+            Dim dt As DataTable = ds.Tables(0)
             If dt.Rows.Count <> 0 Then
                 DefaultFont = dt.Rows(0).Item("font").ToString()
                 KeyboardPath = dt.Rows(0).Item("keyboardpath").ToString()

@@ -1,7 +1,6 @@
 Imports System.Data.SqlClient
 Friend Class FrmEditor
     Private isFormClose As Boolean
-    Private prd_Config_Lang As String
     Private UdateProcess As Boolean = False
     Private temp_obj_POSSupLangNameListToolStripMenuItem(0) As System.Windows.Forms.ToolStripMenuItem
     Private temp_Obj_FontNameToolStripMenuItem(0) As System.Windows.Forms.ToolStripMenuItem
