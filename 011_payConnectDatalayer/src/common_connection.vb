@@ -6,7 +6,6 @@ Public Module common_connection
     Private sql_datasource_name As String
     Private sql_type As String
     Private installation_type As String
-    Private connection_string As String
     Private Client_datasource_name As String
 
     Private Declare Auto Function GetPrivateProfileString Lib "kernel32" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
